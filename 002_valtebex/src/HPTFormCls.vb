@@ -1,0 +1,8 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Declares no members; template records and constants live in HTPCode.
+''' </summary>
+Public Class HPTFormCls
+End Class

@@ -1,0 +1,50 @@
+Partial Class PrevWin
+	Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mBoxAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mNextPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mPrePage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mGoTopPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mGoEndPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mPopupBar1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mAddTop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddUpper As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddBottom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mCentering As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddLeft As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddRight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mCentering2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mBar4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mSizeTop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddWidth As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddHeight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddWH As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mAddText As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mBar5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mMoveFront As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mMoveRear As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mBar7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MaskPic As System.Windows.Forms.PictureBox
+    Friend WithEvents NSScroll As System.Windows.Forms.VScrollBar
+    Friend WithEvents WEScroll As System.Windows.Forms.HScrollBar
+    Friend WithEvents Paper As System.Windows.Forms.Panel
+    Friend WithEvents VBarBottom As System.Windows.Forms.Label
+    Friend WithEvents VBarRight As System.Windows.Forms.Label
+    Friend WithEvents VBarLeft As System.Windows.Forms.Label
+    Friend WithEvents VBarTop As System.Windows.Forms.Label
+    Friend WithEvents MarginLine7 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine6 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine5 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine4 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine3 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine2 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine1 As System.Windows.Forms.Label
+    Friend WithEvents MarginLine0 As System.Windows.Forms.Label
+    Friend WithEvents MBar3 As System.Windows.Forms.Label
+    Friend WithEvents MBar2 As System.Windows.Forms.Label
+    Friend WithEvents MBar1 As System.Windows.Forms.Label
+    Friend WithEvents MBar0 As System.Windows.Forms.Label
+    Friend WithEvents MainPanel As System.Windows.Forms.Panel
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+End Class
