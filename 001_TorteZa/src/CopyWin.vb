@@ -102,15 +102,15 @@ Public Class CopyWin
             ' Reset for each file so the previous file's choice does not carry over.
             pintOverWriteResult = 0
             ' ファイル情報からパス情報設定
-            If psttSetup.Files.Item(intFile).Filename = "" Then
+            If psttSetup.Files(intFile).Filename = "" Then
                 Exit For
             End If
             'コピー中の表示
-            CopyFileName.Text = psttSetup.Files.Item(intFile).Filename & " のコピー中..."
+            CopyFileName.Text = psttSetup.Files(intFile).Filename & " のコピー中..."
             ' Lets the label repaint before the copy blocks the UI thread.
             My.Application.DoEvents()
             ' ファイル情報からパス情報設定
-            strPath1 = ConvMacro(psttSetup.Files.Item(intFile).InstallPath)
+            strPath1 = ConvMacro(psttSetup.Files(intFile).InstallPath)
             bolFlg = pobjMF.FolderCheck(strPath1, dblPathSize)
             If bolFlg = False Then
                 bolFlg = pobjMF.FolderCreate(strPath1)
@@ -118,7 +118,7 @@ Public Class CopyWin
                     'フォルダー作成できず
                     strErrMsg = ""
                     strErrMsg = "　インストールファイルの" & vbCrLf
-                    strErrMsg = strErrMsg & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                    strErrMsg = strErrMsg & psttSetup.Files(intFile).Filename & vbCrLf
                     strErrMsg = strErrMsg & "をインストールするフォルダ" & vbCrLf
                     strErrMsg = strErrMsg & strPath1 & vbCrLf
                     strErrMsg = strErrMsg & "が作成できませんでした。" & vbCrLf
@@ -134,9 +134,9 @@ Public Class CopyWin
             End If
 
             ' 上書き有無判定（ファイル上書き整列に移行）
-            If pclsFS.CheckFile(strPath1 & "\" & psttSetup.Files.Item(intFile).Filename) = True Then
+            If pclsFS.CheckFile(strPath1 & "\" & psttSetup.Files(intFile).Filename) = True Then
                 '現在はコピーフラグ別
-                Select Case psttSetup.Files.Item(intFile).CopyFlg
+                Select Case psttSetup.Files(intFile).CopyFlg
                     Case 0
                         OverWriteWin.Text = "ファイルコピーの確認"
                         strErrMsg = ""
@@ -146,24 +146,24 @@ Public Class CopyWin
                         strErrMsg = strErrMsg & "　「コピーしない」ボタンを押すとコピーせずに次のファイルの処理に移行します。" & vbCrLf
                         strErrMsg = strErrMsg & "　「バックアップ」ボタンを押すと元のファイルをバックアップしてコピーを行います。"
                         OverWriteWin.InfoLabel.Text = strErrMsg
-                        OverWriteWin.SFilename.Text = psttSetup.Files.Item(intFile).Filename
-                        OverWriteWin.DFilename.Text = psttSetup.Files.Item(intFile).Filename
+                        OverWriteWin.SFilename.Text = psttSetup.Files(intFile).Filename
+                        OverWriteWin.DFilename.Text = psttSetup.Files(intFile).Filename
                         strErrMsg = ""
 
-                        Dim SFiledate As Date = pclsFS.GetFileInfo(pstrRunPath & "\" & psttSetup.Files.Item(intFile).Filename, FSCls.GFIII.LastWriteTime)
+                        Dim SFiledate As Date = pclsFS.GetFileInfo(pstrRunPath & "\" & psttSetup.Files(intFile).Filename, FSCls.GFIII.LastWriteTime)
                         strErrMsg = "日付　 ： " & SFiledate & vbCrLf
                         ' Integer holds sizes up to 2,147,483,647 bytes. The format puts commas
                         ' in, e.g. 1234567 shows as "1,234,567", and a size of 0 shows as an empty
                         ' string.
-                        Dim SFilesize As Integer = pclsFS.GetFileInfo(pstrRunPath & "\" & psttSetup.Files.Item(intFile).Filename, FSCls.GFIII.Length)
+                        Dim SFilesize As Integer = pclsFS.GetFileInfo(pstrRunPath & "\" & psttSetup.Files(intFile).Filename, FSCls.GFIII.Length)
                         strErrMsg = strErrMsg & "サイズ ： " & Format(SFilesize, "###,###,###,###") & "byte" & vbCrLf
 
                         OverWriteWin.SFileInfo.Text = strErrMsg
                         strErrMsg = ""
 
-                        Dim DFiledate As Date = pclsFS.GetFileInfo(strPath1 & "\" & psttSetup.Files.Item(intFile).Filename, FSCls.GFIII.LastWriteTime)
+                        Dim DFiledate As Date = pclsFS.GetFileInfo(strPath1 & "\" & psttSetup.Files(intFile).Filename, FSCls.GFIII.LastWriteTime)
                         strErrMsg = "日付　 ： " & DFiledate & vbCrLf
-                        Dim DFilesize As Integer = pclsFS.GetFileInfo(strPath1 & "\" & psttSetup.Files.Item(intFile).Filename, FSCls.GFIII.Length)
+                        Dim DFilesize As Integer = pclsFS.GetFileInfo(strPath1 & "\" & psttSetup.Files(intFile).Filename, FSCls.GFIII.Length)
                         strErrMsg = strErrMsg & "サイズ ： " & Format(DFilesize, "###,###,###,###") & "byte" & vbCrLf
 
                         OverWriteWin.DFileInfo.Text = strErrMsg
@@ -176,8 +176,8 @@ Public Class CopyWin
                         pintOverWriteResult = 1
                     Case 2
                         '更新日時比較へ移行してコピー
-                        Dim SFDT As Date = pclsFS.GetFileInfo(pstrRunPath & "\" & psttSetup.Files.Item(intFile).Filename, FSCls.GFIII.LastWriteTime) ''コピー元の更新日時
-                        Dim DFDT As Date = pclsFS.GetFileInfo(strPath1 & "\" & psttSetup.Files.Item(intFile).Filename, FSCls.GFIII.LastWriteTime) 'コピー先の更新日時
+                        Dim SFDT As Date = pclsFS.GetFileInfo(pstrRunPath & "\" & psttSetup.Files(intFile).Filename, FSCls.GFIII.LastWriteTime) ''コピー元の更新日時
+                        Dim DFDT As Date = pclsFS.GetFileInfo(strPath1 & "\" & psttSetup.Files(intFile).Filename, FSCls.GFIII.LastWriteTime) 'コピー先の更新日時
                         ' DateDiff returns target time minus source time in seconds. With a source
                         ' at 10:00:00, a target at 10:00:30 gives 30 (skip), and 09:59:00 gives
                         ' -60 (overwrite).
@@ -196,11 +196,11 @@ Public Class CopyWin
             Select Case pintOverWriteResult
                 Case 0
                     'コピー
-                    If pobjMF.FileCopy(psttSetup.Files.Item(intFile).Filename, pstrRunPath, strPath1, False) = False Then
+                    If pobjMF.FileCopy(psttSetup.Files(intFile).Filename, pstrRunPath, strPath1, False) = False Then
                         'コピーできず　終了
                         strErrMsg = ""
                         strErrMsg = "　インストールファイルの" & vbCrLf
-                        strErrMsg = strErrMsg & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & psttSetup.Files(intFile).Filename & vbCrLf
                         strErrMsg = strErrMsg & "を指定フォルダにコピーしようとして失敗しました。" & vbCrLf
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
@@ -208,16 +208,16 @@ Public Class CopyWin
                         Exit Sub
                     Else
                         'コピーログ
-                        strLogString = "COPYFILE," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+                        strLogString = "COPYFILE," & strPath1 & "\" & psttSetup.Files(intFile).Filename
                         InfoLog(strLogString)
                     End If
                 Case 1
                     '上書きコピー
-                    If pobjMF.FileCopy(psttSetup.Files.Item(intFile).Filename, pstrRunPath, strPath1, True) = False Then
+                    If pobjMF.FileCopy(psttSetup.Files(intFile).Filename, pstrRunPath, strPath1, True) = False Then
                         'コピーできず　終了
                         strErrMsg = ""
                         strErrMsg = "　インストールファイルの" & vbCrLf
-                        strErrMsg = strErrMsg & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & psttSetup.Files(intFile).Filename & vbCrLf
                         strErrMsg = strErrMsg & "を指定フォルダにコピーしようとして失敗しました。" & vbCrLf
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
@@ -225,12 +225,12 @@ Public Class CopyWin
                         Exit Sub
                     Else
                         '上書きコピーログ
-                        strLogString = "OVERWRITE," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+                        strLogString = "OVERWRITE," & strPath1 & "\" & psttSetup.Files(intFile).Filename
                         InfoLog(strLogString)
                     End If
                 Case 2
                     '処理無し
-                    strLogString = "COPYCANCEL," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+                    strLogString = "COPYCANCEL," & strPath1 & "\" & psttSetup.Files(intFile).Filename
                     InfoLog(strLogString)
                 ' The backup takes the first free name in the target folder. For example
                 ' "setup.dll" becomes "setup.org", then "setup.org1", "setup.org2" and so on. A
@@ -239,11 +239,11 @@ Public Class CopyWin
                     intTmpFileSize = 0
                     strTmpStr1 = ""
                     ' InStrRev finds the last dot, so "a.b.dll" gives "a.b".
-                    intTmpVal = InStrRev(psttSetup.Files.Item(intFile).Filename, ".")
+                    intTmpVal = InStrRev(psttSetup.Files(intFile).Filename, ".")
                     If intTmpVal <> 0 Then
-                        strTmpStr2 = Strings.Left(psttSetup.Files.Item(intFile).Filename, intTmpVal - 1)
+                        strTmpStr2 = Strings.Left(psttSetup.Files(intFile).Filename, intTmpVal - 1)
                     Else
-                        strTmpStr2 = psttSetup.Files.Item(intFile).Filename
+                        strTmpStr2 = psttSetup.Files(intFile).Filename
                     End If
                     Do
                         If intTmpFileSize = 0 Then
@@ -259,7 +259,7 @@ Public Class CopyWin
                         End If
                         intTmpFileSize = intTmpFileSize + 1
                     Loop
-                    If pclsFS.Rename(strPath1 & "\" & psttSetup.Files.Item(intFile).Filename, strTmpStr1) = False Then
+                    If pclsFS.Rename(strPath1 & "\" & psttSetup.Files(intFile).Filename, strTmpStr1) = False Then
                         strErrMsg = ""
                         strErrMsg = "　指定ファイルのバックアップができませんでした。" & vbCrLf
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
@@ -267,27 +267,27 @@ Public Class CopyWin
                         Me.Close()
                         Exit Sub
                     Else
-                        strLogString = "BACKUPFILE," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename & "," & strTmpStr1
+                        strLogString = "BACKUPFILE," & strPath1 & "\" & psttSetup.Files(intFile).Filename & "," & strTmpStr1
                         InfoLog(strLogString)
                     End If
                     'コピー
-                    If pobjMF.FileCopy(psttSetup.Files.Item(intFile).Filename, pstrRunPath, strPath1, False) = False Then
+                    If pobjMF.FileCopy(psttSetup.Files(intFile).Filename, pstrRunPath, strPath1, False) = False Then
                         'コピーできず　終了
                         strErrMsg = ""
                         strErrMsg = "　インストールファイルの" & vbCrLf
-                        strErrMsg = strErrMsg & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & psttSetup.Files(intFile).Filename & vbCrLf
                         strErrMsg = strErrMsg & "を指定フォルダにコピーしようとして失敗しました。" & vbCrLf
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
                         Me.Close()
                         Exit Sub
                     Else    'コピーログ
-                        strLogString = "COPYFILE," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+                        strLogString = "COPYFILE," & strPath1 & "\" & psttSetup.Files(intFile).Filename
                         InfoLog(strLogString)
                     End If
             End Select
             ' 終盤処理
-            intAppendFileCount = intAppendFileCount + FileLen(strPath1 & "\" & psttSetup.Files.Item(intFile).Filename)
+            intAppendFileCount = intAppendFileCount + FileLen(strPath1 & "\" & psttSetup.Files(intFile).Filename)
 
             ' Value must stay between 0 and pintAllFileSize. An out-of-range value raises an error
             ' that is passed over, leaving the bar unchanged.
@@ -329,16 +329,16 @@ Public Class CopyWin
                         mbolCancelFlg = False
                 End Select
             End If
-            If psttSetup.Files.Item(intFile).Filename = "" Then
+            If psttSetup.Files(intFile).Filename = "" Then
                 Exit For
             End If
             ' ファイル情報からパス情報設定
-            strPath1 = ConvMacro(psttSetup.Files.Item(intFile).InstallPath)
+            strPath1 = ConvMacro(psttSetup.Files(intFile).InstallPath)
 
             'レジストリ設定
             '     レジストリ関係
-            If psttSetup.Files.Item(intFile).RegFlg = 1 Then
-                strPath3 = strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+            If psttSetup.Files(intFile).RegFlg = 1 Then
+                strPath3 = strPath1 & "\" & psttSetup.Files(intFile).Filename
                 ' This is the program's own exe, copied to pstrSetupPath before the copy loop;
                 ' that copy must happen first because the exe is run here with /asmreg to register
                 ' the assembly.
@@ -347,9 +347,9 @@ Public Class CopyWin
                 If pclsFS.CheckFile(strPath2) = False Then
                     ' なければエラー表示して終わり
                     strErrMsg = ""
-                    strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                    strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & vbCrLf
                     strErrMsg = strErrMsg & "をレジストリに登録するためにのツールが見つかりません。" & vbCrLf & vbCrLf
-                    strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " はレジストリに登録できません。"
+                    strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " はレジストリに登録できません。"
                     MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                     pbolCopyResult = False
                     Me.Close()
@@ -380,9 +380,9 @@ Public Class CopyWin
                     Case "FALSE:NOT DELETELOG"
                         'ASMREG.exeでログ削除に失敗
                         strErrMsg = ""
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & vbCrLf
                         strErrMsg = strErrMsg & "をレジストリに登録する為のツールでエラーが発生しました。" & vbCrLf & vbCrLf
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " はレジストリに登録できませんでした。"
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " はレジストリに登録できませんでした。"
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
                         Me.Close()
@@ -391,9 +391,9 @@ Public Class CopyWin
                         'ASMREG.exeでコマンドライン0
                         'もしくはエラーコード1を返した。
                         strErrMsg = ""
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & vbCrLf
                         strErrMsg = strErrMsg & "をレジストリに登録する為のツールがコマンドラインを解釈できませんでした。" & vbCrLf & vbCrLf
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " はレジストリに登録できませんでした。"
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " はレジストリに登録できませんでした。"
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
                         Me.Close()
@@ -401,9 +401,9 @@ Public Class CopyWin
                     Case "FALSE:NOT ASMFILE"
                         'ASMREG.exeでASM存在せず
                         strErrMsg = ""
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & vbCrLf
                         strErrMsg = strErrMsg & "をレジストリに登録する為のツールがレジストリに登録するファイルを見つけることができませんでした。" & vbCrLf & vbCrLf
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " はレジストリに登録できませんでした。"
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " はレジストリに登録できませんでした。"
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
                         Me.Close()
@@ -411,9 +411,9 @@ Public Class CopyWin
                     Case "FALSE:NOT ASMLOAD"
                         'ASMREGでASMロード失敗
                         strErrMsg = ""
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & vbCrLf
-                        strErrMsg = strErrMsg & "をレジストリに登録する為のツールが " & psttSetup.Files.Item(intFile).Filename & " をロードすることができませんでした。" & vbCrLf & vbCrLf
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " はレジストリに登録できませんでした。"
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & vbCrLf
+                        strErrMsg = strErrMsg & "をレジストリに登録する為のツールが " & psttSetup.Files(intFile).Filename & " をロードすることができませんでした。" & vbCrLf & vbCrLf
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " はレジストリに登録できませんでした。"
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
                         Me.Close()
@@ -422,7 +422,7 @@ Public Class CopyWin
                     Case "FALSE:NOT REG"
                         'レジストリ登録失敗
                         strErrMsg = ""
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " はレジストリに登録できませんでした。"
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " はレジストリに登録できませんでした。"
                         MsgBox(strErrMsg, MsgBoxStyle.Critical, MainWin.Text)
                         pbolCopyResult = False
                         Me.Close()
@@ -430,9 +430,9 @@ Public Class CopyWin
                     Case "TRUE:"
                         '成功
                         strErrMsg = ""
-                        strErrMsg = strErrMsg & "　" & psttSetup.Files.Item(intFile).Filename & " をレジストリに登録しました。"
+                        strErrMsg = strErrMsg & "　" & psttSetup.Files(intFile).Filename & " をレジストリに登録しました。"
                         pbolCopyResult = False
-                        strLogString = "REGASM," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+                        strLogString = "REGASM," & strPath1 & "\" & psttSetup.Files(intFile).Filename
                         InfoLog(strLogString)
                 End Select
                 ' x64の場合はx64用も実行
@@ -455,8 +455,8 @@ Public Class CopyWin
                         Loop
                     End If
                 End If
-            ElseIf psttSetup.Files.Item(intFile).RegFlg = 2 Then
-                strPath3 = strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+            ElseIf psttSetup.Files(intFile).RegFlg = 2 Then
+                strPath3 = strPath1 & "\" & psttSetup.Files(intFile).Filename
                 strTmpStr1 = ""
                 ' COMの登録
                 strSysFolder = pobjMF.GetSystemFolder
@@ -476,7 +476,7 @@ Public Class CopyWin
                     '　処理実行
                     pobjMF.ShellEx(strPath2, " /s " & Chr(34) & strPath3 & Chr(34), MyFunction.SHEX.shexWSHidden, True, 0)
                 End If
-                strLogString = "REGCOM," & strPath1 & "\" & psttSetup.Files.Item(intFile).Filename
+                strLogString = "REGCOM," & strPath1 & "\" & psttSetup.Files(intFile).Filename
                 InfoLog(strLogString)
             End If
         Next

@@ -6,9 +6,6 @@ Partial Module MainCode
 	'アプリケーションの実行パス
     'インストール情報
 	
-    Public Const REGSECTION_HIDEMARUMAILCONFIG As String = "Software\Evdeza\TuruKame\Config"
-
-    Public Const REGSECTION_HIDEMARU_ENV As String = "Software\Evdeza\Hidemaru\Env"
 
     'マクロ変換関数
     Public Function ConvMacro(ByVal BaseString As String) As String

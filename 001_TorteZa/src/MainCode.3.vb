@@ -87,4 +87,68 @@ Partial Module MainCode
         Public Msg As String
     End Structure
 
+    ''' <summary>
+    ''' Appends one line, ending in CRLF, to the install log in Shift-JIS.
+    ''' </summary>
+    Public Sub InfoLog(ByVal LogLine As String)
+        pclsFS.TextFileWrite(pstrSetupLogFilename, LogLine & vbCrLf, True, FSCls.FILEENCODETYPE.SHIFTJIS)
+    End Sub
+
+    ''' <summary>
+    ''' Removes the uninstall entry HKLM\...\Uninstall\AppKey; nothing while AppKey is unknown.
+    ''' </summary>
+    Public Sub DeleteUninstallReg()
+        If psttSetup.AppKey = "" Then Exit Sub
+        pclsREG.HKEY = REGCls.REGTOPKEY.HKEY_LOCAL_MACHINE
+        pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
+        pclsREG.DeleteSubKey(psttSetup.AppKey)
+    End Sub
+
+    ''' <summary>
+    ''' Mode 0 = install, 1 = uninstall. While a window titled AppTitle is open the user is asked
+    ''' to close it; False when the user gives up and it stays open.
+    ''' </summary>
+    Public Function CheckRunApp(ByVal Mode As Integer, ByVal AppTitle As String, ByVal SetupFilename As String) As Boolean
+        Dim strMsg As String
+        Do While FindWindow(vbNullString, AppTitle) <> 0
+            strMsg = "　" & AppTitle & "が起動しています。" & vbNewLine
+            strMsg = strMsg & "　" & AppTitle & "を終了してから［再試行］を押してください。" & vbNewLine
+            strMsg = strMsg & "　［キャンセル］を押すと" & IIf(Mode = 0, "インストール", "アンインストール") & "を中止します。"
+            If MsgBox(strMsg, MsgBoxStyle.Exclamation Or MsgBoxStyle.RetryCancel, "インストールプログラム") = MsgBoxResult.Cancel Then
+                Return False
+            End If
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The /swcode repair, also run at the end of every install: clears AppTitle's stale SW data.
+    ''' </summary>
+    Public Sub SetSWCode(ByVal AppTitle As String)
+        ClearSWData(AppTitle)
+    End Sub
+
+    ''' <summary>
+    ''' Fields of a REMOVEREG log line: 1 the hive name, 2 the section, 3 the value name. Without
+    ''' a value name (or with "") the whole section key goes.
+    ''' </summary>
+    Public Sub RemoveReg(ByVal Fields() As String)
+        Dim intPos As Integer = InStrRev(Fields(2), "\")
+        pclsREG.HKEY = [Enum].Parse(GetType(REGCls.REGTOPKEY), Fields(1), True)
+        If UBound(Fields) >= 3 AndAlso Fields(3) <> "" Then
+            pclsREG.SubKey = Fields(2)
+            pclsREG.DeleteKey(Fields(3))
+        Else
+            pclsREG.SubKey = Left(Fields(2), Math.Max(intPos - 1, 0))
+            pclsREG.DeleteSubKey(Mid(Fields(2), intPos + 1))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts the 32-bit registration tool (ASMREG32NAME) at ToolPath: a copy of this program,
+    ''' which handles /asmreg and /unasmreg itself.
+    ''' </summary>
+    Public Sub MakeRegTool(ByVal ToolPath As String)
+        System.IO.File.Copy(System.Reflection.Assembly.GetExecutingAssembly().Location, ToolPath, True)
+    End Sub
 End Module

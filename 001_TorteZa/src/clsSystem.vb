@@ -714,7 +714,7 @@ L0:
     '   @param[in]             WaitFlg              終了まで待つならTrue
     '   @param[in]             WaitTime             待ち時間指定（単位はミリ秒)。0の場合は終了まで待つ
     '   @return                                     起動したプロセスID 起動できなかった場合は0
-    Public Function ShellEx(ByVal Filename As String, ByVal CLine As String, ByVal WindowStyle As SHEX, ByVal WaitFlg As Boolean, ByVal WaitTime As Integer) As Integer
+    Public Function ShellEx(ByVal Filename As String, ByVal CLine As String, ByVal WindowStyle As SHEX, Optional ByVal WaitFlg As Boolean = False, Optional ByVal WaitTime As Integer = 0) As Integer
         ' Start failures are not caught here and reach the caller. 0 is returned only when Start
         ' returns Nothing.
         Dim Proc As New System.Diagnostics.Process
@@ -759,6 +759,7 @@ L0:
         ' that file rather than the host executable.
         Dim Myfile As FileVersionInfo = FileVersionInfo.GetVersionInfo( _
                        System.Reflection.Assembly.GetExecutingAssembly().Location)
+        Dim MyFileName As String = Replace(Myfile.FileName, "/", "\")
 
         Dim Pos As Integer
         Dim ParentPath As String
@@ -777,9 +778,9 @@ L0:
             Case GMFI.gmfiLegalCopyright
                 Return Myfile.LegalCopyright
             Case GMFI.gmfiFileName
-                Return Myfile.FileName
+                Return MyFileName
             Case GMFI.gmfiPath
-                ParentPath = Myfile.FileName
+                ParentPath = MyFileName
                 Pos = InStrRev(ParentPath, "\")
                 ' Keeps the text before the last "\", so "C:\App\a.dll" gives "C:\App".
                 ParentPath = Left(ParentPath, Pos - 1)
@@ -830,7 +831,7 @@ L0:
 
         ' Path.GetTempPath ends with "\", so the default True strips it: "C:\Temp\" gives
         ' "C:\Temp".
-        RetPath = System.IO.Path.GetTempPath()
+        RetPath = Replace(System.IO.Path.GetTempPath(), "/", "\")
 
         If RetPath = "" Then Return ""
 

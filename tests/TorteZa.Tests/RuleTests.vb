@@ -1,0 +1,30 @@
+''' <summary>
+''' Rules of the members that the setup program's jobs rest on.
+''' </summary>
+Public Class RuleTests
+    Private ReadOnly mstrDir As String = Path.Combine(Path.GetTempPath(), "torteza-rules-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(mstrDir)
+    End Sub
+
+    <Fact>
+    Public Sub InfoLogWritesShiftJisLinesEndingInCrLf()
+        TorteZa.MainCode.pstrSetupLogFilename = mstrDir & "\setup.log"
+        TorteZa.MainCode.InfoLog("APPTITLE,テスト,app.exe")
+        TorteZa.MainCode.InfoLog("COPYFILE," & mstrDir & "\a.txt")
+        Dim bytes As Byte() = File.ReadAllBytes(Path.Combine(mstrDir, "setup.log"))
+        Dim text As String = System.Text.Encoding.GetEncoding(932).GetString(bytes)
+        Assert.Equal("APPTITLE,テスト,app.exe" & vbCrLf & "COPYFILE," & mstrDir & "\a.txt" & vbCrLf, text)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteFileIsQuietForMissingAndEmptyPaths()
+        Dim fs As New TorteZa.FSCls
+        Assert.True(fs.DeleteFile(mstrDir & "\missing.txt", TorteZa.FSCls.FILEDELETEMODE.NoMessage))
+        Assert.False(fs.DeleteFile("", TorteZa.FSCls.FILEDELETEMODE.NoMessage))
+        File.WriteAllText(Path.Combine(mstrDir, "there.txt"), "x")
+        Assert.True(fs.DeleteFile(mstrDir & "\there.txt", TorteZa.FSCls.FILEDELETEMODE.NoMessage))
+        Assert.False(File.Exists(Path.Combine(mstrDir, "there.txt")))
+    End Sub
+End Class
