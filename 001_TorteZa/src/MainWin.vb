@@ -1152,7 +1152,7 @@ MainWin_Load_Error:
                                     End If
                                 Next
 
-                            Case "OVERWIRTE"
+                            Case "OVERWRITE"
                                 '上書きコピーの場合新しくコピーしたものを消す
                                 For bytONOFF = 0 To 10
                                     If (pclsFS.DeleteFile(strOneFile(1), FSCls.FILEDELETEMODE.NoMessage)) Then

@@ -272,10 +272,10 @@ Public Class BodyProWin
             End If
 
             'カラー設定を無効にする場合は秀丸のカラー設定を有効にする。
-            Select Case HTPCode.HPTForm.DeviceSection.ColorMode()
+            Select Case HTPCode.HPTForm.DeviceSection.ColorMode
                 ' Monochrome leaves the decoration choice to the user and shows the stored
                 ' setting.
-                Case HPTForm.ColorMode.[MONO]
+                Case 0
                     FontStyleOpt.Enabled = True
                     If .PrintStyle = True Then
                         FontStyleOpt.Checked = True
@@ -285,7 +285,7 @@ Public Class BodyProWin
 
                 ' Colour output always reproduces decoration, so the stored flag is forced on as
                 ' the dialog opens.
-                Case HPTForm.ColorMode.COLOR
+                Case 1
                     FontStyleOpt.Enabled = False
                     FontStyleOpt.Checked = True
                     .PrintStyle = True
@@ -596,9 +596,9 @@ Public Class BodyProWin
                 .Cx = (HTPCode.HPTForm.DeviceSection.PaperWidthMM) - (.X + CInt(SizeOpt3.Value))
                 'カラー効果の設定
                 If ColorOpt.CheckState = CheckState.Checked Then
-                    HTPCode.HPTForm.DeviceSection.ColorMode() = 1
+                    HTPCode.HPTForm.DeviceSection.ColorMode = 1
                 Else
-                    HTPCode.HPTForm.DeviceSection.ColorMode() = 0
+                    HTPCode.HPTForm.DeviceSection.ColorMode = 0
                 End If
 
                 'スタイルの印刷をチェック
@@ -1091,9 +1091,9 @@ Public Class BodyProWin
 
             'カラー効果の設定
             If ColorOpt.CheckState = CheckState.Checked Then
-                HTPCode.HPTForm.DeviceSection.ColorMode() = 1
+                HTPCode.HPTForm.DeviceSection.ColorMode = 1
             Else
-                HTPCode.HPTForm.DeviceSection.ColorMode() = 0
+                HTPCode.HPTForm.DeviceSection.ColorMode = 0
             End If
 
             'スタイルの印刷をチェック

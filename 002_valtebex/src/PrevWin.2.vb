@@ -28,7 +28,7 @@ Partial Public Class PrevWin
                 Me.Close()
 
             Case "TB_PRINT"      '印刷…印刷プレビュー(編集)のもの故印刷終了後、印刷プレビュー(編集)を閉じる
-                MainCode.pamActionMode = MainCode.PWAM.PRINT
+                MainCode.pamActionMode = MainCode.PWAM.PRINTCLICK
                 Me.Close()
 
             Case "TB_PREPRINT"   'プレビュー印刷…編集モードの場合は、その編集しているページだけ印刷する

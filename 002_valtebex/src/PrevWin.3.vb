@@ -340,13 +340,13 @@ Partial Public Class PrevWin
 
             ' The handlers are attached only after the toolbar and page are set up, so the changes
             ' made above do not fire them.
-            AddHandler ParList.SelectedIndexChanged, AddressOf ToolBar_SelectedIndexChanged
-            AddHandler ParList.GotFocus, AddressOf ToolBar_GotFocus
+            AddHandler ParList.SelectedIndexChanged, AddressOf ParList_SeletedIndexChanged
+            AddHandler ParList.GotFocus, AddressOf ParList_GotFocus
             AddHandler ParList.KeyDown, AddressOf ParList_KeyDown
             AddHandler ParList.KeyPress, AddressOf ParList_KeyPress
-            AddHandler PageNo.TextChanged, AddressOf ToolBar_TextChanged
-            AddHandler PageNo.Click, AddressOf ToolBar_GotFocus
-            AddHandler PageNo.GotFocus, AddressOf ToolBar_GotFocus
+            AddHandler PageNo.TextChanged, AddressOf PageNo_Changed
+            AddHandler PageNo.Click, AddressOf PageNo_Click
+            AddHandler PageNo.GotFocus, AddressOf PageNo_GotFocus
             AddHandler PageNo.KeyPress, AddressOf PageNo_KeyPress
 
             AddHandler VBarTop.MouseDown, AddressOf VBar_MouseDown

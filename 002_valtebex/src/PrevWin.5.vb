@@ -411,7 +411,7 @@ ErrorHandle:    '////////////////////////////////////////
 					e.Handled = True
 					' The chosen action is left in pamActionMode before closing. PrePrint stores
 					' the current page number text instead of a PWAM value.
-					pamActionMode = PWAM.ACTM_PRINT
+					pamActionMode = PWAM.PRINTCLICK
 					Me.Close()
 				End If
 			Case pconfKey.PrePrint
