@@ -4,7 +4,7 @@ Partial Module MainCode
     Public Const APPTITLE_FOR_HMNETEX As String = "Hidemarnet Explorer with FTPS"
     Public Const APPTITLE_FOR_VALTEBEX As String = "秀丸パブリッシャー"
     Public Const APPTITLE_FOR_HMREMINDER As String = "秀丸リマインダ"
-    Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Integer, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
     Public Declare Function SendMessageTimeout Lib "user32" Alias "SendMessageTimeoutA" (ByVal hwnd As Integer, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer, ByVal fuFlags As Integer, ByVal uTimeout As Integer, ByVal lpdwResult As Integer) As Integer
     Public Declare Function GetLastActivePopup Lib "user32" (ByVal hwndOwnder As Integer) As Integer
