@@ -19,6 +19,17 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub GetIniGivesTheDefaultOnlyForAMissingKey()
+        File.WriteAllText(Path.Combine(mstrDir, "setup.ini"), "[Setup]" & vbCrLf & "Title=""題名""" & vbCrLf & "Empty=" & vbCrLf, System.Text.Encoding.GetEncoding(932))
+        Dim ini As New TorteZa.inicls
+        Dim iniPath As String = mstrDir & "\setup.ini"
+        Assert.Equal("題名", ini.GetINI("setup", "TITLE", "x", iniPath))
+        Assert.Equal("", ini.GetINI("Setup", "Empty", "x", iniPath))
+        Assert.Equal("x", ini.GetINI("Setup", "Missing", "x", iniPath))
+        Assert.Equal("1", ini.GetINI("Info", "Ver", "1", iniPath))
+    End Sub
+
+    <Fact>
     Public Sub DeleteFileIsQuietForMissingAndEmptyPaths()
         Dim fs As New TorteZa.FSCls
         Assert.True(fs.DeleteFile(mstrDir & "\missing.txt", TorteZa.FSCls.FILEDELETEMODE.NoMessage))
