@@ -1179,12 +1179,12 @@ ErrorExit:
     '*　変更履歴：　2009/04/17　プリンター名にカンマがあったらエラー問題対応
     '***************************************************************
     Public Sub MakeDammyHPT()
-        ' Overwrites D.DPT in pstrHMP_TempDir with a template holding only [Device] Printer, the
+        ' Overwrites d.dpt in pstrHMP_TempDir with a template holding only [Device] Printer, the
         ' active printer name quoted by PlusWQ. Every other key takes the loader's defaults.
         Dim Wstr As String
         Dim DFilePath As String
 
-        DFilePath = pstrHMP_TempDir & "\" & "D" & ".DPT" 'プレビュー用印刷テンプレート
+        DFilePath = pstrHMP_TempDir & "\" & "d" & ".dpt" 'プレビュー用印刷テンプレート
         Wstr = ""
         '    デバイス
         Wstr = Wstr & "[Device]" & vbCrLf

@@ -1393,6 +1393,7 @@ L0:
         pstrVCScriptPath = My.Application.Info.DirectoryPath & "\valtebex_hmvc.vbs"
         '  引越しダイアログフラグ設定
         pbolMoveDialogFlg = False
+        pintPaperDPI = pobjMF.GetDPI()
 
         '   レジストリパス格納
         '---------------------------------------------------
