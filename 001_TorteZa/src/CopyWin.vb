@@ -94,7 +94,10 @@ Public Class CopyWin
         'オブジェクト宣言
         strSysFolder = pobjMF.GetSystemFolder
         '　マイファイル（TorteZa.exeを指定フォルダへコピー）
-        pclsFS.CopyFile(pstrMyFilename, pstrRunPath, pstrSetupPath, True)
+        ' The files it runs with go along, logged so that the uninstall and the rollback remove them.
+        For Each strTmpStr1 In CopyMyFiles(pstrRunPath, pstrSetupPath)
+            If strTmpStr1 <> pstrMyFilename Then InfoLog("COPYFILE," & pstrSetupPath & "\" & strTmpStr1)
+        Next
         ' Counts the program's own exe copied just above.
         intCopyFileCount = 1
         ' ファイル分回す

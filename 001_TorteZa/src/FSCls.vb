@@ -147,7 +147,7 @@ Public Class FSCls
     End Function
 
     Public Function GetSystemFolder() As String
-        Return Environment.GetFolderPath(Environment.SpecialFolder.System)
+        Return GetSpecialFolder(GSF.SystemFolder)
     End Function
 
     ''' <summary>

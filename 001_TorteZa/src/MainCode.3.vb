@@ -151,4 +151,17 @@ Partial Module MainCode
     Public Sub MakeRegTool(ByVal ToolPath As String)
         System.IO.File.Copy(System.Reflection.Assembly.GetExecutingAssembly().Location, ToolPath, True)
     End Sub
+
+    ''' <summary>
+    ''' Copies this program from SourceFolder to DestFolder; gives the names copied. Here the exe runs
+    ''' with files beside it that Windows would give it (its .config, the stand-ins lib*.so and
+    ''' WScriptShell.dll, System.*.dll that read its resources), so a copy of the exe takes them along.
+    ''' </summary>
+    Public Function CopyMyFiles(ByVal SourceFolder As String, ByVal DestFolder As String) As List(Of String)
+        CopyMyFiles = New List(Of String)
+        For Each strName As String In System.IO.Directory.GetFiles(SourceFolder)
+            strName = pclsFS.GetFileInfo(strName, FSCls.GFIII.Name)
+            If (strName Like pstrMyFilename & "*" Or strName Like "lib*.so" Or strName Like "System.*.dll" Or strName = "WScriptShell.dll") AndAlso pclsFS.CopyFile(strName, SourceFolder, DestFolder, True) Then CopyMyFiles.Add(strName)
+        Next
+    End Function
 End Module

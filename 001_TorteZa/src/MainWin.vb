@@ -597,7 +597,7 @@ MainWin_Load_0:
                     psttSetup.AddinFlg = True
 
                     '第3引数をアンインストール情報ファイルとする
-                    If (0 = InStr(1, strCL(2), ":\")) Then
+                    If (0 = InStr(1, strCL(2), ":\")) And Not (strCL(2) Like "[\/]*") Then
                         '絶対パス指定では無くファイル名のみならこのディレクトリに有りと解釈
                         pstrSetupLogFilename = pstrRunPath & "\" & strCL(2)
                     Else
@@ -613,7 +613,7 @@ MainWin_Load_0:
                     psttSetup.AddinFlg = False
 
                     '第2引数をアンインストール情報ファイルとする
-                    If (0 = InStr(1, strCL(1), ":\")) Then
+                    If (0 = InStr(1, strCL(1), ":\")) And Not (strCL(1) Like "[\/]*") Then
                         '絶対パス指定では無くファイル名のみならこのディレクトリに有りと解釈
                         pstrSetupLogFilename = pstrRunPath & "\" & strCL(1)
                     Else
@@ -852,7 +852,7 @@ MainWin_Load_0:
                 ' The copy is retried up to 100 times. It counts as done only once the file is
                 ' seen in the temp folder.
                 For intI = 0 To 99
-                    pclsFS.CopyFile(pstrMyFilename, pstrRunPath, pstrTempFolder, True)
+                    CopyMyFiles(pstrRunPath, pstrTempFolder)
                     If (True = pclsFS.CheckFile(pstrTempFolder & "\" & pstrMyFilename)) Then
                         bolCopyFlg = True
                         Exit For
@@ -1179,6 +1179,9 @@ MainWin_Load_Error:
                                             My.Application.DoEvents()
                                         End If
                                     Next
+                                Else
+                                    ' The COPYFILE line after it has removed the copy already, as in the uninstall.
+                                    pclsFS.Rename(strOneFile(1), strOneFile(2))
                                 End If
 
                             Case "REGASM"

@@ -719,7 +719,8 @@ L0:
         ' returns Nothing.
         Dim Proc As New System.Diagnostics.Process
         Dim StartInfo As System.Diagnostics.ProcessStartInfo = Proc.StartInfo
-        StartInfo.FileName = Filename
+        ' Process.Start takes the path as it is ("\" is no separator here), so it gets "/".
+        StartInfo.FileName = Replace(Filename, "\", "/")
         StartInfo.Arguments = CLine
         StartInfo.CreateNoWindow = True
         StartInfo.ErrorDialog = False
@@ -807,6 +808,10 @@ L0:
         On Error Resume Next
         ' FolderType is passed as its number and read as the matching Environment.SpecialFolder.
         Dim BasePath As String = System.Environment.GetFolderPath(FolderType)
+        ' Mono gives "" for these two: Startup is the folder where the shell object makes the startup
+        ' shortcuts, and the System folder is %SystemRoot%\System32, as Windows names it.
+        If "" = BasePath And GSF.Startup = FolderType Then BasePath = CreateObject("WScript.Shell").SpecialFolders.Item("Startup")
+        If "" = BasePath And GSF.SystemFolder = FolderType Then BasePath = Environment.GetEnvironmentVariable("SystemRoot") & "\System32"
 
         ' True strips one trailing "\" and False adds one, so "C:\Users\x" stays as it is or
         ' becomes "C:\Users\x\". An empty path makes Mid fail; Resume Next skips that step, and ""

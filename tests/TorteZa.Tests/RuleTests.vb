@@ -30,6 +30,21 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub StartupAndSystemFolderComeFromTheShellObjectAndSystemRoot()
+        Dim home As String = Environment.GetEnvironmentVariable("HOME")
+        Environment.SetEnvironmentVariable("HOME", mstrDir)
+        Environment.SetEnvironmentVariable("SystemRoot", mstrDir)
+        Try
+            Dim sys As New TorteZa.clsSystem
+            Assert.Equal(mstrDir & "/.local/share/StartMenu/Programs/Startup", sys.GetSpecialFolder(TorteZa.clsSystem.GSF.Startup))
+            Assert.Equal(mstrDir & "\System32", sys.GetSpecialFolder(TorteZa.clsSystem.GSF.SystemFolder))
+        Finally
+            Environment.SetEnvironmentVariable("HOME", home)
+            Environment.SetEnvironmentVariable("SystemRoot", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DeleteFileIsQuietForMissingAndEmptyPaths()
         Dim fs As New TorteZa.FSCls
         Assert.True(fs.DeleteFile(mstrDir & "\missing.txt", TorteZa.FSCls.FILEDELETEMODE.NoMessage))

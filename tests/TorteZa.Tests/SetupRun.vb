@@ -2,8 +2,8 @@ Imports System.Diagnostics
 
 ''' <summary>
 ''' A copy of the built setup program in a folder of its own, started as a user starts it: a child process
-''' under the test's display, with its own HOME (user registry, shortcuts), machine registry and window table.
-''' Windows are found and keys pressed with xdotool.
+''' under the test's display, with its own HOME (user registry, shortcuts), machine registry, window table,
+''' temp folder (TMPDIR) and System folder (%SystemRoot%\System32). Windows are found, clicked and typed into with xdotool.
 ''' </summary>
 Public Class SetupRun
     Implements IDisposable
@@ -11,10 +11,14 @@ Public Class SetupRun
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "torteza-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly App As String = Path.Combine(Root, "app")
     Public ReadOnly Home As String = Path.Combine(Root, "home")
+    Public ReadOnly Temp As String = Path.Combine(Root, "tmp")
+    Public ReadOnly System32 As String = Path.Combine(Root, "windows", "System32")
 
     Public Sub New()
         Directory.CreateDirectory(App)
         Directory.CreateDirectory(Home)
+        Directory.CreateDirectory(Temp)
+        Directory.CreateDirectory(System32)
         For Each name As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
             Select Case Path.GetExtension(name)
                 Case ".exe", ".config", ".so"
@@ -34,11 +38,14 @@ Public Class SetupRun
         env("MONO_IOMAP") = "all"
         env("HOME") = Home
         env("MONO_REGISTRY_PATH") = Path.Combine(Root, "registry")
-        env("USER32_STUB_WINDOWS") = Path.Combine(Root, "windows")
+        env("USER32_STUB_WINDOWS") = Path.Combine(Root, "windows.tbl")
+        env("TMPDIR") = Temp
+        env("SystemRoot") = Path.Combine(Root, "windows")
     End Sub
 
-    Public Function Start(ByVal args As String) As Process
-        Dim psi As New ProcessStartInfo("mono", "torteza.exe " & args) With {.WorkingDirectory = App, .UseShellExecute = False}
+    ''' <summary>Runs "mono torteza.exe Args" in Dir (the program's folder unless given).</summary>
+    Public Function Start(ByVal args As String, Optional ByVal dir As String = Nothing) As Process
+        Dim psi As New ProcessStartInfo("mono", "torteza.exe " & args) With {.WorkingDirectory = If(dir, App), .UseShellExecute = False}
         SetEnvironment(psi.EnvironmentVariables)
         Return Process.Start(psi)
     End Function
@@ -52,25 +59,61 @@ Public Class SetupRun
         End Using
     End Function
 
-    ''' <summary>
-    ''' Waits until at least Count windows whose title holds Title are open, then presses Key in the newest;
-    ''' False when they did not come within Seconds.
-    ''' </summary>
-    Public Function PressKey(ByVal title As String, ByVal key As String, Optional ByVal count As Integer = 1, Optional ByVal seconds As Integer = 30) As Boolean
+    ''' <summary>The ids of the shown windows whose title Match takes, oldest first.</summary>
+    Public Function Windows(ByVal match As Func(Of String, Boolean)) As String()
+        ' xdotool's own name search takes no Japanese, so every window is listed as "id name" and matched here.
+        Return (From line In XDoTool("search --onlyvisible --name . | while read w; do echo ""$w $(xdotool getwindowname $w)""; done").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Where match(Mid(line, InStr(line, " ") + 1)) Select line.Split(" "c)(0)).ToArray()
+    End Function
+
+    Public Function Windows(ByVal title As String) As String()
+        Return Windows(Function(name) name.Contains(title))
+    End Function
+
+    ''' <summary>Waits until Done gives True; False when it did not within Seconds.</summary>
+    Public Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 30) As Boolean
         Dim deadline As Date = Now.AddSeconds(seconds)
-        Do
-            ' xdotool's own name search takes no Japanese, so every window is listed as "id name" and matched here.
-            Dim ids As String() = (From line In XDoTool("search --name . | while read w; do echo ""$w $(xdotool getwindowname $w)""; done").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                                   Where line.Contains(title) Select line.Split(" "c)(0)).ToArray()
-            If ids.Length >= count Then
-                Threading.Thread.Sleep(1000)
-                XDoTool("windowactivate --sync " & ids(ids.Length - 1))
-                XDoTool("key " & key)
-                Return True
-            End If
-            Threading.Thread.Sleep(300)
-        Loop While Now < deadline
-        Return False
+        Do Until done()
+            If Now > deadline Then Return False
+            Threading.Thread.Sleep(200)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>Waits until Count windows that Match takes are shown, then points at the newest and does Action there; its id, or "".</summary>
+    Private Function Press(ByVal match As Func(Of String, Boolean), ByVal action As String, ByVal count As Integer) As String
+        Dim ids As String() = {}
+        If Not WaitFor(Function()
+                           ids = Windows(match)
+                           Return ids.Length >= count
+                       End Function) Then
+            File.WriteAllText("/tmp/tz/fail-" & Now.Ticks & ".txt", XDoTool("search --name . | while read w; do echo ""$w $(xdotool getwindowname $w)""; done") & vbLf & "VISIBLE:" & vbLf & XDoTool("search --onlyvisible --name . | while read w; do echo ""$w $(xdotool getwindowname $w)""; done") & vbLf & String.Join(vbLf, Directory.GetFiles(Root, "*", SearchOption.AllDirectories)))
+            Process.Start("sh", "-c 'import -window root /tmp/tz/fail-" & Now.Ticks & ".png; ps -ef > /tmp/tz/fail-ps-" & Now.Ticks & ".txt'").WaitForExit()
+            Return ""
+        End If
+        Threading.Thread.Sleep(1000)
+        ' There is no window manager, so the input goes to the window under the pointer.
+        XDoTool("mousemove --window " & ids(ids.Length - 1) & " 5 5 " & action)
+        Return ids(ids.Length - 1)
+    End Function
+
+    ''' <summary>
+    ''' Waits until at least Count windows whose title holds Title are shown, then presses Key in the newest;
+    ''' False when they did not come within 30 seconds.
+    ''' </summary>
+    Public Function PressKey(ByVal title As String, ByVal key As String, Optional ByVal count As Integer = 1) As Boolean
+        Return Press(Function(name) name.Contains(title), "key " & key, count) <> ""
+    End Function
+
+    ''' <summary>Clicks the shown control (button, check box) whose text is Caption; False when none came.</summary>
+    Public Function Click(ByVal caption As String) As Boolean
+        Return Press(Function(name) name = caption, "click 1", 1) <> ""
+    End Function
+
+    ''' <summary>Clicks Button ("OK", "Yes") of the message box that comes; False when none came or it stayed.</summary>
+    Public Function Answer(ByVal button As String) As Boolean
+        Dim id As String = Press(Function(name) name = button, "click 1", 1)
+        Return id <> "" AndAlso WaitFor(Function() Not Windows(Function(name) True).Contains(id))
     End Function
 
     ''' <summary>The values.xml text of a registry key as Mono keeps it, "" when the key is missing.</summary>
@@ -80,7 +123,14 @@ Public Class SetupRun
         Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
     End Function
 
+    ''' <summary>Ends the processes this run left (also those the program started itself), then removes its folders.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each proc As String In Directory.GetDirectories("/proc", "[0-9]*")
+            Try
+                If File.ReadAllText(proc & "/environ").Contains(Root) Then Process.GetProcessById(CInt(Path.GetFileName(proc))).Kill()
+            Catch ex As Exception
+            End Try
+        Next
         Try
             Directory.Delete(Root, True)
         Catch ex As IOException
