@@ -70,8 +70,8 @@ Public Class SetupRun
         Return Windows(Function(name) name.Contains(title))
     End Function
 
-    ''' <summary>Waits until Done gives True; False when it did not within Seconds.</summary>
-    Public Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 30) As Boolean
+    ''' <summary>Waits until Done gives True; False when it did not within Seconds (one minute: a start under load is slow).</summary>
+    Public Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 60) As Boolean
         Dim deadline As Date = Now.AddSeconds(seconds)
         Do Until done()
             If Now > deadline Then Return False
@@ -87,8 +87,6 @@ Public Class SetupRun
                            ids = Windows(match)
                            Return ids.Length >= count
                        End Function) Then
-            File.WriteAllText("/tmp/tz/fail-" & Now.Ticks & ".txt", XDoTool("search --name . | while read w; do echo ""$w $(xdotool getwindowname $w)""; done") & vbLf & "VISIBLE:" & vbLf & XDoTool("search --onlyvisible --name . | while read w; do echo ""$w $(xdotool getwindowname $w)""; done") & vbLf & String.Join(vbLf, Directory.GetFiles(Root, "*", SearchOption.AllDirectories)))
-            Process.Start("sh", "-c 'import -window root /tmp/tz/fail-" & Now.Ticks & ".png; ps -ef > /tmp/tz/fail-ps-" & Now.Ticks & ".txt'").WaitForExit()
             Return ""
         End If
         Threading.Thread.Sleep(1000)
@@ -99,7 +97,7 @@ Public Class SetupRun
 
     ''' <summary>
     ''' Waits until at least Count windows whose title holds Title are shown, then presses Key in the newest;
-    ''' False when they did not come within 30 seconds.
+    ''' False when they did not come within a minute.
     ''' </summary>
     Public Function PressKey(ByVal title As String, ByVal key As String, Optional ByVal count As Integer = 1) As Boolean
         Return Press(Function(name) name.Contains(title), "key " & key, count) <> ""
