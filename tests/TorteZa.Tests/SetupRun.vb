@@ -43,9 +43,12 @@ Public Class SetupRun
         env("SystemRoot") = Path.Combine(Root, "windows")
     End Sub
 
-    ''' <summary>Runs "mono torteza.exe Args" in Dir (the program's folder unless given).</summary>
+    ''' <summary>
+    ''' Runs "mono torteza.exe Args" in Dir (the program's folder unless given). Its output goes to out.txt: left on
+    ''' the test host's output, a started program now and then never showed its window.
+    ''' </summary>
     Public Function Start(ByVal args As String, Optional ByVal dir As String = Nothing) As Process
-        Dim psi As New ProcessStartInfo("mono", "torteza.exe " & args) With {.WorkingDirectory = If(dir, App), .UseShellExecute = False}
+        Dim psi As New ProcessStartInfo("sh", "-c 'exec mono torteza.exe " & args & " >>""" & Root & "/out.txt"" 2>&1'") With {.WorkingDirectory = If(dir, App), .UseShellExecute = False}
         SetEnvironment(psi.EnvironmentVariables)
         Return Process.Start(psi)
     End Function
@@ -121,14 +124,12 @@ Public Class SetupRun
         Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
     End Function
 
-    ''' <summary>Ends the processes this run left (also those the program started itself), then removes its folders.</summary>
+    ''' <summary>
+    ''' Ends the processes this run left (those whose environment names Root: also the copies the program started
+    ''' itself), then removes its folders.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each proc As String In Directory.GetDirectories("/proc", "[0-9]*")
-            Try
-                If File.ReadAllText(proc & "/environ").Contains(Root) Then Process.GetProcessById(CInt(Path.GetFileName(proc))).Kill()
-            Catch ex As Exception
-            End Try
-        Next
+        Process.Start("sh", "-c 'grep -lsF """ & Root & """ /proc/[0-9]*/environ | cut -d/ -f3 | xargs -r kill -9'").WaitForExit()
         Try
             Directory.Delete(Root, True)
         Catch ex As IOException
