@@ -156,10 +156,14 @@ Public Class FSCls
     Public Function GetDriveFreeSpace(ByVal FolderPath As String) As Double
         Dim FullPath As String = Path.GetFullPath(Replace(FolderPath, "\", "/")) & "/"
         Dim Best As DriveInfo = Nothing
+        Dim BestRoot As String = ""
         For Each Drive As DriveInfo In DriveInfo.GetDrives()
             Dim Root As String = Replace(Drive.RootDirectory.FullName, "\", "/").TrimEnd("/"c) & "/"
             If FullPath.StartsWith(Root, StringComparison.OrdinalIgnoreCase) AndAlso Drive.IsReady Then
-                If Best Is Nothing OrElse Root.Length > Best.RootDirectory.FullName.TrimEnd("/"c).Length + 1 Then Best = Drive
+                If Root.Length > BestRoot.Length Then
+                    Best = Drive
+                    BestRoot = Root
+                End If
             End If
         Next
         If Best Is Nothing Then Return 0
