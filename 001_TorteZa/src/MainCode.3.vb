@@ -95,11 +95,23 @@ Partial Module MainCode
     End Sub
 
     ''' <summary>
-    ''' Removes the uninstall entry HKLM\...\Uninstall\AppKey; nothing while AppKey is unknown.
+    ''' Removes the uninstall entry HKLM\...\Uninstall\AppKey. While AppKey is unknown (no log to read it
+    ''' from), the entry is the one whose UninstallString names the log, "\" and "/" taken alike.
     ''' </summary>
     Public Sub DeleteUninstallReg()
-        If psttSetup.AppKey = "" Then Exit Sub
+        Dim strKeys() As String = {}
+        Dim strReg As String = ""
         pclsREG.HKEY = REGCls.REGTOPKEY.HKEY_LOCAL_MACHINE
+        If psttSetup.AppKey = "" Then
+            pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
+            pclsREG.GetSubkeys(strKeys)
+            For Each strKey As String In strKeys
+                pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strKey
+                pclsREG.GetValue("UninstallString", "", strReg)
+                If 0 <> InStr(1, Replace(strReg, "/", "\"), """" & Replace(pstrSetupLogFilename, "/", "\") & """") Then psttSetup.AppKey = strKey
+            Next
+            If psttSetup.AppKey = "" Then Exit Sub
+        End If
         pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
         pclsREG.DeleteSubKey(psttSetup.AppKey)
     End Sub

@@ -642,7 +642,7 @@ MainWin_Load_0:
 
                 ' Example: "C:\Tools\App\setup.log" gives the install folder "C:\Tools\App".
                 intPos = 0
-                intPos = InStrRev(pstrSetupLogFilename, "\")
+                intPos = InStrRev(Replace(pstrSetupLogFilename, "/", "\"), "\")
                 psttSetup.InstallPath = Mid(pstrSetupLogFilename, 1, intPos - 1)
 
                 ' The log is read as Shift-JIS, so it must be written with the same encoding for
@@ -1594,6 +1594,7 @@ EndHidemaruMail_RETRY:
             InfoLabel.Text = "インストールの復元処理中..."
             My.Application.DoEvents()
             EndSetup(2)
+            EndSetup(1)
             InfoPanel.Visible = False
             InstallPanel.Visible = True
             Exit Sub

@@ -76,30 +76,57 @@ Public Class JobTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub CancelledCopyRollsBack()
-        ' slow.dat is a pipe: its copy waits until the test opens it, so the cancel button is clicked while copying.
-        run.Write("setup.ini", Ini("File1=lib.txt,$(APPPATH),0,0" & vbCrLf & "File2=slow.dat,$(APPPATH),0,0" & vbCrLf & "File3=readme.txt,$(APPPATH),0,0" & vbCrLf))
-        Process.Start("mkfifo", Path.Combine(run.App, "slow.dat")).WaitForExit()
+    ''' <summary>
+    ''' Installs lib.txt, slow.dat and readme.txt into Folder and cancels while slow.dat is copied: slow.dat is a pipe,
+    ''' its copy waits until the test opens it, so the cancel button is clicked while copying.
+    ''' </summary>
+    Private Sub CancelInstall(ByVal folder As String)
+        Dim existing As Boolean = Directory.Exists(folder)
+        run.Write("setup.ini", Ini("File1=lib.txt,$(APPPATH),0,0" & vbCrLf & "File2=slow.dat,$(APPPATH),0,0" & vbCrLf & "File3=readme.txt,$(APPPATH),0,0" & vbCrLf).Replace(Inst, folder))
         Using p = run.Start("/install setup.ini")
             Assert.True(run.Click("インストール開始(&S)"))
-            Assert.True(run.Click("バックアップ(&B)"))
-            Assert.True(SetupRun.WaitFor(Function() run.Windows("ファイルコピーの確認").Length = 0))
+            If existing Then
+                Assert.True(run.Click("バックアップ(&B)"))
+                Assert.True(SetupRun.WaitFor(Function() run.Windows("ファイルコピーの確認").Length = 0))
+            End If
             Assert.True(run.Click("キャンセル"))
             Assert.True(Process.Start("sh", "-c 'exec 3>""" & Path.Combine(run.App, "slow.dat") & """'").WaitForExit(30000))
             Assert.True(run.Answer("Yes"), "no question to cancel")
-            Assert.True(SetupRun.WaitFor(Function() Not File.Exists(LogFile)))
-            Assert.Equal({"lib.txt"}, Directory.GetFileSystemEntries(Inst).Select(Function(f) Path.GetFileName(f)))
-            Assert.Equal("old", File.ReadAllText(Path.Combine(Inst, "lib.txt")))
             Assert.True(run.Click("終了"), "the install panel did not come back")
             Assert.True(p.WaitForExit(30000))
         End Using
     End Sub
 
     <Fact>
+    Public Sub CancelledCopyRollsBack()
+        Process.Start("mkfifo", Path.Combine(run.App, "slow.dat")).WaitForExit()
+        CancelInstall(Inst)
+        Assert.Equal({"lib.txt"}, Directory.GetFileSystemEntries(Inst).Select(Function(f) Path.GetFileName(f)))
+        Assert.Equal("old", File.ReadAllText(Path.Combine(Inst, "lib.txt")))
+        ' The folder this run made goes too.
+        CancelInstall(Inst & "2")
+        Assert.False(Directory.Exists(Inst & "2"))
+    End Sub
+
+    <Fact>
     Public Sub UninstallRemovesAllOfIt()
         Install()
-        Using p = run.Start("/uninstall """ & Inst & "\torteza.log""")
+        ' With the log gone, Yes removes the uninstall entry that names it, and no other.
+        Dim other As String = Path.Combine(run.Root, "registry/LocalMachine/software/microsoft/windows/currentversion/uninstall/other")
+        Directory.CreateDirectory(other)
+        File.WriteAllText(Path.Combine(other, "values.xml"), "<values><value name=""UninstallString"" type=""string"">torteza.exe /u """ & Inst & "2\torteza.log""</value></values>")
+        File.Move(LogFile, LogFile & ".bak")
+        Using p = run.Start("/uninstall """ & LogFile & """")
+            Assert.True(run.Answer("OK"), "no message for the missing log")
+            Assert.True(run.Answer("Yes"))
+            Assert.True(run.Answer("OK"))
+            Assert.True(p.WaitForExit(30000))
+        End Using
+        Assert.Equal("", run.RegistryKeyText(True, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\tool"))
+        Assert.NotEqual("", run.RegistryKeyText(True, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\other"))
+        File.Move(LogFile & ".bak", LogFile)
+        ' The log named in "/" form.
+        Using p = run.Start("/uninstall """ & LogFile & """")
             Assert.True(run.Click("アンインストールの実行(&U)"))
             Assert.True(run.Answer("OK"), "no result message")
             Assert.True(p.WaitForExit(30000))
