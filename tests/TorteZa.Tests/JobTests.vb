@@ -2,7 +2,8 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' The command-line jobs of the setup program, each run as a user runs it, on a setup INI with three files
-''' (lib.txt is in the install folder already, with CopyFlg 0), a [Regs] value and three shortcuts.
+''' (lib.txt is in the install folder already, with CopyFlg 0), the add-in valtebex.dll (RegFlg 1: registered for
+''' COM), a [Regs] value and three shortcuts.
 ''' </summary>
 Public Class JobTests
     Implements IDisposable
@@ -11,7 +12,7 @@ Public Class JobTests
     Private Declare Function IsWindow Lib "user32" (ByVal hwnd As Integer) As Integer
 
     Private Const Remover As String = "サンプル アンインストール"
-    Private Const ThreeFiles As String = "File1=readme.txt,$(APPPATH),0,0" & vbCrLf & "File2=tool.txt,$(APPPATH),0,0" & vbCrLf & "File3=lib.txt,$(APPPATH),0,0" & vbCrLf
+    Private Const InstallFiles As String = "File1=readme.txt,$(APPPATH),0,0" & vbCrLf & "File2=tool.txt,$(APPPATH),0,0" & vbCrLf & "File3=lib.txt,$(APPPATH),0,0" & vbCrLf & "File4=valtebex.dll,$(APPPATH),1,0" & vbCrLf
     Private ReadOnly run As New SetupRun
     Private ReadOnly Inst As String = Path.Combine(run.Root, "inst")
     Private ReadOnly LogFile As String = Path.Combine(Inst, "torteza.log")
@@ -42,7 +43,7 @@ Public Class JobTests
 
     ''' <summary>Installs as a user does: desktop icon checked, start, "backup" for lib.txt, OK on the completion message.</summary>
     Private Sub Install()
-        run.Write("setup.ini", Ini(ThreeFiles))
+        run.Write("setup.ini", Ini(InstallFiles))
         Using p = run.Start("/install setup.ini")
             Assert.True(run.Click("デスクトップにショートカットアイコンを作成する(&I)"), "no install panel")
             Assert.True(run.Click("インストール開始(&S)"))
@@ -52,12 +53,22 @@ Public Class JobTests
         End Using
     End Sub
 
+    ''' <summary>Whether valtebex.MainCls is registered for COM: its ProgId names its class id, and the class id its class.</summary>
+    Private Sub AssertAddinRegistered(ByVal registered As Boolean)
+        Dim classesRoot As String = Path.Combine(run.Root, "registry", "ClassesRoot")
+        Dim progId As String = Path.Combine(classesRoot, "valtebex.maincls", "clsid", "values.xml")
+        Dim server As String = Path.Combine(classesRoot, "clsid", "{" & valtebex.MainCls.ClassId.ToLowerInvariant() & "}", "inprocserver32", "values.xml")
+        Assert.Equal(registered, File.Exists(progId) AndAlso File.ReadAllText(progId).Contains("{" & valtebex.MainCls.ClassId.ToUpperInvariant() & "}"))
+        Assert.Equal(registered, File.Exists(server) AndAlso File.ReadAllText(server).Contains(">valtebex.MainCls<"))
+    End Sub
+
     Private Sub AssertUninstalled()
         Assert.Equal({"lib.txt"}, Directory.GetFileSystemEntries(Inst).Select(Function(f) Path.GetFileName(f)))
         Assert.Equal("old", File.ReadAllText(Path.Combine(Inst, "lib.txt")))
         Assert.False(Links.Any(Function(f) File.Exists(f)) OrElse Directory.Exists(Path.GetDirectoryName(Links(1))))
         Assert.Equal("", run.RegistryKeyText(False, "Software\SampleTool"))
         Assert.Equal("", run.RegistryKeyText(True, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\tool"))
+        AssertAddinRegistered(False)
     End Sub
 
     <Fact>
@@ -69,6 +80,8 @@ Public Class JobTests
         Dim log As String = File.ReadAllText(LogFile, System.Text.Encoding.GetEncoding(932))
         Assert.Contains("BACKUPFILE," & Inst & "\lib.txt,lib.org" & vbCrLf & "COPYFILE," & Inst & "\lib.txt" & vbCrLf, log)
         Assert.EndsWith("APPTITLE,サンプル,tool.txt" & vbCrLf, log)
+        Assert.Contains("REGASM," & Inst & "\valtebex.dll" & vbCrLf, log)
+        AssertAddinRegistered(True)
         Assert.Contains("torteza.exe /u &quot;" & Inst & "\torteza.log&quot;", run.RegistryKeyText(True, "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\tool"))
         Assert.Contains(">abc<", run.RegistryKeyText(False, "Software\SampleTool"))
         For Each link As String In Links
@@ -152,7 +165,7 @@ Public Class JobTests
     <Fact>
     Public Sub AddinModeClosesTheEditorFirst()
         Environment.SetEnvironmentVariable("USER32_STUB_WINDOWS", Path.Combine(run.Root, "windows.tbl"))
-        run.Write("addin.ini", Ini(ThreeFiles, "1"))
+        run.Write("addin.ini", Ini(InstallFiles, "1"))
         ' No editor: the install panel at once.
         Using p = run.Start("/install addin.ini")
             Assert.True(run.Click("終了"))
@@ -198,17 +211,21 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub AsmRegRunsToMonosRegistrationServices()
+    Public Sub AsmRegRegistersTheAddinForComAndUnAsmRegRemovesIt()
         Using p = run.Start("/asmreg """ & run.App & "/missing.dll""")
             Assert.True(p.WaitForExit(30000))
         End Using
         Assert.Equal("FALSE:NOT ASMFILE", File.ReadAllText(Path.Combine(run.Temp, "asmreg.log")))
-        ' Mono's RegistrationServices does not register for COM: the program's error message, and no log.
-        Using p = run.Start("/unasmreg """ & run.App & "/WScriptShell.dll""")
-            Assert.True(run.Answer("OK"))
+        Using p = run.Start("/asmreg """ & run.App & "/valtebex.dll""")
             Assert.True(p.WaitForExit(30000))
         End Using
-        Assert.False(File.Exists(Path.Combine(run.Temp, "asmreg.log")))
+        Assert.Equal("TRUE:", File.ReadAllText(Path.Combine(run.Temp, "asmreg.log")))
+        AssertAddinRegistered(True)
+        Using p = run.Start("/unasmreg """ & run.App & "/valtebex.dll""")
+            Assert.True(p.WaitForExit(30000))
+        End Using
+        Assert.Equal("TRUE:", File.ReadAllText(Path.Combine(run.Temp, "asmreg.log")))
+        AssertAddinRegistered(False)
     End Sub
 
     <Fact>
