@@ -367,7 +367,7 @@ Public Class BodyProWin
             ' runs ColsOpt_ValueChanged, which reads the margin boxes and sets the gap maximum
             ' before the gap is filled in below.
             ColsOpt.Value = .Column
-            ColSpan.Text = .ColumnSpan
+            ColSpan.Value = Math.Min(Math.Max(CDec(.ColumnSpan), ColSpan.Minimum), ColSpan.Maximum)
 
             'FontSizeの設定
             FSize.Text = .FontSize

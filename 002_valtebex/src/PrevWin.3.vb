@@ -324,8 +324,8 @@ Partial Public Class PrevWin
             'ページサイズの縮小（実際に見たままに変更後）
             poSz.Width = CInt(poPageSize.Width * 0.75)
             poSz.Height = CInt(poPageSize.Height * 0.75)
-            poPt.X = CInt(((poPageSize.Height - poSz.Height) / 2))
-            poPt.Y = CInt(((poPageSize.Width - poSz.Width) / 2))
+            poPt.X = CInt(((poPageSize.Width - poSz.Width) / 2))
+            poPt.Y = CInt(((poPageSize.Height - poSz.Height) / 2))
 
             ' poPt and poSz are passed as the default position and size.
             pobjMF.SetFormStyle(Me, "Software\Evdeza\Valtebex", MyFunction.SFSSETTYPE.AllSet, poPt, poSz)

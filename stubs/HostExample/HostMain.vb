@@ -56,6 +56,7 @@ Module HostMain
         Registry.SetValue(strConf, "StartPage", CInt(strPages(1)))
         Registry.SetValue(strConf, "EndPage", CInt(strPages(2)))
 
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")   '日本語版Windows上のエディタのカルチャ(コードページ932)
         Dim objMain As Object = CreateObject("valtebex.MainCls")
         Dim objRet As Object = Nothing
         Select Case LCase(colArgs(0))

@@ -27,6 +27,8 @@ Public Class HostRun
             Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Evdeza\Valtebex\Conf", name, If(name = "MyPath", Root, ""))
         Next
         valtebex.MainCode.ViewPar = 0   ' the zoom a former window left, as in a newly started editor
+        Dim saved As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Evdeza\Valtebex")
+        saved.DeleteValue("PrevWinLeft", False) : saved.DeleteValue("PrevWinTop", False)   ' no place of a former preview window
     End Sub
 
     Public Function Hpt(Optional ByVal name As String = "サンプル（袋綴じ印刷横書き用）") As String
@@ -68,9 +70,11 @@ Public Class HostRun
         Throw New TimeoutException(name & " did not come; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(x) x.Name & "/" & x.Visible & "/" & CBool(mfldShown.GetValue(x)))))
     End Function
 
-    ''' <summary>Does a step on the form's thread without waiting for it (it may open a dialog); Idle waits for all.</summary>
+    ''' <summary>Does a step on the form's thread without waiting for it (it may open a dialog); Idle waits for all.
+    ''' Like the user's input, it runs in the host's culture: the test thread's does not flow with it.</summary>
     Public Sub Act(ByVal f As Control, ByVal stepDo As Action)
         Interlocked.Increment(mintBusy)
+        Dim flow As AsyncFlowControl = ExecutionContext.SuppressFlow()
         f.BeginInvoke(Sub()
                           Try
                               stepDo()
@@ -80,6 +84,7 @@ Public Class HostRun
                               Interlocked.Decrement(mintBusy)
                           End Try
                       End Sub)
+        flow.Undo()
     End Sub
 
     Public Sub Idle()

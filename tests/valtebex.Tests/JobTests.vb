@@ -26,6 +26,9 @@ Public Class JobTests
         Dim f As PrevWin = mobjRun.Form("PrevWin")
         ' A4 from the printer's caps (4960 x 7016 at 600 dpi) shown at the screen's 96 dpi.
         Assert.Equal(New Size(794, 1123), mobjRun.Read(f, Function() f.Paper.Size))
+        ' A first window is three quarters of the screen, in its centre.
+        Dim screen As Size = Windows.Forms.Screen.PrimaryScreen.Bounds.Size
+        Assert.Equal(New Point((screen.Width - 3 * screen.Width \ 4) \ 2, (screen.Height - 3 * screen.Height \ 4) \ 2), mobjRun.Read(f, Function() f.Location))
         mobjRun.Run(f, Sub() CType(f.ToolBar.Items("TB_PARLIST"), ToolStripComboBox).SelectedItem = "50%")
         Assert.Equal(397, mobjRun.Read(f, Function() f.Paper.Width))
         mobjRun.Tool(f, "TB_PAGEUP")
@@ -85,7 +88,7 @@ Public Class JobTests
         mobjRun.Run(body, Sub() body.ColsOpt.Value = 2)
         mobjRun.Click(body, "OkKey")
         mobjRun.Idle()
-        Assert.Contains("Column=2", mobjRun.Hpt())
+        Assert.Contains("Column=2" & vbCrLf & "ColumnInterval=10", mobjRun.Hpt())
         mobjRun.Run(f, Sub() HostRun.Raise(f, "OnKeyDown", New KeyEventArgs(Keys.Tab)))
         mobjRun.Tool(f, "TB_PROP")
         Dim subBody As SubBodyProWin = mobjRun.Form("SubBodyProWin")
@@ -120,6 +123,18 @@ Public Class JobTests
         Dim conf As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Evdeza\Valtebex\Conf")
         Assert.Equal({116, 2}, {conf.GetValue("PrintKey"), conf.GetValue("PrintMaskKey")})
         Assert.Equal("印刷実行 (Ctrl+F5)", mobjRun.Read(f, Function() f.ToolBar.Items("TB_PRINT").ToolTipText))
+        ' Delete clears the key; the preview goes on, and so does the next one.
+        mobjRun.Tool(f, "TB_SETUP")
+        kc = mobjRun.Form("KeyConfWin")
+        mobjRun.Run(kc, Sub() HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.Delete)))
+        mobjRun.Click(kc, "OkKey")
+        mobjRun.Idle()
+        Assert.Equal({-1, -1}, {conf.GetValue("PrintKey"), conf.GetValue("PrintMaskKey")})
+        mobjRun.Tool(f, "TB_PRINT")
+        Assert.Equal("3", mobjRun.Result()(0))
+        mobjRun.Start("preview")
+        f = mobjRun.Form("PrevWin")
+        Assert.True(mobjRun.Read(f, Function() f.ToolBar.Items.ContainsKey("TB_PRINT")))
         mobjRun.Tool(f, "TB_END")
         Assert.Equal("0", mobjRun.Result()(0))
     End Sub
