@@ -107,7 +107,7 @@ Partial Module MainCode
             pclsREG.GetSubkeys(strKeys)
             For Each strKey As String In strKeys
                 pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strKey
-                pclsREG.GetValue("UninstallString", "", strReg)
+                pclsREG.GetValue(REGKEY_UNINSTALLSTRING, "", strReg)
                 If 0 <> InStr(1, Replace(strReg, "/", "\"), """" & Replace(pstrSetupLogFilename, "/", "\") & """") Then psttSetup.AppKey = strKey
             Next
             If psttSetup.AppKey = "" Then Exit Sub

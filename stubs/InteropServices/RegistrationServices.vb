@@ -13,13 +13,14 @@ Namespace Global.System.Runtime.InteropServices
             Dim classes As List(Of Type) = ComClasses(assembly)
             For Each t As Type In classes
                 Dim clsid As String = t.GUID.ToString("B").ToUpperInvariant()
-                Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(Marshal.GenerateProgIdForType(t))
+                Dim progId As String = Marshal.GenerateProgIdForType(t)
+                Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(progId)
                     key.SetValue("", t.FullName)
                     key.CreateSubKey("CLSID").SetValue("", clsid)
                 End Using
                 Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("CLSID\" & clsid)
                     key.SetValue("", t.FullName)
-                    key.CreateSubKey("ProgId").SetValue("", Marshal.GenerateProgIdForType(t))
+                    key.CreateSubKey("ProgId").SetValue("", progId)
                     Dim server As Microsoft.Win32.RegistryKey = key.CreateSubKey("InprocServer32")
                     server.SetValue("", "mscoree.dll")
                     server.SetValue("Class", t.FullName)
