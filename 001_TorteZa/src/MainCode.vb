@@ -404,7 +404,7 @@ Partial Module MainCode
         End With
     End Sub
     Public Sub StartupFunction(ByVal Mode As Integer, ByVal Param As String)
-        ' An empty parameter does nothing. Mode 1 and any unknown mode also do nothing.
+        ' An empty parameter does nothing. Mode 1 deletes what mode 0 made; an unknown mode does nothing.
         If Param = "" Then
             Exit Sub
         End If
@@ -426,6 +426,12 @@ Partial Module MainCode
                 ' Shift-JIS.
                 pclsFS.TextFileWrite(strLogFilename, strCmdLine, False, FSCls.FILEENCODETYPE.SHIFTJIS)
             Case 1
+                ' The shortcut that startup.log beside the executable names is deleted, then the log.
+                Dim strLogFilename As String = My.Application.Info.DirectoryPath & "\startup.log"
+                If pclsFS.CheckFile(strLogFilename) = True Then
+                    pclsFS.DeleteFile(pclsFS.TextFileReadAll(strLogFilename, FSCls.FILEENCODETYPE.SHIFTJIS), FSCls.FILEDELETEMODE.NoMessage)
+                    pclsFS.DeleteFile(strLogFilename, FSCls.FILEDELETEMODE.NoMessage)
+                End If
         End Select
     End Sub
     Public Sub SaveSWPass(ByVal AppTitle As String, ByVal Password As String)

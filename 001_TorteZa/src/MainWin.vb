@@ -934,6 +934,11 @@ MainWin_Load_0:
                 End
 
             Case "/unstartup"
+                If ("" = strCL(1)) Then
+                    End
+                End If
+                StartupFunction(1, strCL(1))
+                End
 
             ' Any other first argument is rejected with a message and ends the process.
             Case Else

@@ -208,6 +208,11 @@ Public Class JobTests
         Dim link As String = Path.Combine(run.Home, ".local/share/StartMenu/Programs/Startup/Tool.lnk")
         Assert.StartsWith("TargetPath=/opt/tool/tool.exe" & vbLf & "Arguments=/s" & vbLf, File.ReadAllText(link))
         Assert.Equal(link, File.ReadAllText(Path.Combine(run.App, "startup.log")).Replace("\", "/"))
+        Using p = run.Start("/unstartup ""Tool,/opt/tool/tool.exe,/s,/opt/tool/tool.ico""")
+            Assert.True(p.WaitForExit(30000))
+        End Using
+        Assert.False(File.Exists(link))
+        Assert.False(File.Exists(Path.Combine(run.App, "startup.log")))
     End Sub
 
     <Fact>
