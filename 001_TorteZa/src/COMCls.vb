@@ -35,7 +35,8 @@ Public Class COMCls
 
     Public Function RegisterCOM(ByVal DllFilename As String) As Boolean
         On Error Resume Next
-        Dim ret As Int32 = 0
+        ' Stays a failure code unless the entry point runs and gives its own result.
+        Dim ret As Int32 = -1
         If Me.CheckFile(DllFilename) = False Then Return False
 
         ' Loading runs the DLL's own startup code. A DLL built for the other bitness fails to
@@ -76,7 +77,8 @@ Public Class COMCls
 
     Public Function UnRegisterCOM(ByVal DllFilename As String) As Boolean
         On Error Resume Next
-        Dim ret As Int32 = 0
+        ' Stays a failure code unless the entry point runs and gives its own result.
+        Dim ret As Int32 = -1
         If Me.CheckFile(DllFilename) = False Then Return False
 
         hModule = LoadLibrary(DllFilename)

@@ -43,10 +43,9 @@ Public Class CopyWin
     End Sub
 
     Private Sub CopyTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyTimer.Tick
-        ' Any runtime error in this handler is passed over and execution continues with the next
-        ' statement, so a failing call does not stop the loop and leaves its variables at their
-        ' previous values.
-        On Error Resume Next
+        ' Any runtime error in this handler shows one message and ends the copy as failed, so the
+        ' install is rolled back.
+        On Error GoTo CopyTimer_Tick_Error
         ' 変数宣言
         ' 配列
         Dim strList() As String              ' 同期データ配列
@@ -294,7 +293,9 @@ Public Class CopyWin
 
             ' Value must stay between 0 and pintAllFileSize. An out-of-range value raises an error
             ' that is passed over, leaving the bar unchanged.
+            On Error Resume Next
             PB.Value = intAppendFileCount
+            On Error GoTo CopyTimer_Tick_Error
             PB.Refresh()
             My.Application.DoEvents()
         Next
@@ -487,6 +488,12 @@ Public Class CopyWin
         My.Application.DoEvents()
         ' The result is True only when both loops finish without an early exit.
         pbolCopyResult = True
+        Me.Close()
+        Exit Sub
+
+CopyTimer_Tick_Error:
+        MsgBox("　インストールプログラムでエラーが発生しました。", MsgBoxStyle.Critical, MainWin.Text)
+        pbolCopyResult = False
         Me.Close()
     End Sub
     ''' <summary>

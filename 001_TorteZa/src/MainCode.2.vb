@@ -40,7 +40,8 @@ Partial Module MainCode
             ' Takes "$(" through ")" inclusive. For "$(apppath)\a", sp=1 and ep=10 give length 10
             ' and "$(APPPATH)".
             WK = UCase(Mid(ret, sp, (ep - (sp - 1))))
-            ' A name matching no case below is still replaced, so the loop always moves past it.
+            ' A name matching no case below is replaced by nothing, so the loop always moves past it.
+            retWk = ""
             Select Case WK
                 Case INIMACRO_APPPATH
                     retWk = pstrSetupPath

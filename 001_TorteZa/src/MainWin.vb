@@ -43,6 +43,7 @@ Public Class MainWin
         End If
 
         'torteza.exeがアンインストール情報で使われていなければ削除
+        bolFind = False
         If True = pclsFS.CheckFile(pstrSystemFolder & "\torteza.exe") Then
             pclsREG.HKEY = REGCls.REGTOPKEY.HKEY_LOCAL_MACHINE
             pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
@@ -51,7 +52,7 @@ Public Class MainWin
                 For intCount = 0 To (strF.Length - 1)
                     pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strF(intCount)
                     pclsREG.GetValue("UninstallString", "", strReg)
-                    If (0 <> InStr(1, LCase(strReg), pstrSystemFolder & "\torteza.exe")) Then
+                    If (0 <> InStr(1, LCase(strReg), LCase(pstrSystemFolder & "\torteza.exe"))) Then
                         bolFind = True
                         Exit For
                     End If
@@ -1371,7 +1372,7 @@ EndHidemaruMail_RETRY:
                 End If
                 My.Application.DoEvents()
             Loop
-        Loop Until (Not IsWindow(TurukameHandle))
+        Loop
 
         EndHidemaruMail = True
 
@@ -2146,8 +2147,13 @@ LOOP_SETUPLOG:
 
         Exit Sub
 
-' Any runtime error ends the click here without a message.
+' Any runtime error shows one message and rolls back what the log holds, as a failed copy does.
 OkKey_Click_Error:
+        MsgBox("　インストールプログラムでエラーが発生しました。", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, Me.Text)
+        EndSetup(2)
+        EndSetup(1)
+        InfoPanel.Visible = False
+        InstallPanel.Visible = True
     End Sub
 
     ''' <summary>

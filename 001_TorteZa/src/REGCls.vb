@@ -97,6 +97,7 @@ ErrFailed:
                 oKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(mstrSubKey, True)
                 If oKey Is Nothing Then Return False
                 oKey.DeleteValue(strValue)
+                oKey.Close()
                 oKey = Nothing
                 ' Success is decided by reading back. The result is False while the value can
                 ' still be read.
@@ -106,6 +107,7 @@ ErrFailed:
                 oKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mstrSubKey, True)
                 If oKey Is Nothing Then Return False
                 oKey.DeleteValue(strValue)
+                oKey.Close()
                 oKey = Nothing
                 If GetValue(strValue, "", vNew) Then Return False
 
@@ -113,6 +115,7 @@ ErrFailed:
                 oKey = Microsoft.Win32.Registry.Users.OpenSubKey(mstrSubKey, True)
                 If oKey Is Nothing Then Return False
                 oKey.DeleteValue(strValue)
+                oKey.Close()
                 oKey = Nothing
                 If GetValue(strValue, "", vNew) Then Return False
         End Select
@@ -165,6 +168,7 @@ ErrFailed:
             Case Is = REGTOPKEY.HKEY_CURRENT_USER
                 oKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strTmp, False)
                 If oKey Is Nothing Then Return False
+                oKey.Close()
                 Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(strTmp)
                 oKey = Nothing
                 ' Reopening confirms the tree is gone. An open handle means the delete did not
@@ -178,6 +182,7 @@ ErrFailed:
             Case Is = REGTOPKEY.HKEY_LOCAL_MACHINE
                 oKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strTmp, False)
                 If oKey Is Nothing Then Return False
+                oKey.Close()
                 Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(strTmp)
                 oKey = Nothing
                 oKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strTmp, False)
@@ -189,6 +194,7 @@ ErrFailed:
             Case Is = REGTOPKEY.HKEY_USERS
                 oKey = Microsoft.Win32.Registry.Users.OpenSubKey(strTmp, False)
                 If oKey Is Nothing Then Return False
+                oKey.Close()
                 Microsoft.Win32.Registry.Users.DeleteSubKeyTree(strTmp)
                 oKey = Nothing
                 oKey = Microsoft.Win32.Registry.Users.OpenSubKey(strTmp, False)

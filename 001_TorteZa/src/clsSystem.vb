@@ -503,11 +503,16 @@ L0:
             For Each SearchProcess In Process
                 Select Case SearchFlg
                     Case 1
-                        If LCase(SearchProcess.MainModule.ModuleName) = LCase(SearchTarget) Then
-                            ' A match on a process with no main window returns 0, the same as no
-                            ' match.
-                            Return CInt(SearchProcess.MainWindowHandle)
-                        End If
+                        ' A process whose main module cannot be read (a system or protected one)
+                        ' is passed over.
+                        Try
+                            If LCase(SearchProcess.MainModule.ModuleName) = LCase(SearchTarget) Then
+                                ' A match on a process with no main window returns 0, the same as no
+                                ' match.
+                                Return CInt(SearchProcess.MainWindowHandle)
+                            End If
+                        Catch ex As System.ComponentModel.Win32Exception
+                        End Try
                     Case 2
                         If LCase(SearchProcess.MainWindowTitle) = LCase(SearchTarget) Then
                             Return CInt(SearchProcess.MainWindowHandle)

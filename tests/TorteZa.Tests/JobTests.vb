@@ -73,7 +73,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub InstallLeavesFilesLogUninstallEntryAndShortcuts()
+        ' A torteza.exe in the System folder that another product's uninstall entry names stays.
+        File.WriteAllText(Path.Combine(run.System32, "torteza.exe"), "")
+        Dim older As String = Path.Combine(run.Root, "registry/LocalMachine/software/microsoft/windows/currentversion/uninstall/older")
+        Directory.CreateDirectory(older)
+        File.WriteAllText(Path.Combine(older, "values.xml"), "<values><value name=""UninstallString"" type=""string"">" & Path.Combine(run.Root, "windows") & "\System32\torteza.exe /u x.log</value></values>")
         Install()
+        Assert.True(File.Exists(Path.Combine(run.System32, "torteza.exe")))
         Assert.Equal("readme", File.ReadAllText(Path.Combine(Inst, "readme.txt")))
         Assert.Equal("lib", File.ReadAllText(Path.Combine(Inst, "lib.txt")))
         Assert.Equal("old", File.ReadAllText(Path.Combine(Inst, "lib.org")))
@@ -119,6 +125,28 @@ Public Class JobTests
         ' The folder this run made goes too.
         CancelInstall(Inst & "2")
         Assert.False(Directory.Exists(Inst & "2"))
+    End Sub
+
+    ''' <summary>Installs with Ini, whose install fails midway: the error message, the panel again, only lib.txt left.</summary>
+    Private Sub FailInstall(ByVal ini As String, ByVal desktop As Boolean)
+        run.Write("setup.ini", ini)
+        Using p = run.Start("/install setup.ini")
+            If desktop Then Assert.True(run.Click("デスクトップにショートカットアイコンを作成する(&I)"), "no install panel")
+            Assert.True(run.Click("インストール開始(&S)"))
+            Assert.True(run.Answer("OK"), "no error message")
+            Assert.True(run.Click("終了"), "the install panel did not come back")
+            Assert.True(p.WaitForExit(30000))
+        End Using
+        Assert.Equal({"lib.txt"}, Directory.GetFileSystemEntries(Inst).Select(Function(f) Path.GetFileName(f)))
+    End Sub
+
+    <Fact>
+    Public Sub FailedInstallStepShowsAnErrorAndRollsBack()
+        Const Files As String = "File1=readme.txt,$(APPPATH),0,0" & vbCrLf & "File2=tool.txt,$(APPPATH),0,0" & vbCrLf
+        ' A copy step that throws: $(WINPATH) has no Windows folder here.
+        FailInstall(Ini(Files.Replace("tool.txt,$(APPPATH)", "tool.txt,$(WINPATH)")), False)
+        ' A later step that throws: a desktop shortcut entry of two fields.
+        FailInstall(Ini(Files).Replace(",,$(APPPATH)\tool.txt" & vbCrLf & "[Files]", vbCrLf & "[Files]"), True)
     End Sub
 
     <Fact>
