@@ -1427,7 +1427,6 @@ ErrorExit:
                 'カラー
                 HTPCode.HPTForm.DeviceSection.IsColorPrint = True
             End If
-            HTPCode.HPTForm.DeviceSection.IsColorPrint = True
         End If
 
         '《ボディ》
