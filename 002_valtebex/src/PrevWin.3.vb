@@ -483,8 +483,6 @@ Partial Public Class PrevWin
             NSScroll.Value = NSScroll.Maximum
         End If
 
-        NSScroll.Value = (NSScroll.Value + j)
-
         d = False
     End Sub
 
