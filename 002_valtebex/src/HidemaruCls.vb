@@ -73,7 +73,7 @@ Public Class HidemaruCls
 						If JBack <> 1 Then
 							JBack = .PrintLockHidemaru(0)
 							System.Windows.Forms.Application.DoEvents()
-							BackHandle = .SetHidemaruWindow(VariantType.Null) 'hwndはvariant型でnullをセット
+							BackHandle = .SetHidemaruWindow(DBNull.Value) 'hwndはvariant型でnullをセット
 							System.Windows.Forms.Application.DoEvents()
 							JI = JI + 1
 							' Jumping to Loop1 repeats the loop. Exit Do is reached on success or
@@ -105,7 +105,7 @@ Loop1:
 Loop2:
 					Loop 
 
-					BackHandle = .SetHidemaruWindow(VariantType.Null) 'hwndはvariant型でnullをセット
+					BackHandle = .SetHidemaruWindow(DBNull.Value) 'hwndはvariant型でnullをセット
 					' 「表示->複数ファイル名表示」の分、SetHidemaruがエラーする。
 					BackHandle = 1
 					pobjMF.InfoErrorLog("HC:HL(UNLOCK)(SHW=" & BackHandle & ":PLH=" & JBack & ")")
