@@ -219,12 +219,12 @@ Partial Public Class PrevWin
                     End If
 
                 Case "VBarRight"
-                    VBarRight.Left = posMP.X - mintMPX
+                    VBarRight.Left = Math.Max(posMP.X - mintMPX, VBarLeft.Left + 10)
                     VBarTop.Width = VBarRight.Left - VBarLeft.Left
                     VBarBottom.Width = VBarTop.Width
 
                 Case "VBarBottom"
-                    VBarBottom.Top = posMP.Y - mintMPY
+                    VBarBottom.Top = Math.Max(posMP.Y - mintMPY, VBarTop.Top + 10)
                     VBarLeft.Height = VBarBottom.Top - VBarTop.Top
                     VBarRight.Height = VBarLeft.Height
             End Select
