@@ -312,7 +312,7 @@ ErrorHandle1:
             pobjHMAPI.PrintRealPage = 0
             pobjHMAPI.PrintRealTotalPage = 0
             If HPTForm.DeviceSection.RealPageFlg = True Then
-                pobjHMAPI.PrintRealPage = PageNo * rptno - 1
+                pobjHMAPI.PrintRealPage = PageNo * rptno + 1 - rptno
                 pobjHMAPI.PrintRealTotalPage = HPTForm.DeviceSection.RealTotalPage * rptno
             End If
         Else
