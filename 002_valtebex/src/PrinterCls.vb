@@ -428,6 +428,8 @@ PrintEnd:
 ErrorHandle:
         If Len(pstrErrorMessage) = 0 Then
             pstrErrorMessage = Err.Description
+            ' A runtime error left the metafile open; the failed draws above closed it already.
+            DeleteEnhMetaFile(CloseEnhMetaFile(hDC))
         End If
         pobjMF.InfoErrorLog(ProcName & " ErrNo=" & Err.Number & " ErrMes=" & pstrErrorMessage)
         ' Unlike LoadPaper, the message is left set after logging.
