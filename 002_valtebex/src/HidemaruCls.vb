@@ -224,8 +224,8 @@ hikazu:
 				.PrintMarginLeft = PX '左マージン幅（回転したため逆転) 'PY-PX:無し
 				.PrintMarginRight = PY '右マージン幅（回転したため逆転)
 			End If
-			.PrintMarginTop = Int((MagicSP * 10 * .IniformDPIX + 127) / 254) 'ＯＫ
-			.PrintMarginBottom = Int(((HPTForm.DeviceSection.PaperHeightMM - (MagicSP + PCY)) * 10 * .IniformDPIX + 127) / 254)
+			.PrintMarginTop = Int((MagicSP * 10 * .IniformDPIY + 127) / 254) 'ＯＫ
+			.PrintMarginBottom = Int(((HPTForm.DeviceSection.PaperHeightMM - (MagicSP + PCY)) * 10 * .IniformDPIY + 127) / 254)
 
 			Mojicnt = 0
 			Pts = 0
