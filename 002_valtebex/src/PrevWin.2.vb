@@ -85,7 +85,7 @@ Partial Public Class PrevWin
                     End If
                 Else
                     'ボックスモードひだった場合
-                    Call MainCode.ShowBoxLine(MainCode.pobjHPT.ActiveBoxIndex, MainCode.SBLSM.Show, False)  'Boxラインを表示するためのルーチンを実行する
+                    Call MainCode.ShowBoxLine(MainCode.pobjHPT.ActiveBoxIndex, MainCode.SBLSM.Hide, False)  'Boxラインを表示するためのルーチンを実行する
                 End If
                 Me.Paper.Refresh()
 
