@@ -124,6 +124,7 @@ Public Class MainCls
         pobjMF.InfoErrorLog("MC:ShowEdit(CHECK1)")
         CheckTemplateFolder(True)
         Cursor.Current = Cursors.WaitCursor
+        mstrErrorMessage = ""
         strWork = "MC.SE(" & Hm_Hwnd & ")"
         '呼び出し元生成
         pintPrevShowMode = PSM.SHOWMODE_EDIT
@@ -217,6 +218,7 @@ B_ERROR1:
         On Error GoTo B_ERROR1
         CheckTemplateFolder(True)
         Cursor.Current = Cursors.WaitCursor
+        mstrErrorMessage = ""
         pintPrevShowMode = PSM.SHOWMODE_PREV
         '計算開始用テンプレートをゲット
         strPHT = pobjPRINTER.GetStartHPT
