@@ -245,6 +245,7 @@ Public Class clsRegistory
                 ' If the value is absent, the error is ignored under Resume Next, so a missing
                 ' value still ends in True.
                 hkeysub.DeleteValue(mtmpstr)
+                hkeysub.Close()
                 hkeysub = Nothing
 
                 'チェック
@@ -253,6 +254,7 @@ Public Class clsRegistory
                 hkeysub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mstrSubKey, True)
                 If hkeysub Is Nothing Then Return False
                 hkeysub.DeleteValue(mtmpstr)
+                hkeysub.Close()
                 hkeysub = Nothing
 
                 'チェック
