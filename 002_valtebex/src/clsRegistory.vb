@@ -374,6 +374,7 @@ L0:
                 ' A subkey that does not exist counts as failure here, unlike DeleteKey. Nothing
                 ' here catches errors, so an exception from the delete reaches the caller.
                 If hkeysub Is Nothing Then Return False
+                hkeysub.Close()
                 Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(mtmpstr)
                 hkeysub = Nothing
                 ' Reopening after the delete confirms the tree is gone; if it still opens, False
@@ -387,6 +388,7 @@ L0:
             Case REGTOPKEY.HKEY_LOCAL_MACHINE
                 hkeysub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mtmpstr, False)
                 If hkeysub Is Nothing Then Return False
+                hkeysub.Close()
                 Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(mtmpstr)
                 hkeysub = Nothing
                 hkeysub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mtmpstr, False)
