@@ -312,7 +312,7 @@ ErrorHandle1:
             pobjHMAPI.PrintRealPage = 0
             pobjHMAPI.PrintRealTotalPage = 0
             If HPTForm.DeviceSection.RealPageFlg = True Then
-                pobjHMAPI.PrintRealPage = PageNo * rptno - 1
+                pobjHMAPI.PrintRealPage = PageNo * rptno + 1 - rptno
                 pobjHMAPI.PrintRealTotalPage = HPTForm.DeviceSection.RealTotalPage * rptno
             End If
         Else
@@ -428,6 +428,8 @@ PrintEnd:
 ErrorHandle:
         If Len(pstrErrorMessage) = 0 Then
             pstrErrorMessage = Err.Description
+            ' A runtime error left the metafile open; the failed draws above closed it already.
+            DeleteEnhMetaFile(CloseEnhMetaFile(hDC))
         End If
         pobjMF.InfoErrorLog(ProcName & " ErrNo=" & Err.Number & " ErrMes=" & pstrErrorMessage)
         ' Unlike LoadPaper, the message is left set after logging.

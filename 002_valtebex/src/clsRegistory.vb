@@ -245,6 +245,7 @@ Public Class clsRegistory
                 ' If the value is absent, the error is ignored under Resume Next, so a missing
                 ' value still ends in True.
                 hkeysub.DeleteValue(mtmpstr)
+                hkeysub.Close()
                 hkeysub = Nothing
 
                 'チェック
@@ -253,6 +254,7 @@ Public Class clsRegistory
                 hkeysub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mstrSubKey, True)
                 If hkeysub Is Nothing Then Return False
                 hkeysub.DeleteValue(mtmpstr)
+                hkeysub.Close()
                 hkeysub = Nothing
 
                 'チェック
@@ -372,6 +374,7 @@ L0:
                 ' A subkey that does not exist counts as failure here, unlike DeleteKey. Nothing
                 ' here catches errors, so an exception from the delete reaches the caller.
                 If hkeysub Is Nothing Then Return False
+                hkeysub.Close()
                 Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(mtmpstr)
                 hkeysub = Nothing
                 ' Reopening after the delete confirms the tree is gone; if it still opens, False
@@ -385,6 +388,7 @@ L0:
             Case REGTOPKEY.HKEY_LOCAL_MACHINE
                 hkeysub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mtmpstr, False)
                 If hkeysub Is Nothing Then Return False
+                hkeysub.Close()
                 Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(mtmpstr)
                 hkeysub = Nothing
                 hkeysub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(mtmpstr, False)
