@@ -179,6 +179,7 @@ Module MainCode
 
     '  // デバイスコンテキスト
     Public Declare Function GetDC Lib "user32" (ByVal hwnd As Integer) As Integer
+    Public Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Integer, ByVal hDC As Integer) As Integer
     Public Declare Function CancelDC Lib "GDI32" (ByVal hDC As Long) As Integer
     Public Declare Function GetDeviceCaps Lib "GDI32" (ByVal hDC As Integer, ByVal nIndex As Integer) As Integer
     Public Const DC_PAPERS = 2
@@ -646,12 +647,12 @@ L0:
         ResetPaperPos()          'プレビューの移動
         '基点設定
         RemoveMarginLine()
-        ' The active body takes precedence. With neither a body nor a box active, -1 clears the
-        ' frame and the status texts. When the frame is hidden, the bars and texts are cleared.
+        ' The active body takes precedence, then the active box. When the frame is hidden, the
+        ' bars and texts are cleared.
         If pfrmPrevWin.VBarTop.Visible = True Then
             If pobjHPT.ActiveBodyIndex <> -1 Then
                 ShowBoxLine(pobjHPT.ActiveBodyIndex, SBLSM.Show, True)
-            ElseIf pobjHPT.ActiveBoxIndex = -1 Then
+            ElseIf pobjHPT.ActiveBoxIndex <> -1 Then
                 ShowBoxLine(pobjHPT.ActiveBoxIndex, SBLSM.Show, False)
             End If
         Else

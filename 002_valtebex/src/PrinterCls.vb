@@ -31,10 +31,10 @@ Public Class PrinterCls
     Private Const MM_ANISOTROPIC As Short = 8
 
     Private Declare Function SetMapMode Lib "GDI32" (ByVal hDC As Integer, ByVal nMapMode As Integer) As Integer
-    Private Declare Function SetViewportExtEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpSize As Integer) As Integer
-    Private Declare Function SetViewportOrgEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpPoint As Integer) As Integer
-    Private Declare Function SetWindowOrgEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpPoint As Integer) As Integer
-    Private Declare Function SetWindowExtEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpSize As Integer) As Integer
+    Private Declare Function SetViewportExtEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpSize As Long) As Integer
+    Private Declare Function SetViewportOrgEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpPoint As Long) As Integer
+    Private Declare Function SetWindowOrgEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpPoint As Long) As Integer
+    Private Declare Function SetWindowExtEx Lib "GDI32" (ByVal hDC As Integer, ByVal nX As Integer, ByVal nY As Integer, ByRef lpSize As Long) As Integer
     Private Declare Function Ellipse Lib "gdi32" (ByVal hDC As Integer, ByVal Left As Integer, ByVal Top As Integer, ByVal Right As Integer, ByVal Bottom As Integer) As Integer
 
     Sub New()
@@ -101,6 +101,7 @@ Public Class PrinterCls
                 OldHDC = GetDC(pnl.Handle.ToInt32)
                 PlayEnhMetaFile(OldHDC, EMFHandle, redr)
                 CancelReturn = CancelDC(OldHDC)
+                ReleaseDC(pnl.Handle.ToInt32, OldHDC)
                 ' The field set above keeps its value after this handle is deleted.
                 CancelReturn = DeleteEnhMetaFile(EMFHandle)
                 Return True
@@ -477,10 +478,12 @@ ErrorHandle:
         Dim pdoc As New System.Drawing.Printing.PrintDocument
         ' If the name already matches the default printer, nothing is searched.
         If PrinterName = pdoc.PrinterSettings.PrinterName Then
+            SetPrinterObject = True
         Else
             For Counter = 0 To System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count - 1
                 If PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Item(Counter) Then
                     pdoc.PrinterSettings.PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Item(Counter)
+                    SetPrinterObject = True
                     Exit For
                 End If
             Next

@@ -11,7 +11,8 @@
  * the children of a window w are all windows whose parent is w (FindWindowExA, GetWindow GW_CHILD).
  * PostMessageA / SendMessageTimeoutA: WM_CLOSE (16) closes the window; any other message is counted on it.
  * GetLastActivePopup: the newest visible window without WS_CHILD whose parent is the window, else the window.
- * GetActiveWindow: the newest top-level window. GetDC: always 0x0D0C0001, which libGDI32 answers as the screen.
+ * GetActiveWindow: the newest top-level window. GetDC: always 0x0D0C0001, which libGDI32 answers as the screen;
+ * ReleaseDC: 1 for that handle, else 0.
  * Extra export, not in Windows:
  *   int GetPostedMessageCount(int hwnd, int msg) - how many times msg was posted or sent to the window;
  *   0 when never, or when the window is gone. */
@@ -341,4 +342,10 @@ int GetDC(int hwnd)
 {
     (void)hwnd;
     return SCREEN_DC;
+}
+
+int ReleaseDC(int hwnd, int hdc)
+{
+    (void)hwnd;
+    return hdc == SCREEN_DC;
 }
