@@ -645,7 +645,7 @@ Public Class BodyProWin
 
 
                 'LineFeedの設定
-                .LineFeed = LineFeed.SelectedIndex
+                .LineFeed = Array.IndexOf(New String() {"0", "1/10", "1/8", "1/6", "1/4", "1/3", "1/2", "1", "1.5", "2", "2/3", "3/4"}, LineFeed.Text)
 
                 .FontName = FList.Text
                 .FontSize = FSize.Value
@@ -673,7 +673,7 @@ Public Class BodyProWin
 
             Else
                 .Y = CInt(SizeOpt0.Value)
-                .X = CInt(SizeOpt1.Value)
+                .X = CInt(SizeOpt2.Value)
 
             End If
 
@@ -797,8 +797,8 @@ Public Class BodyProWin
                 End If
 
             Case 4 'colsopt.value =4
-                If 20 > ((intWork - (ColSpan.Value * 2)) / 4) Then
-                    ColSpan.Value = (intWork - 80) / 2
+                If 20 > ((intWork - (ColSpan.Value * 3)) / 4) Then
+                    ColSpan.Value = (intWork - 80) / 3
                 End If
         End Select
 

@@ -658,10 +658,9 @@ ERROR_:
         End If
         HPTForm.BoxSection(no).FontName = FList.Text
         HPTForm.BoxSection(no).FontSize = FSize.Value
-        ' CInt throws on empty or non-numeric text, and this method has no handler. The fields
-        ' above are already written when that happens. Text with a fraction such as "1.5" is
-        ' rounded.
-        HPTForm.BoxSection(no).FontCharSet = CInt(FontCharSetOpt.Text)
+        ' Read through Val as the template loader does, so empty or non-numeric text gives 0. Text
+        ' with a fraction such as "1.5" is rounded.
+        HPTForm.BoxSection(no).FontCharSet = CInt(Val(FontCharSetOpt.Text))
         If FontExOpt.CheckState = CheckState.Checked Then
             HPTForm.BoxSection(no).FontEx = True
         Else
@@ -966,9 +965,8 @@ ERROR_:
         End If
         HPTForm.BoxSection(no).FontName = FList.Text
         HPTForm.BoxSection(no).FontSize = FSize.Value
-        ' The same rule as in Apply: non-numeric text throws, after the fields above have been
-        ' written, and the form stays open.
-        HPTForm.BoxSection(no).FontCharSet = CInt(FontCharSetOpt.Text)
+        ' The same rule as in Apply: empty or non-numeric text gives 0.
+        HPTForm.BoxSection(no).FontCharSet = CInt(Val(FontCharSetOpt.Text))
         If FontExOpt.CheckState = CheckState.Checked Then
             HPTForm.BoxSection(no).FontEx = True
         Else

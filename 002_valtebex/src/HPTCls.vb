@@ -1531,10 +1531,10 @@ ErrorExit:
                     ' previous box.
                     FONTIndex = CShort(Left(Wstr, Len(Wstr) - 1))
                 ElseIf Flg = True Then
-                    ' Only the text between the first and the second "=" is used, so a value that
-                    ' itself contains "=" is cut at that point. A non-blank line with no "=" has
-                    ' no LArray(1); the error handler skips that assignment and parsing goes on.
-                    LArray = Split(DArray(SP), "=")
+                    ' The line is split at its first "=" only, so a value may itself contain "=". A
+                    ' non-blank line with no "=" has no LArray(1); the error handler skips that
+                    ' assignment and parsing goes on.
+                    LArray = Split(DArray(SP), "=", 2)
                     ' Keys match case-insensitively; unknown keys are ignored.
                     Select Case LCase(LArray(0))
                         Case "x"

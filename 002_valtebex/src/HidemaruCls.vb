@@ -71,7 +71,7 @@ Public Class HidemaruCls
 
 						JBack = .PrintLockHidemaru(1) '秀丸をロック
 						If JBack <> 1 Then
-							JBack = .PrintLockHidemaru(0)
+							Call .PrintLockHidemaru(0)
 							System.Windows.Forms.Application.DoEvents()
 							BackHandle = .SetHidemaruWindow(VariantType.Null) 'hwndはvariant型でnullをセット
 							System.Windows.Forms.Application.DoEvents()

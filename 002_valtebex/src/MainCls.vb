@@ -103,7 +103,7 @@ Public Class MainCls
             .CalcMode = CalcMode
             .OpenMode = OpenMode
 
-            .Cover = False
+            .Cover = CoverMode
             ' False from CalcPageOrder is passed through, and the book settings set above remain
             ' in place.
             If .CalcPageOrder() = False Then Return False
@@ -120,6 +120,7 @@ Public Class MainCls
         Dim strWork As String
         Dim strPHT As String
         Dim RetValue As Integer
+        Dim bolLocked As Boolean
         On Error GoTo B_ERROR1
         pobjMF.InfoErrorLog("MC:ShowEdit(CHECK1)")
         CheckTemplateFolder(True)
@@ -150,6 +151,7 @@ Public Class MainCls
                 mstrErrorMessage = "秀丸エディタをロックすることができませんでした。"
                 GoTo B_ERROR1
             End If
+            bolLocked = True
         End If
         '必要なデータを読み込む
         Call LoadConfig()
@@ -169,6 +171,7 @@ Public Class MainCls
         Call DeleteTempFileAll()
         ' Temporary files are deleted before unlocking, so an unlock failure still leaves them
         ' removed.
+        bolLocked = False
         If pobjHM.HidemaruLock(pintHidemaruHwnd, HidemaruCls.HLLM.UnLocked) = False Then
             mstrErrorMessage = "秀丸エディタを開放することができませんでした。"
             GoTo B_ERROR1
@@ -202,6 +205,7 @@ B_ERROR1:
         If Len(mstrErrorMessage) = 0 Then mstrErrorMessage = Err.Description
         pobjMF.InfoErrorLog(strWork & " " & Err.Number & " : " & Err.Description)
         MsgBox(mstrErrorMessage, MsgBoxStyle.Critical, pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFileDescription))
+        If bolLocked Then pobjHM.HidemaruLock(pintHidemaruHwnd, HidemaruCls.HLLM.UnLocked)
         Call ReleaseObject(0)
         Return pamActionMode
     End Function
@@ -212,6 +216,7 @@ B_ERROR1:
         Dim RetValue As Integer
         Dim strPHT As String
         Dim strWork As String = "MainCls.ShowPreview"
+        Dim bolLocked As Boolean
 
         pobjMF.InfoErrorLog("MC:SP(CHECK1)")
         On Error GoTo B_ERROR1
@@ -242,6 +247,7 @@ B_ERROR1:
                 mstrErrorMessage = "秀丸エディタをロックすることができませんでした。"
                 GoTo B_ERROR1
             End If
+            bolLocked = True
             pobjMF.InfoErrorLog("MC:SP(CHECK3-2)")
         End If
 
@@ -279,6 +285,7 @@ B_ERROR1:
         '終了していろいろ後処理
         Call DeleteTempFileAll()
         pobjMF.InfoErrorLog("MC:SP(CHECK11)")
+        bolLocked = False
         If pobjHM.HidemaruLock(pintHidemaruHwnd, HidemaruCls.HLLM.UnLocked) = False Then
             mstrErrorMessage = "秀丸エディタを開放することができませんでした。"
             GoTo B_ERROR1
@@ -307,6 +314,7 @@ B_ERROR1:
         If Len(mstrErrorMessage) = 0 Then mstrErrorMessage = Err.Description
         pobjMF.InfoErrorLog(strWork & " " & Err.Number & " : " & mstrErrorMessage)
         MsgBox(mstrErrorMessage, MsgBoxStyle.Critical, pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFileDescription))
+        If bolLocked Then pobjHM.HidemaruLock(pintHidemaruHwnd, HidemaruCls.HLLM.UnLocked)
         Call ReleaseObject(0)
         Return pamActionMode
     End Function

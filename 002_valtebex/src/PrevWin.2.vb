@@ -32,7 +32,7 @@ Partial Public Class PrevWin
                 Me.Close()
 
             Case "TB_PREPRINT"   'プレビュー印刷…編集モードの場合は、その編集しているページだけ印刷する
-                MainCode.pamActionMode = MainCode.pintAPage
+                MainCode.pamActionMode = MainCode.PWAM.PREVPRINTCLICK
                 Me.Close()
 
             Case "TB_PROP"       'プロパティ…
@@ -500,6 +500,7 @@ Err_mBoxAdd_Click:
                     Paper.Refresh()
                 End With
             Case Else
+                e.Handled = True
         End Select
     End Sub
 

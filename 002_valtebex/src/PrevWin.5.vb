@@ -190,8 +190,8 @@ Partial Public Class PrevWin
 							If VBarTop.Top + Paper.Top < 0 Then
 								wNewTop = VBarTop.Top + (Paper.Top - 20)
 							Else
-								If VBarLeft.Top + VBarLeft.Height > MainPanel.ClientRectangle.Height - WEScroll.Height Then
-									wNewTop = VBarLeft.Top + VBarLeft.Height - (MainPanel.ClientRectangle.Height - WEScroll.Height) + 20
+								If VBarLeft.Top + VBarLeft.Height + Paper.Top > MainPanel.ClientRectangle.Height - WEScroll.Height Then
+									wNewTop = VBarLeft.Top + VBarLeft.Height + Paper.Top - (MainPanel.ClientRectangle.Height - WEScroll.Height) + 20
 								Else
 									wNewTop = 0
 								End If
@@ -224,8 +224,8 @@ Partial Public Class PrevWin
 							If VBarLeft.Left + Paper.Left < 0 Then
 								wNewTop = VBarLeft.Left + (Paper.Left - 20)
 							Else
-								If VBarTop.Left + VBarTop.Width > MainPanel.ClientRectangle.Width - NSScroll.Width Then
-									wNewTop = VBarTop.Left + VBarTop.Width - (MainPanel.ClientRectangle.Width - NSScroll.Width) + 20
+								If VBarTop.Left + VBarTop.Width + Paper.Left > MainPanel.ClientRectangle.Width - NSScroll.Width Then
+									wNewTop = VBarTop.Left + VBarTop.Width + Paper.Left - (MainPanel.ClientRectangle.Width - NSScroll.Width) + 20
 								Else
 									wNewTop = 0
 								End If
@@ -409,8 +409,7 @@ ErrorHandle:    '////////////////////////////////////////
 				If pintPrevShowMode <> PSM.SHOWMODE_PREV Then
 				ElseIf pconfKey.PrintMask = MakeMaskKeyCode(e) Then
 					e.Handled = True
-					' The chosen action is left in pamActionMode before closing. PrePrint stores
-					' the current page number text instead of a PWAM value.
+					' The chosen action is left in pamActionMode before closing.
 					pamActionMode = PWAM.PRINTCLICK
 					Me.Close()
 				End If
@@ -418,7 +417,7 @@ ErrorHandle:    '////////////////////////////////////////
 				If pintPrevShowMode <> PSM.SHOWMODE_PREV Then
 				ElseIf pconfKey.PrePrintMask = MakeMaskKeyCode(e) Then
 					e.Handled = True
-					pamActionMode = ToolBar.Items("TB_PAGENO").Text
+					pamActionMode = PWAM.PREVPRINTCLICK
 					Me.Close()
 				End If
 			Case pconfKey.Undo

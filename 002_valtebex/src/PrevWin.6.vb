@@ -84,8 +84,8 @@ ErrorHandle:
 
                         If MBFlg Then
                             Dim wx, wy As Integer
-                            wx = 0
-                            wy = 0
+                            wx = 20 - Paper.Left
+                            wy = 20 - Paper.Top
 
                             If wx >= 0 Then
                                 If wx > (WEScroll.Maximum - WEScroll.LargeChange + 1) Then

@@ -26,7 +26,7 @@ Public Class clsControl
     ''' <summary>
     ''' Flattens the whole tree depth-first, parent before children, into NodeNames; root A with
     ''' children B and C gives A, B, C. The index restarts at 0 on each call, so earlier contents
-    ''' are overwritten from the start.
+    ''' are overwritten from the start, and the array is cut to the nodes found.
     ''' </summary>
     Public Function GetTreeViewAllNodes(ByVal ATreeView As System.Windows.Forms.TreeView, ByRef NodeNames() As System.Windows.Forms.TreeNode) As Integer
         Dim objNode As System.Windows.Forms.TreeNode
@@ -37,6 +37,7 @@ Public Class clsControl
         If NodeNames Is Nothing Then
             Return 0
         Else
+            ReDim Preserve NodeNames(mintNodeIndex - 1)
             Return NodeNames.Length
         End If
     End Function

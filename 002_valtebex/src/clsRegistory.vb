@@ -15,7 +15,7 @@ Public Class clsRegistory
     Private Declare Unicode Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringW" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Private Declare Unicode Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringW" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpstring As String, ByVal lpFileName As String) As Integer
     Private Declare Unicode Function WritePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileSectionW" (ByVal lpAppName As String, ByVal lpstring As String, ByVal lpFileName As String) As Integer
-    Private Declare Unicode Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionW" (ByVal lpAppName As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Unicode Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionW" (ByVal lpAppName As String, <Runtime.InteropServices.Out()> ByVal lpReturnedString() As Char, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
     '// レジストリ内の使用するキーの「属性」。
     Private mhkHKey As REGTOPKEY = 0
@@ -81,11 +81,11 @@ Public Class clsRegistory
 
     Public Function GetINIEnumSection(ByVal Section As String, ByRef Buffer As String, ByVal FileName As String) As Boolean
         Dim mtmpret As Integer = 0
-        Dim mtmpbuf As New System.Text.StringBuilder(1024 * 40)
+        Dim mtmpbuf(1024 * 40 - 1) As Char
         Dim mtmpbuf2 As String
-        ' The size limit passed is half the builder capacity: 40960 / 2 = 20480 characters.
-        mtmpret = GetPrivateProfileSection(Section, mtmpbuf, mtmpbuf.Capacity / 2, FileName)
-        mtmpbuf2 = mtmpbuf.ToString
+        ' The size limit passed is half the buffer length: 40960 / 2 = 20480 characters.
+        mtmpret = GetPrivateProfileSection(Section, mtmpbuf, mtmpbuf.Length / 2, FileName)
+        mtmpbuf2 = New String(mtmpbuf)
         mtmpbuf = Nothing
         If mtmpret = 0 Then Return False
         ' The result is the character count excluding the closing null, so the text is cut to

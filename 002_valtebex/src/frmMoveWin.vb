@@ -390,16 +390,11 @@ Public Class frmMoveWin
                         Continue For
                     Case MsgBoxResult.Yes
                         ' A move is copy, verify, then delete. The copy is tried twice, and the
-                        ' source is deleted only once the target file is seen. After two failures
-                        ' the source stays and only a notice is shown.
-                        pFileCls.CopyFile(strS, pstrTemplatePath, Me.NewDirText.Text, True)
-
-                        If pFileCls.CheckFile(Me.NewDirText.Text _
-                                    & "\" & strS) = False Then
-                            pFileCls.CopyFile(strS, pstrTemplatePath, Me.NewDirText.Text, True)
-
-                            If pFileCls.CheckFile(Me.NewDirText.Text _
-                                        & "\" & strS) = False Then
+                        ' source is deleted only once a copy has succeeded (the target file was
+                        ' there before). After two failures the source stays and only a notice is
+                        ' shown.
+                        If pFileCls.CopyFile(strS, pstrTemplatePath, Me.NewDirText.Text, True) = False Then
+                            If pFileCls.CopyFile(strS, pstrTemplatePath, Me.NewDirText.Text, True) = False Then
                                 strR = ""
                                 strR = strR & "　印刷テンプレートファイルの"
                                 strR = strR & vbNewLine

@@ -18,7 +18,7 @@ Public Class JobTests
         Assert.Equal(3, Directory.GetFiles(Path.Combine(mobjRun.Root, "Template"), "サンプル*.hpt").Length)
     End Sub
 
-    <Theory, InlineData("TB_PRINT", "3", 0), InlineData("TB_PREPRINT", "2", 0), InlineData("TB_EDITMODE", "0", 2)>
+    <Theory, InlineData("TB_PRINT", "3", 0), InlineData("TB_PREPRINT", "4", 0), InlineData("TB_EDITMODE", "0", 2)>
     Public Sub PreviewShowsThePaperTurnsPagesZoomsAndCloses(ByVal button As String, ByVal code As String, ByVal clicks As Integer)
         Dim text As String = Path.Combine(mobjRun.Root, "text.txt")
         File.WriteAllLines(text, Enumerable.Repeat("line", 400))
@@ -29,6 +29,16 @@ Public Class JobTests
         ' A first window is three quarters of the screen, in its centre.
         Dim screen As Size = Windows.Forms.Screen.PrimaryScreen.Bounds.Size
         Assert.Equal(New Point((screen.Width - 3 * screen.Width \ 4) \ 2, (screen.Height - 3 * screen.Height \ 4) \ 2), mobjRun.Read(f, Function() f.Location))
+        ' Dragging the page 100 px up leaves the scroll bar 100 down; the page box takes digits only.
+        Dim letter As New KeyPressEventArgs("a"c)
+        mobjRun.Run(f, Sub()
+                           HostRun.Raise(f.Paper, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 300, 0))
+                           HostRun.Raise(f.Paper, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 100, 200, 0))
+                           HostRun.Raise(f.Paper, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 100, 200, 0))
+                           HostRun.Raise(CType(f.ToolBar.Items("TB_PAGENO"), ToolStripTextBox).TextBox, "OnKeyPress", letter)
+                       End Sub)
+        Assert.Equal(100, mobjRun.Read(f, Function() f.NSScroll.Value))
+        Assert.True(letter.Handled)
         mobjRun.Run(f, Sub() CType(f.ToolBar.Items("TB_PARLIST"), ToolStripComboBox).SelectedItem = "50%")
         Assert.Equal(397, mobjRun.Read(f, Function() f.Paper.Width))
         mobjRun.Tool(f, "TB_PAGEUP")
@@ -85,6 +95,17 @@ Public Class JobTests
         mobjRun.Run(f, Sub() HostRun.Raise(f, "OnKeyDown", New KeyEventArgs(Keys.Tab)))
         mobjRun.Tool(f, "TB_PROP")
         Dim body As BodyProWin = mobjRun.Form("BodyProWin")
+        ' Four columns keep 20 mm each when the gap box is left.
+        mobjRun.Run(body, Sub()
+                              body.ColsOpt.Value = 4
+                              body.ColSpan.Value = 40
+                              HostRun.Raise(body.ColSpan, "OnValidating", New ComponentModel.CancelEventArgs)
+                          End Sub)
+        Assert.InRange(mobjRun.Read(body, Function() (HTPCode.HPTForm.DeviceSection.PaperWidthMM - body.SizeOpt2.Value - body.SizeOpt3.Value - 3 * body.ColSpan.Value) / 4), 20, 21)
+        mobjRun.Click(body, "CancelKey")
+        mobjRun.Idle()
+        mobjRun.Tool(f, "TB_PROP")
+        body = mobjRun.Form("BodyProWin")
         mobjRun.Run(body, Sub() body.ColsOpt.Value = 2)
         mobjRun.Click(body, "OkKey")
         mobjRun.Idle()
@@ -102,10 +123,19 @@ Public Class JobTests
         mobjRun.Run(box, Sub()
                              box.TextMode.SelectedIndex = 0
                              box.BoxText.Text = "見出し"
+                             box.FontCharSetOpt.Text = ""
                          End Sub)
         mobjRun.Click(box, "OkKey")
         mobjRun.Idle()
         Assert.Contains("text=""見出し""", mobjRun.Hpt())
+        ' A zoom typed into the list redraws the selected box's frame at the new size.
+        Dim frame As Integer = mobjRun.Read(f, Function() f.VBarTop.Width)
+        mobjRun.Run(f, Sub()
+                           Dim zoom As ToolStripComboBox = f.ToolBar.Items("TB_PARLIST")
+                           zoom.Text = "50"
+                           HostRun.Raise(zoom.ComboBox, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
+                       End Sub)
+        Assert.InRange(mobjRun.Read(f, Function() f.VBarTop.Width), frame \ 2 - 1, frame \ 2 + 1)
         mobjRun.Tool(f, "TB_END")
         mobjRun.Answer("Yes")
         Assert.Equal("0", mobjRun.Result()(0))
@@ -117,7 +147,10 @@ Public Class JobTests
         Dim f As PrevWin = mobjRun.Form("PrevWin")
         mobjRun.Tool(f, "TB_SETUP")
         Dim kc As KeyConfWin = mobjRun.Form("KeyConfWin")
-        mobjRun.Run(kc, Sub() HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.F5 Or Keys.Control)))
+        mobjRun.Run(kc, Sub()
+                            HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.F5 Or Keys.Control))
+                            HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.ShiftKey Or Keys.Shift))   ' ignored
+                        End Sub)
         mobjRun.Click(kc, "OkKey")
         mobjRun.Idle()
         Dim conf As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Evdeza\Valtebex\Conf")
@@ -152,6 +185,22 @@ Public Class JobTests
         Assert.Equal(3, Directory.GetFiles(target.Replace("\", "/"), "*.hpt").Length)
         Assert.Empty(Directory.GetFiles(Path.Combine(mobjRun.Root, "Template")))
         Assert.Equal(target, Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Evdeza\Valtebex\Conf", "TemplatePath", ""))
+        ' A template that cannot be overwritten in the next folder stays where it was.
+        Dim name As String = "サンプル（袋綴じ印刷横書き用）.hpt"
+        Dim other As String = Path.Combine(mobjRun.Root, "other", "Template")
+        Directory.CreateDirectory(other)
+        Using held As New FileStream(Path.Combine(other, name), FileMode.Create, FileAccess.Write, FileShare.None)
+            mobjRun.Start("setup")
+            f = mobjRun.Form("frmMoveWin")
+            mobjRun.Run(f, Sub() f.Controls.Find("NewDirText", True)(0).Text = other.Replace("/", "\"))
+            mobjRun.Click(f, "OkKey")
+            mobjRun.Answer("Yes")
+            mobjRun.Answer("Yes")
+            mobjRun.Answer("OK")
+            mobjRun.Answer("OK")
+            Assert.Equal("True", mobjRun.Result()(0))
+        End Using
+        Assert.True(File.Exists(Path.Combine(target.Replace("\", "/"), name)))
     End Sub
 
     <Fact>
@@ -197,6 +246,9 @@ Public Class JobTests
         mobjRun.Start("pageorder", "8", "1", "0", "False")
         Assert.Equal("True", mobjRun.Result()(0))
         Assert.Equal("1,8,7,2,3,6,5,4", Order(MainCode.pclsBook))
+        mobjRun.Start("pageorder", "4", "2", "1", "True")
+        Assert.Equal("True", mobjRun.Result()(0))
+        Assert.Equal("3,0,1,2,0,4,0,0", Order(MainCode.pclsBook))
         mobjRun.Start("pageorder", "0")
         Assert.Equal("False", mobjRun.Result()(0))
     End Sub

@@ -32,6 +32,18 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub TreeNodesListedAgainIntoALongerArrayAreTheTreesOnly()
+        Dim tree As New TreeView
+        tree.Nodes.Add("A").Nodes.Add("B")
+        tree.Nodes.Add("C")
+        Dim nodes() As TreeNode = Nothing
+        Assert.Equal(3, New valtebex.clsControl().GetTreeViewAllNodes(tree, nodes))
+        tree.Nodes.RemoveAt(1)
+        Assert.Equal(2, New valtebex.clsControl().GetTreeViewAllNodes(tree, nodes))
+        Assert.Equal({"A", "B"}, nodes.Select(Function(n) n.Text).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub FileCheckGivesTheSizeOfAnExistingFile()
         Dim path As String = IO.Path.GetTempFileName()
         IO.File.WriteAllText(path, "12345")

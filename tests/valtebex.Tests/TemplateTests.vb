@@ -28,6 +28,7 @@ Public Class TemplateTests
         Dim hpt As New valtebex.HPTCls
         hpt.MakeSampleHPT400()
         hpt.LoadHPT(dir & "\サンプル（袋綴じ印刷縦書き用）.hpt")
+        valtebex.HTPCode.HPTForm.BoxSection(1).Text = "a=b"   ' a value holding "="
         Dim loaded As String = Snapshot()
         Assert.Contains("FontName=ＭＳ Ｐゴシック", loaded)
         hpt.SaveHPT2("写し")
