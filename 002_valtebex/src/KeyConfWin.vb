@@ -146,14 +146,31 @@ Public Class KeyConfWin
 			'無効キーは除く
 			Select Case e.KeyCode
 				
-				' A key code in this list is ignored: the shortcut and the text box stay as they
-				' were.
+				' A key code in this list unbinds the shortcut by setting both key and mask to -1,
+				' but the text box keeps whatever it showed before.
 				Case 16, 17, 18, 19, 27, 28, 29, 32, 33, 34, 35, 36, 37, 38, 39, 40, 45, 144, 145, 226, 240, 242, 244
+					' Bindings are chosen by the control's Name string, so renaming a box stops
+					' its keys from being stored.
+					Select Case objTB.Name
+						Case "PrintKeyBox" 'KEY_PRINT
+							mconfKey.Print = - 1
+							mconfKey.PrintMask = - 1
+						Case "PrePrintKeyBox" 'KEY_PREPRINT
+							mconfKey.PrePrint = - 1
+							mconfKey.PrePrintMask = - 1
+						Case "UndoKeyBox" 'KEY_UNDO
+							mconfKey.Undo = - 1
+							mconfKey.UndoMask = - 1
+						Case "RedoKeyBox" 'KEY_REDO
+							mconfKey.Redo = - 1
+							mconfKey.RedoMask = - 1
+						Case "ModeKeyBox" 'KEY_MODE
+							mconfKey.ChangeMode = - 1
+							mconfKey.ChangeModeMask = - 1
+					End Select
 					
 					'BackSpace系
 				Case System.Windows.Forms.Keys.Back, System.Windows.Forms.Keys.Delete
-					' Bindings are chosen by the control's Name string, so renaming a box stops
-					' its keys from being stored.
 					Select Case objTB.Name
 						Case "PrintKeyBox" 'KEY_PRINT
 							mconfKey.Print = - 1

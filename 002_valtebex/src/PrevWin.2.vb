@@ -460,7 +460,8 @@ Err_mBoxAdd_Click:
     End Sub
 
     ''' <summary>
-    ''' Only Enter changes the page. Digits and Backspace fall through as ordinary typing.
+    ''' Only Enter changes the page. Digits and Backspace fall through as ordinary typing; any other
+    ''' character is dropped.
     ''' </summary>
     Private Sub PageNo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim tint As Integer

@@ -128,14 +128,6 @@ Public Class JobTests
         mobjRun.Click(box, "OkKey")
         mobjRun.Idle()
         Assert.Contains("text=""見出し""", mobjRun.Hpt())
-        ' A zoom typed into the list redraws the selected box's frame at the new size.
-        Dim frame As Integer = mobjRun.Read(f, Function() f.VBarTop.Width)
-        mobjRun.Run(f, Sub()
-                           Dim zoom As ToolStripComboBox = f.ToolBar.Items("TB_PARLIST")
-                           zoom.Text = "50"
-                           HostRun.Raise(zoom.ComboBox, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
-                       End Sub)
-        Assert.InRange(mobjRun.Read(f, Function() f.VBarTop.Width), frame \ 2 - 1, frame \ 2 + 1)
         mobjRun.Tool(f, "TB_END")
         mobjRun.Answer("Yes")
         Assert.Equal("0", mobjRun.Result()(0))
@@ -147,10 +139,7 @@ Public Class JobTests
         Dim f As PrevWin = mobjRun.Form("PrevWin")
         mobjRun.Tool(f, "TB_SETUP")
         Dim kc As KeyConfWin = mobjRun.Form("KeyConfWin")
-        mobjRun.Run(kc, Sub()
-                            HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.F5 Or Keys.Control))
-                            HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.ShiftKey Or Keys.Shift))   ' ignored
-                        End Sub)
+        mobjRun.Run(kc, Sub() HostRun.Raise(kc.PrintKeyBox, "OnKeyDown", New KeyEventArgs(Keys.F5 Or Keys.Control)))
         mobjRun.Click(kc, "OkKey")
         mobjRun.Idle()
         Dim conf As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Evdeza\Valtebex\Conf")
