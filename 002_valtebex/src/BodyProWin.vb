@@ -8,8 +8,6 @@ Public Class BodyProWin
         Dim objFontFamily As System.Drawing.FontFamily
         Dim blnFind As Boolean '検索されたらTrue、そうでなかったらFalse
         Dim intI As Integer 'ループカウント用
-        Dim intJ As Integer 'ループカウント用
-        Dim intLast As Integer 'itemのカウントを格納
         Dim intVersion As Integer
         Dim strMsg As String
 
@@ -526,7 +524,6 @@ Public Class BodyProWin
 
     Private Sub RequestPopupHelp(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs)
         Dim strMsg As String
-        Dim intI As Integer
 
         ' A control with a help string gets a popup and the event is marked handled. Otherwise the
         ' body-box help topic opens.
@@ -1024,7 +1021,6 @@ Public Class BodyProWin
 
     Private Sub SizeOpt_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim objNumeric As NumericUpDown
-        Dim intWork As Integer
         Dim intKey As Integer
 
 
@@ -1049,9 +1045,6 @@ Public Class BodyProWin
     End Sub
 
     Private Sub SizeOpt_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        Dim objNumeric As NumericUpDown
-        Dim intWork As Integer
-        Dim intKey As Integer
 
 
     End Sub
