@@ -26,7 +26,7 @@ Public Class PrinterCls
     Private Const MM_TWIPS As Short = 6
     Private Const MM_ISOTROPIC As Short = 7
     ''' <summary>
-    ''' SetMapMode below passes the literal 8, which is this value.
+    ''' The mapping mode that CreatePaper sets with SetMapMode.
     ''' </summary>
     Private Const MM_ANISOTROPIC As Short = 8
 
@@ -230,7 +230,7 @@ ErrorHandle1:
         pobjMF.FileDelete(TempFileName, MyFunction.FILEDELETEMODE.NoMessage)
         hDC = CreateEnhMetaFile(mode, TempFileName, redr, "")
         '=============================
-        SetMapMode(hDC, 8)
+        SetMapMode(hDC, MM_ANISOTROPIC)
         SetViewportOrgEx(hDC, 0, 0, 0)
         SetViewportExtEx(hDC, D4 - 0, D3 - 0, Nothing)
         SetWindowOrgEx(hDC, 0, 0, 0)
