@@ -1390,11 +1390,11 @@ ErrorExit:
             '使用プリンターが違ったら初期化
             HTPCode.HPTForm.DeviceSection.PrinterDC = OPointA
             '   LPキャパの取得
-            HTPCode.HPTForm.DeviceSection.LPX = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 88)
-            HTPCode.HPTForm.DeviceSection.LPY = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 90)
+            HTPCode.HPTForm.DeviceSection.LPX = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, LOGPIXELSX)
+            HTPCode.HPTForm.DeviceSection.LPY = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, LOGPIXELSY)
             '   デバイスコンテキストの用紙のサイズの計算（ミリ間隔）
-            HTPCode.HPTForm.DeviceSection.PaperHeightP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 111)
-            HTPCode.HPTForm.DeviceSection.PaperWidthP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 110)
+            HTPCode.HPTForm.DeviceSection.PaperHeightP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALHEIGHT)
+            HTPCode.HPTForm.DeviceSection.PaperWidthP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALWIDTH)
             HTPCode.HPTForm.DeviceSection.PaperHeightMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.PaperHeightP, HTPCode.HPTForm.DeviceSection.LPY)
             HTPCode.HPTForm.DeviceSection.PaperWidthMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.PaperWidthP, HTPCode.HPTForm.DeviceSection.LPX)
             HTPCode.HPTForm.DeviceSection.PaperHeightT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.PaperHeightMM), pintPaperDPI)
@@ -1402,13 +1402,13 @@ ErrorExit:
 
             '   デバイスコンテキストの最小マージンを設定
             ' Pixel座標
-            HTPCode.HPTForm.DeviceSection.MinMarginLeftP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 112)
-            HTPCode.HPTForm.DeviceSection.MinMarginTopP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 113)
+            HTPCode.HPTForm.DeviceSection.MinMarginLeftP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALOFFSETX)
+            HTPCode.HPTForm.DeviceSection.MinMarginTopP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALOFFSETY)
             ' The right and bottom margins are what is left of the paper after the left or top
-            ' offset and the extent from caps 8 and 10. A width of 4960 px with an offset of 100
+            ' offset and the extent from HORZRES and VERTRES. A width of 4960 px with an offset of 100
             ' and an extent of 4760 leaves 100 px on the right.
-            HTPCode.HPTForm.DeviceSection.MinMarginRightP = HTPCode.HPTForm.DeviceSection.PaperWidthP - (HTPCode.HPTForm.DeviceSection.MinMarginLeftP + GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 8))
-            HTPCode.HPTForm.DeviceSection.MinMarginBottomP = HTPCode.HPTForm.DeviceSection.PaperHeightP - (HTPCode.HPTForm.DeviceSection.MinMarginTopP + GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 10))
+            HTPCode.HPTForm.DeviceSection.MinMarginRightP = HTPCode.HPTForm.DeviceSection.PaperWidthP - (HTPCode.HPTForm.DeviceSection.MinMarginLeftP + GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, HORZRES))
+            HTPCode.HPTForm.DeviceSection.MinMarginBottomP = HTPCode.HPTForm.DeviceSection.PaperHeightP - (HTPCode.HPTForm.DeviceSection.MinMarginTopP + GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, VERTRES))
             '　　　ミリ座標
             HTPCode.HPTForm.DeviceSection.MinMarginLeftMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.MinMarginLeftP, HTPCode.HPTForm.DeviceSection.LPX)
             HTPCode.HPTForm.DeviceSection.MinMarginRightMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.MinMarginRightP, HTPCode.HPTForm.DeviceSection.LPX)
@@ -1419,7 +1419,7 @@ ErrorExit:
             HTPCode.HPTForm.DeviceSection.MinMarginTopT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.MinMarginTopMM), pintPaperDPI)
             HTPCode.HPTForm.DeviceSection.MinMarginBottomT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.MinMarginBottomMM), pintPaperDPI)
             '   デバイスコンテキストより、現在のプリンター情報を取得する
-            OPointA = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, 12)
+            OPointA = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, BITSPIXEL)
             If OPointA = 1 Then
                 '白黒
                 HTPCode.HPTForm.DeviceSection.IsColorPrint = False
