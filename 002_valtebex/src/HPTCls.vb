@@ -318,7 +318,7 @@ Public Class HPTCls
             Dim intReturn As Integer
             intReturn = 0
             '------------------------------------------------------
-            For intCnt = 2 To 40
+            For intCnt = 2 To MAX_BODYCOUNT
                 '40未満のボディがあるか？
                 If HTPCode.HPTForm.BodySection(intCnt).AttachFlg = False Then
                     Exit For
@@ -372,7 +372,7 @@ ErrorExit:
         Dim intBoxCnt As Integer '整数カウンタ
         Dim intBoxLast As Short '整数カウンタ
         Dim Y As Integer '整数カウンタ
-        Dim clsTempBody(100) As HTPCode.HPT_BOX
+        Dim clsTempBody(MAX_BOXCOUNT) As HTPCode.HPT_BOX
         intBoxLast = 0
 
         '  **** CODE ****
@@ -606,7 +606,7 @@ ErrorExit:
         ' without AttachFlg. Attached bodies must be packed from index 1 upward, which
         ' DeleteBoxSection keeps. Only [Body] receives size, font and print settings; the others
         ' hold x and y.
-        For BodyIndex = 1 To 40
+        For BodyIndex = 1 To MAX_BODYCOUNT
 
             If HTPCode.HPTForm.BodySection(BodyIndex).AttachFlg = False Then
                 Exit For
@@ -671,7 +671,7 @@ ErrorExit:
         Next
 
         'ボックス
-        For BoxIndex = 1 To 100
+        For BoxIndex = 1 To MAX_BOXCOUNT
             ' Boxes are written until the first one whose Cx and Cy are both 0. The other scans in
             ' this class (MoveBox, CheckBoxPoint, and DeleteBoxSection on the saved file) end at
             ' Cx = 0 alone. A box with Cx 0 and a nonzero Cy is therefore saved but not seen by
@@ -1434,7 +1434,7 @@ ErrorExit:
         Section = ""
         ' Body 1 is always marked attached, even when the file has no [Body] section; its keys
         ' then take the defaults below.
-        For Boxindex = 1 To 40
+        For Boxindex = 1 To MAX_BODYCOUNT
             If Boxindex = 1 Then
                 Section = "Body"
                 '[Body]  セクションは存在するから存在する
@@ -1477,7 +1477,7 @@ ErrorExit:
                 GetValue(Section, "Column", 1, HTPCode.HPTForm.BodySection(Boxindex).Column, Buffer)
                 ' A Column outside 1..4 falls back to 1.
                 If HTPCode.HPTForm.BodySection(Boxindex).Column < 1 Then HTPCode.HPTForm.BodySection(Boxindex).Column = 1
-                If HTPCode.HPTForm.BodySection(Boxindex).Column > 4 Then HTPCode.HPTForm.BodySection(Boxindex).Column = 1
+                If HTPCode.HPTForm.BodySection(Boxindex).Column > COLS_MAXCOLS Then HTPCode.HPTForm.BodySection(Boxindex).Column = 1
                 GetValue(Section, "ColumnInterval", 10, HTPCode.HPTForm.BodySection(Boxindex).ColumnSpan, Buffer)
                 GetValue(Section, "Orikaeshi", 0, HTPCode.HPTForm.BodySection(Boxindex).OrikaesiMode, Buffer)
                 GetValue(Section, "OrikaeshiSpec", 20, HTPCode.HPTForm.BodySection(Boxindex).OrikaesiSpan, Buffer)
@@ -1966,7 +1966,7 @@ ErrorExit:
         HTPCode.HPTForm.DeviceSection.Cover = False
 
         '   ボディ
-        For I = 0 To 40
+        For I = 0 To MAX_BODYCOUNT
             With HTPCode.HPTForm.BodySection(I)
                 .X = 0 : .Y = 0 : .Cx = Nothing : .Cy = Nothing
                 ' Every body takes FontName and FontSize from BodySection(1) as it stands after
@@ -1981,7 +1981,7 @@ ErrorExit:
         Next
 
         '   ボックス
-        For I = 0 To 100
+        For I = 0 To MAX_BOXCOUNT
             With HTPCode.HPTForm.BoxSection(I)
                 .Align = Nothing : .BGColor = "" : .BGMode = Nothing
                 .Cx = Nothing : .Cy = Nothing : .FontBold = Nothing : .FontCharSet = 128 : .FontItalic = Nothing
