@@ -848,9 +848,9 @@ ErrorExit:
         'ページが変わったのでボディラインを消す
         'ラインの再描画
         If pfrmPrevWin.VBarTop.Visible = True Then
-            wstr = 0
+            wstr = SBLSM.Show
         Else
-            wstr = 1
+            wstr = SBLSM.Hide
         End If
         ' The selection frame is redrawn on the new paper. A body selection is checked first;
         ' CheckBoxPoint leaves at most one of the two indices other than -1.
