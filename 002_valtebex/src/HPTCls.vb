@@ -810,7 +810,7 @@ ErrorExit:
         ' the paper and redraw the selection. There is no error handler, so an exception here, for
         ' example from non-numeric text in TB_PAGENO, reaches the caller. Returns True whenever it
         ' completes.
-        Dim wstr As Integer
+        Dim FrameShowMode As Integer
         Dim PageCount As Short
         Dim wintValue As Integer
         Dim OldWstr As String
@@ -848,16 +848,16 @@ ErrorExit:
         'ページが変わったのでボディラインを消す
         'ラインの再描画
         If pfrmPrevWin.VBarTop.Visible = True Then
-            wstr = SBLSM.Show
+            FrameShowMode = SBLSM.Show
         Else
-            wstr = SBLSM.Hide
+            FrameShowMode = SBLSM.Hide
         End If
         ' The selection frame is redrawn on the new paper. A body selection is checked first;
         ' CheckBoxPoint leaves at most one of the two indices other than -1.
         If pobjHPT.ActiveBodyIndex <> -1 Then
-            Call ShowBoxLine(pobjHPT.ActiveBodyIndex, wstr, True)
+            Call ShowBoxLine(pobjHPT.ActiveBodyIndex, FrameShowMode, True)
         ElseIf pobjHPT.ActiveBoxIndex <> -1 Then
-            Call ShowBoxLine(pobjHPT.ActiveBoxIndex, wstr, False)
+            Call ShowBoxLine(pobjHPT.ActiveBoxIndex, FrameShowMode, False)
         End If
         pfrmPrevWin.Paper.Refresh()
         RefreshPreview = True
