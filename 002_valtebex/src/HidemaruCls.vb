@@ -155,7 +155,7 @@ hikazu:
 		Dim Amari As Integer
 		Dim s As String = ""
 		Dim Mojicnt, Pts, FontOT As Integer
-		Dim PX, PY, PCX, PCY, MagicNO, MagicSP As Integer 'マージン関連
+		Dim PX, PY, PCX, PCY, BodyX, BodyY As Integer 'マージン関連
 
 		On Error GoTo ErrForm
 
@@ -190,14 +190,14 @@ hikazu:
 				End If
 			End If
 
-			MagicNO = 0
-			MagicSP = 0
+			BodyX = 0
+			BodyY = 0
 			PCX = 0
 			PCY = 0
 			PX = 0
 			PY = 0
-			MagicNO = CInt(HPTForm.BodySection(BodyIndex).X)
-			MagicSP = CInt(HPTForm.BodySection(BodyIndex).Y)
+			BodyX = CInt(HPTForm.BodySection(BodyIndex).X)
+			BodyY = CInt(HPTForm.BodySection(BodyIndex).Y)
 
 			If BodyIndex = 1 Then '本体は幅高さセット。
 				PCX = CInt(HPTForm.BodySection(BodyIndex).Cx)
@@ -209,10 +209,10 @@ hikazu:
 
 			' Converts millimetres to device units, rounding half up: 20 mm at 600 dpi gives
 			' (200*600+127)\254 = 472.
-			PX = Int(((MagicNO * 10) * .IniformDPIX + 127) \ 254) 'ＯＫ
+			PX = Int(((BodyX * 10) * .IniformDPIX + 127) \ 254) 'ＯＫ
 			' The right margin is whatever paper width remains after the left offset plus the body
 			' width.
-			PY = Int(((HPTForm.DeviceSection.PaperWidthMM - (MagicNO + PCX)) * 10 * .IniformDPIX + 127) \ 254)
+			PY = Int(((HPTForm.DeviceSection.PaperWidthMM - (BodyX + PCX)) * 10 * .IniformDPIX + 127) \ 254)
 
 			pintMargin = PY - PX '左マージン幅 '印刷開始位置。
 
@@ -224,8 +224,8 @@ hikazu:
 				.PrintMarginLeft = PX '左マージン幅（回転したため逆転) 'PY-PX:無し
 				.PrintMarginRight = PY '右マージン幅（回転したため逆転)
 			End If
-			.PrintMarginTop = Int((MagicSP * 10 * .IniformDPIY + 127) / 254) 'ＯＫ
-			.PrintMarginBottom = Int(((HPTForm.DeviceSection.PaperHeightMM - (MagicSP + PCY)) * 10 * .IniformDPIY + 127) / 254)
+			.PrintMarginTop = Int((BodyY * 10 * .IniformDPIY + 127) / 254) 'ＯＫ
+			.PrintMarginBottom = Int(((HPTForm.DeviceSection.PaperHeightMM - (BodyY + PCY)) * 10 * .IniformDPIY + 127) / 254)
 
 			Mojicnt = 0
 			Pts = 0
