@@ -1063,15 +1063,15 @@ Public Class BodyProWin
     ''' only if the apply button was still enabled.
     ''' </summary>
     Private Sub OkKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkKey.Click
-        Dim blnAppliy As Boolean
+        Dim blnApply As Boolean
         Dim intIndex As Integer
         Dim strWork As String
 
 
         ' Read before anything is written. An enabled apply button means the preview does not show
         ' the latest changes yet.
-        blnAppliy = False
-        If ASetKey.Enabled = True Then blnAppliy = True
+        blnApply = False
+        If ASetKey.Enabled = True Then blnApply = True
 
 
         intIndex = pobjHPT.ActiveBodyIndex
@@ -1219,7 +1219,7 @@ Public Class BodyProWin
         Me.Close()
 
         '未適用の値が存在している場合書き換えを行う
-        If blnAppliy = True Then
+        If blnApply = True Then
             pobjHPT.RefreshPreview()
         End If
 
