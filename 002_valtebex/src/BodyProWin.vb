@@ -270,7 +270,7 @@ Public Class BodyProWin
             End If
 
             'カラー設定を無効にする場合は秀丸のカラー設定を有効にする。
-            Select Case HTPCode.HPTForm.DeviceSection.ColorMode
+            Select Case HPTCode.HPTForm.DeviceSection.ColorMode
                 ' Monochrome leaves the decoration choice to the user and shows the stored
                 ' setting.
                 Case 0
@@ -584,18 +584,18 @@ Public Class BodyProWin
 
 
         intIndex = pobjHPT.ActiveBodyIndex
-        With HTPCode.HPTForm.BodySection(intIndex)
+        With HPTCode.HPTForm.BodySection(intIndex)
             If intIndex = 1 Then
                 'intIndex=1の場合はカレント以外を選択
                 .Y = CInt(SizeOpt0.Value)
-                .Cy = (HTPCode.HPTForm.DeviceSection.PaperHeightMM) - (.Y + CInt(SizeOpt1.Value))
+                .Cy = (HPTCode.HPTForm.DeviceSection.PaperHeightMM) - (.Y + CInt(SizeOpt1.Value))
                 .X = CInt(SizeOpt2.Value)
-                .Cx = (HTPCode.HPTForm.DeviceSection.PaperWidthMM) - (.X + CInt(SizeOpt3.Value))
+                .Cx = (HPTCode.HPTForm.DeviceSection.PaperWidthMM) - (.X + CInt(SizeOpt3.Value))
                 'カラー効果の設定
                 If ColorOpt.CheckState = CheckState.Checked Then
-                    HTPCode.HPTForm.DeviceSection.ColorMode = 1
+                    HPTCode.HPTForm.DeviceSection.ColorMode = 1
                 Else
-                    HTPCode.HPTForm.DeviceSection.ColorMode = 0
+                    HPTCode.HPTForm.DeviceSection.ColorMode = 0
                 End If
 
                 'スタイルの印刷をチェック
@@ -728,7 +728,7 @@ Public Class BodyProWin
         End If
 
         ' Printable width is paper width minus the left and right margins.
-        intWork = HTPCode.HPTForm.DeviceSection.PaperWidthMM - (CInt(SizeOpt2.Value) + CInt(SizeOpt3.Value))
+        intWork = HPTCode.HPTForm.DeviceSection.PaperWidthMM - (CInt(SizeOpt2.Value) + CInt(SizeOpt3.Value))
 
         Select Case CInt(ColsOpt.Value)
             Case 2   'colsopt.value =2
@@ -777,7 +777,7 @@ Public Class BodyProWin
 
         blnCancel = e.Cancel
         '段数ごとの判定処理
-        intWork = HTPCode.HPTForm.DeviceSection.PaperWidthMM - (SizeOpt2.Value + SizeOpt3.Value)
+        intWork = HPTCode.HPTForm.DeviceSection.PaperWidthMM - (SizeOpt2.Value + SizeOpt3.Value)
 
         Select Case ColsOpt.Value
             Case 2 'colsopt.value =2
@@ -972,7 +972,7 @@ Public Class BodyProWin
                 Case "SizeOpt0", "SizeOpt1"
                     ' Remaining height is paper height minus both margins. Example: paper 297, top
                     ' 20, bottom 30 gives 247 mm.
-                    intWork = HTPCode.HPTForm.DeviceSection.PaperHeightMM - (SizeOpt0.Value + SizeOpt1.Value)
+                    intWork = HPTCode.HPTForm.DeviceSection.PaperHeightMM - (SizeOpt0.Value + SizeOpt1.Value)
 
                     ' If the margins meet or overlap, the other margin of the pair is cut by the
                     ' overflow, which leaves a box height of 0. Assigning that Value raises this
@@ -995,7 +995,7 @@ Public Class BodyProWin
                     Me.HeightInfo.Text = "(高さ=" & intWork & "mm)"
 
                 Case "SizeOpt2", "SizeOpt3"
-                    intWork = HTPCode.HPTForm.DeviceSection.PaperWidthMM - (SizeOpt2.Value + SizeOpt3.Value)
+                    intWork = HPTCode.HPTForm.DeviceSection.PaperWidthMM - (SizeOpt2.Value + SizeOpt3.Value)
 
                     If intWork <= 0 Then
                         If objNumeric.Name = "SizeOpt2" Then
@@ -1075,18 +1075,18 @@ Public Class BodyProWin
 
 
         intIndex = pobjHPT.ActiveBodyIndex
-        With HTPCode.HPTForm.BodySection(intIndex)
+        With HPTCode.HPTForm.BodySection(intIndex)
             ' The inverse of the load step. With paper 297, top 20 and bottom 27, Cy becomes 250.
             .Y = SizeOpt0.Value
-            .Cy = (HTPCode.HPTForm.DeviceSection.PaperHeightMM) - (.Y + SizeOpt1.Value)
+            .Cy = (HPTCode.HPTForm.DeviceSection.PaperHeightMM) - (.Y + SizeOpt1.Value)
             .X = SizeOpt2.Value
-            .Cx = (HTPCode.HPTForm.DeviceSection.PaperWidthMM) - (.X + SizeOpt3.Value)
+            .Cx = (HPTCode.HPTForm.DeviceSection.PaperWidthMM) - (.X + SizeOpt3.Value)
 
             'カラー効果の設定
             If ColorOpt.CheckState = CheckState.Checked Then
-                HTPCode.HPTForm.DeviceSection.ColorMode = 1
+                HPTCode.HPTForm.DeviceSection.ColorMode = 1
             Else
-                HTPCode.HPTForm.DeviceSection.ColorMode = 0
+                HPTCode.HPTForm.DeviceSection.ColorMode = 0
             End If
 
             'スタイルの印刷をチェック
@@ -1318,7 +1318,7 @@ Public Class BodyProWin
     ''' PrintStyle now holds.
     ''' </summary>
     Private Sub ColorOpt_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ColorOpt.CheckedChanged
-        With HTPCode.HPTForm
+        With HPTCode.HPTForm
             If ColorOpt.Checked = True Then
                 FontStyleOpt.Enabled = False
                 FontStyleOpt.Checked = True

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' Loads, edits and saves print templates (.hpt, INI format) held in HTPCode.HPTForm. It keeps the
+''' Loads, edits and saves print templates (.hpt, INI format) held in HPTCode.HPTForm. It keeps the
 ''' undo and redo snapshots in parrHPTBuffer and tracks which body or box is selected.
 ''' </summary>
 Public Class HPTCls
@@ -320,7 +320,7 @@ Public Class HPTCls
             '------------------------------------------------------
             For intCnt = 2 To MAX_BODYCOUNT
                 '40未満のボディがあるか？
-                If HTPCode.HPTForm.BodySection(intCnt).AttachFlg = False Then
+                If HPTCode.HPTForm.BodySection(intCnt).AttachFlg = False Then
                     Exit For
                 End If
             Next
@@ -372,7 +372,7 @@ ErrorExit:
         Dim intBoxCnt As Integer '整数カウンタ
         Dim intBoxLast As Short '整数カウンタ
         Dim Y As Integer '整数カウンタ
-        Dim clsTempBody(MAX_BOXCOUNT) As HTPCode.HPT_BOX
+        Dim clsTempBody(MAX_BOXCOUNT) As HPTCode.HPT_BOX
         intBoxLast = 0
 
         '  **** CODE ****
@@ -382,8 +382,8 @@ ErrorExit:
         ' slots have been reassigned. clsTempBody covers indices 0..100, the same range ClearHPT
         ' clears.
         Do
-            If HTPCode.HPTForm.BoxSection(intBoxCnt).Cx = 0 Then Exit Do
-            clsTempBody(intBoxCnt) = HTPCode.HPTForm.BoxSection(intBoxCnt)
+            If HPTCode.HPTForm.BoxSection(intBoxCnt).Cx = 0 Then Exit Do
+            clsTempBody(intBoxCnt) = HPTCode.HPTForm.BoxSection(intBoxCnt)
             intBoxCnt += 1
         Loop
         intBoxLast = intBoxCnt - 1
@@ -391,22 +391,22 @@ ErrorExit:
             Case MBMP.Top
                 For intBoxCnt = 1 To intBoxLast
                     If intBoxCnt = 1 Then
-                        HTPCode.HPTForm.BoxSection(1) = clsTempBody(BoxIndex)
+                        HPTCode.HPTForm.BoxSection(1) = clsTempBody(BoxIndex)
                     ElseIf intBoxCnt <= BoxIndex Then
-                        HTPCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt - 1)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt - 1)
                     Else
-                        HTPCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt)
                     End If
                 Next
                 Y = 1
             Case MBMP.Bottom
                 For intBoxCnt = 1 To intBoxLast
                     If intBoxCnt < BoxIndex Then
-                        HTPCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt)
                     ElseIf intBoxCnt = intBoxLast Then
-                        HTPCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(BoxIndex)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(BoxIndex)
                     Else
-                        HTPCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt + 1)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt + 1)
                     End If
                 Next
                 Y = intBoxLast
@@ -454,7 +454,7 @@ ErrorExit:
         '全てのボックスを調べる
         intBoxCnt = 1
         Do
-            If HTPCode.HPTForm.BoxSection(intBoxCnt).Cx = 0 Then Exit Do
+            If HPTCode.HPTForm.BoxSection(intBoxCnt).Cx = 0 Then Exit Do
             intBoxCnt += 1
         Loop
         intBoxLast = intBoxCnt - 1
@@ -462,7 +462,7 @@ ErrorExit:
         ' index wins, and any box wins over a body. MoveBox with Top moves a box to index 1, which
         ' makes it the last candidate here.
         For intBoxCnt = intBoxLast To 1 Step -1
-            With HTPCode.HPTForm.BoxSection(intBoxCnt)
+            With HPTCode.HPTForm.BoxSection(intBoxCnt)
                 ' Each edge gets a 2 mm tolerance. Px and Py are whole millimetres, so the click
                 ' is rounded before the test. Example: a box with X=10 and Cx=20 accepts Px from 8
                 ' to 32.
@@ -476,15 +476,15 @@ ErrorExit:
             '全てのボディーボックスの位置を調べる
             intBoxCnt = 1
             Do
-                If HTPCode.HPTForm.BodySection(intBoxCnt).AttachFlg = False Then Exit Do
+                If HPTCode.HPTForm.BodySection(intBoxCnt).AttachFlg = False Then Exit Do
                 intBoxCnt += 1
             Loop
             intBodyLast = intBoxCnt - 1
             For intBoxCnt = intBodyLast To 1 Step -1
                 ' Every body uses the size of body 1; only X and Y differ per body.
-                With HTPCode.HPTForm.BodySection(intBoxCnt)
+                With HPTCode.HPTForm.BodySection(intBoxCnt)
                     '指定位置にBoxがあるか？
-                    If .X - 2 <= Px And .X + HTPCode.HPTForm.BodySection(1).Cx + 2 >= Px And .Y - 2 <= Py And .Y + HTPCode.HPTForm.BodySection(1).Cy + 2 >= Py Then
+                    If .X - 2 <= Px And .X + HPTCode.HPTForm.BodySection(1).Cx + 2 >= Px And .Y - 2 <= Py And .Y + HPTCode.HPTForm.BodySection(1).Cy + 2 >= Py Then
                         BoxIndex = intBoxCnt
                         Exit For
                     End If
@@ -552,24 +552,24 @@ ErrorExit:
         '***全てのセクションを調べる***************************************
         'デバイス
 
-        SetValue("Device", "Printer", HTPCode.HPTForm.DeviceSection.Printer, Buffer, True)
+        SetValue("Device", "Printer", HPTCode.HPTForm.DeviceSection.Printer, Buffer, True)
         ' WQFlg True wraps string values in double quotes through PlusWQ. The profile API drops
         ' the enclosing quotes on read, and box values are read through CutQuote.
-        SetValue("Device", "PaperSize", HTPCode.HPTForm.DeviceSection.PaperSize, Buffer, True)
-        SetValue("Device", "PaperBin", HTPCode.HPTForm.DeviceSection.PaperBin, Buffer, True)
-        SetValue("Device", "Orientation", HTPCode.HPTForm.DeviceSection.Orientation, Buffer, False)
-        SetValue("Device", "PrintQuality", HTPCode.HPTForm.DeviceSection.PrintQuality, Buffer, False)
-        SetValue("Device", "PrintQualityY", HTPCode.HPTForm.DeviceSection.PrintQualityY, Buffer, False)
-        SetValue("Device", "ColorMode", HTPCode.HPTForm.DeviceSection.ColorMode, Buffer, False)
-        SetValue("Device", "PageOrder", HTPCode.HPTForm.DeviceSection.PageOrder, Buffer, False)
+        SetValue("Device", "PaperSize", HPTCode.HPTForm.DeviceSection.PaperSize, Buffer, True)
+        SetValue("Device", "PaperBin", HPTCode.HPTForm.DeviceSection.PaperBin, Buffer, True)
+        SetValue("Device", "Orientation", HPTCode.HPTForm.DeviceSection.Orientation, Buffer, False)
+        SetValue("Device", "PrintQuality", HPTCode.HPTForm.DeviceSection.PrintQuality, Buffer, False)
+        SetValue("Device", "PrintQualityY", HPTCode.HPTForm.DeviceSection.PrintQualityY, Buffer, False)
+        SetValue("Device", "ColorMode", HPTCode.HPTForm.DeviceSection.ColorMode, Buffer, False)
+        SetValue("Device", "PageOrder", HPTCode.HPTForm.DeviceSection.PageOrder, Buffer, False)
         ' Booleans are written as 1 and 0 because LoadHPT tests Device flags against 1 and Body
         ' flags against 0.
-        If HTPCode.HPTForm.DeviceSection.ReversePageOrder = True Then
+        If HPTCode.HPTForm.DeviceSection.ReversePageOrder = True Then
             SetValue("Device", "ReversePageOrder", 1, Buffer, False)
         Else
             SetValue("Device", "ReversePageOrder", 0, Buffer, False)
         End If
-        If HTPCode.HPTForm.DeviceSection.RealPageFlg = True Then
+        If HPTCode.HPTForm.DeviceSection.RealPageFlg = True Then
             ' RealPageFlg is stored under the key PageNoRelative, and LoadHPT reads that key back
             ' into it.
             SetValue("Device", "PageNoRelative", 1, Buffer, False)
@@ -578,22 +578,22 @@ ErrorExit:
         End If
         ' CRLF pairs become a literal "\n" so the comment fits on one INI line; LoadHPT turns them
         ' back with ChangeCrLf.
-        SetValue("Device", "Comment", ChangeCrLf2(HTPCode.HPTForm.DeviceSection.Comment), Buffer, True)
+        SetValue("Device", "Comment", ChangeCrLf2(HPTCode.HPTForm.DeviceSection.Comment), Buffer, True)
         ' DevMode entries are written as DevMode0, DevMode1, … up to the first empty entry, and
         ' never past index UBound - 1. LoadHPT reads the same range, so both loops must change
         ' together.
-        If HTPCode.HPTForm.DeviceSection.DevMode(0) <> "" Then
-            For wintCnt = 0 To UBound(HTPCode.HPTForm.DeviceSection.DevMode) - 1
-                If HTPCode.HPTForm.DeviceSection.DevMode(wintCnt) = "" Then
+        If HPTCode.HPTForm.DeviceSection.DevMode(0) <> "" Then
+            For wintCnt = 0 To UBound(HPTCode.HPTForm.DeviceSection.DevMode) - 1
+                If HPTCode.HPTForm.DeviceSection.DevMode(wintCnt) = "" Then
                     Exit For
                 End If
-                SetValue("Device", "DevMode" & wintCnt, HTPCode.HPTForm.DeviceSection.DevMode(wintCnt), Buffer, False)
+                SetValue("Device", "DevMode" & wintCnt, HPTCode.HPTForm.DeviceSection.DevMode(wintCnt), Buffer, False)
             Next
 
         End If
-        SetValue("Device", "PrintMode", HTPCode.HPTForm.DeviceSection.PrintMode, Buffer, False)
-        SetValue("Device", "OpenMode", HTPCode.HPTForm.DeviceSection.OpenMode, Buffer, False)
-        If HTPCode.HPTForm.DeviceSection.Cover = True Then
+        SetValue("Device", "PrintMode", HPTCode.HPTForm.DeviceSection.PrintMode, Buffer, False)
+        SetValue("Device", "OpenMode", HPTCode.HPTForm.DeviceSection.OpenMode, Buffer, False)
+        If HPTCode.HPTForm.DeviceSection.Cover = True Then
             SetValue("Device", "Cover", 1, Buffer, False)
         Else
             SetValue("Device", "Cover", 0, Buffer, False)
@@ -608,7 +608,7 @@ ErrorExit:
         ' hold x and y.
         For BodyIndex = 1 To MAX_BODYCOUNT
 
-            If HTPCode.HPTForm.BodySection(BodyIndex).AttachFlg = False Then
+            If HPTCode.HPTForm.BodySection(BodyIndex).AttachFlg = False Then
                 Exit For
             Else
                 If BodyIndex = 1 Then
@@ -616,56 +616,56 @@ ErrorExit:
                 Else
                     Section = "Body" & BodyIndex
                 End If
-                SetValue(Section, "x", HTPCode.HPTForm.BodySection(BodyIndex).X, Buffer, False)
-                SetValue(Section, "y", HTPCode.HPTForm.BodySection(BodyIndex).Y, Buffer, False)
+                SetValue(Section, "x", HPTCode.HPTForm.BodySection(BodyIndex).X, Buffer, False)
+                SetValue(Section, "y", HPTCode.HPTForm.BodySection(BodyIndex).Y, Buffer, False)
                 If BodyIndex = 1 Then
-                    SetValue(Section, "cx", HTPCode.HPTForm.BodySection(BodyIndex).Cx, Buffer, False)
-                    SetValue(Section, "cy", HTPCode.HPTForm.BodySection(BodyIndex).Cy, Buffer, False)
-                    SetValue(Section, "fontname", HTPCode.HPTForm.BodySection(BodyIndex).FontName, Buffer, True)
-                    SetValue(Section, "fontsize", HTPCode.HPTForm.BodySection(BodyIndex).FontSize, Buffer, False)
-                    If HTPCode.HPTForm.BodySection(BodyIndex).PrintStyle = True Then
+                    SetValue(Section, "cx", HPTCode.HPTForm.BodySection(BodyIndex).Cx, Buffer, False)
+                    SetValue(Section, "cy", HPTCode.HPTForm.BodySection(BodyIndex).Cy, Buffer, False)
+                    SetValue(Section, "fontname", HPTCode.HPTForm.BodySection(BodyIndex).FontName, Buffer, True)
+                    SetValue(Section, "fontsize", HPTCode.HPTForm.BodySection(BodyIndex).FontSize, Buffer, False)
+                    If HPTCode.HPTForm.BodySection(BodyIndex).PrintStyle = True Then
                         SetValue(Section, "printstyle", 1, Buffer, False)
                     Else
                         SetValue(Section, "printstyle", 0, Buffer, False)
                     End If
-                    If HTPCode.HPTForm.BodySection(BodyIndex).PrintSymbol = True Then
+                    If HPTCode.HPTForm.BodySection(BodyIndex).PrintSymbol = True Then
                         SetValue(Section, "printsymbol", 1, Buffer, False)
                     Else
                         SetValue(Section, "printsymbol", 0, Buffer, False)
                     End If
-                    If HTPCode.HPTForm.BodySection(BodyIndex).PrintLineno = True Then
+                    If HPTCode.HPTForm.BodySection(BodyIndex).PrintLineno = True Then
                         SetValue(Section, "printlineno", 1, Buffer, False)
                     Else
                         SetValue(Section, "printlineno", 0, Buffer, False)
                     End If
-                    If HTPCode.HPTForm.BodySection(BodyIndex).PrintBackColor = True Then
+                    If HPTCode.HPTForm.BodySection(BodyIndex).PrintBackColor = True Then
                         SetValue(Section, "printbackcolor", 1, Buffer, False)
                     Else
                         SetValue(Section, "printbackcolor", 0, Buffer, False)
                     End If
-                    If HTPCode.HPTForm.BodySection(BodyIndex).PrintFileName = True Then
+                    If HPTCode.HPTForm.BodySection(BodyIndex).PrintFileName = True Then
                         SetValue(Section, "printfilename", 1, Buffer, False)
                     Else
                         SetValue(Section, "printfilename", 0, Buffer, False)
                     End If
-                    If HTPCode.HPTForm.BodySection(BodyIndex).PrintPageNo = True Then
+                    If HPTCode.HPTForm.BodySection(BodyIndex).PrintPageNo = True Then
                         SetValue(Section, "printpageno", 1, Buffer, False)
                     Else
                         SetValue(Section, "printpageno", 0, Buffer, False)
                     End If
-                    SetValue(Section, "LineFeed", HTPCode.HPTForm.BodySection(BodyIndex).LineFeed, Buffer, False)
-                    SetValue(Section, "Column", HTPCode.HPTForm.BodySection(BodyIndex).Column, Buffer, False)
-                    SetValue(Section, "ColumnInterval", HTPCode.HPTForm.BodySection(BodyIndex).ColumnSpan, Buffer, False)
-                    SetValue(Section, "Orikaeshi", HTPCode.HPTForm.BodySection(BodyIndex).OrikaesiMode, Buffer, False)
+                    SetValue(Section, "LineFeed", HPTCode.HPTForm.BodySection(BodyIndex).LineFeed, Buffer, False)
+                    SetValue(Section, "Column", HPTCode.HPTForm.BodySection(BodyIndex).Column, Buffer, False)
+                    SetValue(Section, "ColumnInterval", HPTCode.HPTForm.BodySection(BodyIndex).ColumnSpan, Buffer, False)
+                    SetValue(Section, "Orikaeshi", HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiMode, Buffer, False)
                     ' A span of 20 is written as an empty value. On load an empty value reads like
                     ' a missing key, the default 20 applies, and values under 20 are raised to 20,
                     ' so the round trip keeps 20.
-                    If HTPCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan = 20 Then
+                    If HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan = 20 Then
                         SetValue(Section, "OrikaeshiSpec", "", Buffer, False)
                     Else
-                        SetValue(Section, "OrikaeshiSpec", HTPCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan, Buffer, False)
+                        SetValue(Section, "OrikaeshiSpec", HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan, Buffer, False)
                     End If
-                    SetValue(Section, "Tategaki", HTPCode.HPTForm.BodySection(BodyIndex).Tategaki, Buffer, False)
+                    SetValue(Section, "Tategaki", HPTCode.HPTForm.BodySection(BodyIndex).Tategaki, Buffer, False)
                 End If
             End If
         Next
@@ -676,19 +676,19 @@ ErrorExit:
             ' this class (MoveBox, CheckBoxPoint, and DeleteBoxSection on the saved file) end at
             ' Cx = 0 alone. A box with Cx 0 and a nonzero Cy is therefore saved but not seen by
             ' them.
-            If HTPCode.HPTForm.BoxSection(BoxIndex).Cx = 0 And HTPCode.HPTForm.BoxSection(BoxIndex).Cy = 0 Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).Cx = 0 And HPTCode.HPTForm.BoxSection(BoxIndex).Cy = 0 Then
                 Exit For
             End If
             Section = "Box" & BoxIndex
-            SetValue(Section, "x", HTPCode.HPTForm.BoxSection(BoxIndex).X, Buffer, False)
-            SetValue(Section, "y", HTPCode.HPTForm.BoxSection(BoxIndex).Y, Buffer, False)
-            SetValue(Section, "cx", HTPCode.HPTForm.BoxSection(BoxIndex).Cx, Buffer, False)
-            SetValue(Section, "cy", HTPCode.HPTForm.BoxSection(BoxIndex).Cy, Buffer, False)
+            SetValue(Section, "x", HPTCode.HPTForm.BoxSection(BoxIndex).X, Buffer, False)
+            SetValue(Section, "y", HPTCode.HPTForm.BoxSection(BoxIndex).Y, Buffer, False)
+            SetValue(Section, "cx", HPTCode.HPTForm.BoxSection(BoxIndex).Cx, Buffer, False)
+            SetValue(Section, "cy", HPTCode.HPTForm.BoxSection(BoxIndex).Cy, Buffer, False)
 
             ' 0, 1 and 2 map to left, center and right, and any other value to left. LoadHPT maps
             ' back the same way; valign below follows the same pattern with top, center and
             ' bottom.
-            Select Case HTPCode.HPTForm.BoxSection(BoxIndex).Align
+            Select Case HPTCode.HPTForm.BoxSection(BoxIndex).Align
                 Case 0
                     Wstr = "left"
                 Case 1
@@ -699,7 +699,7 @@ ErrorExit:
                     Wstr = "left"
             End Select
             SetValue(Section, "align", Wstr, Buffer, True)
-            Select Case HTPCode.HPTForm.BoxSection(BoxIndex).Valign
+            Select Case HPTCode.HPTForm.BoxSection(BoxIndex).Valign
                 Case 0
                     Wstr = "top"
                 Case 1
@@ -710,12 +710,12 @@ ErrorExit:
                     Wstr = "top"
             End Select
             SetValue(Section, "valign", Wstr, Buffer, True)
-            If HTPCode.HPTForm.BoxSection(BoxIndex).Multiline = True Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).Multiline = True Then
                 SetValue(Section, "multiline", 1, Buffer, False)
             Else
                 SetValue(Section, "multiline", 0, Buffer, False)
             End If
-            If HTPCode.HPTForm.BoxSection(BoxIndex).Wordbreak = True Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).Wordbreak = True Then
                 SetValue(Section, "wordbreak", 1, Buffer, False)
             Else
                 SetValue(Section, "wordbreak", 0, Buffer, False)
@@ -723,19 +723,19 @@ ErrorExit:
             ' The six keywords are written bare and all other text is quoted. A box whose literal
             ' text equals one of these words is therefore saved exactly like the keyword. Line
             ' breaks become "\n" so the value stays on one line.
-            Select Case HTPCode.HPTForm.BoxSection(BoxIndex).Text
+            Select Case HPTCode.HPTForm.BoxSection(BoxIndex).Text
                 Case "filename", "basename", "directory", "pagenum", "date", "timestamp"
                     '特殊用語
-                    SetValue(Section, "text", ChangeCrLf2(HTPCode.HPTForm.BoxSection(BoxIndex).Text), Buffer, False)
+                    SetValue(Section, "text", ChangeCrLf2(HPTCode.HPTForm.BoxSection(BoxIndex).Text), Buffer, False)
                 Case Else
                     '通常文字
-                    SetValue(Section, "text", ChangeCrLf2(HTPCode.HPTForm.BoxSection(BoxIndex).Text), Buffer, True)
+                    SetValue(Section, "text", ChangeCrLf2(HPTCode.HPTForm.BoxSection(BoxIndex).Text), Buffer, True)
             End Select
-            SetValue(Section, "format", HTPCode.HPTForm.BoxSection(BoxIndex).Format, Buffer, True)
-            SetValue(Section, "fontname", HTPCode.HPTForm.BoxSection(BoxIndex).FontName, Buffer, True)
-            SetValue(Section, "fontsize", HTPCode.HPTForm.BoxSection(BoxIndex).FontSize, Buffer, False)
-            SetValue(Section, "fontcharset", HTPCode.HPTForm.BoxSection(BoxIndex).FontCharSet, Buffer, False)
-            If HTPCode.HPTForm.BoxSection(BoxIndex).FontEx Then
+            SetValue(Section, "format", HPTCode.HPTForm.BoxSection(BoxIndex).Format, Buffer, True)
+            SetValue(Section, "fontname", HPTCode.HPTForm.BoxSection(BoxIndex).FontName, Buffer, True)
+            SetValue(Section, "fontsize", HPTCode.HPTForm.BoxSection(BoxIndex).FontSize, Buffer, False)
+            SetValue(Section, "fontcharset", HPTCode.HPTForm.BoxSection(BoxIndex).FontCharSet, Buffer, False)
+            If HPTCode.HPTForm.BoxSection(BoxIndex).FontEx Then
                 SetValue(Section, "fontex", 1, Buffer, False)
             Else
                 SetValue(Section, "fontex", 0, Buffer, False)
@@ -744,19 +744,19 @@ ErrorExit:
             ' the trailing "+" is removed. With no flags "" is written. LoadHPT splits on "+" and
             ' ignores unknown words, so a new flag name needs both sides.
             Wstr = ""
-            If HTPCode.HPTForm.BoxSection(BoxIndex).FontBold Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).FontBold Then
                 Wstr = Wstr & "bold+"
             End If
-            If HTPCode.HPTForm.BoxSection(BoxIndex).FontItalic Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).FontItalic Then
                 Wstr = Wstr & "italic+"
             End If
-            If HTPCode.HPTForm.BoxSection(BoxIndex).FontUnderline Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).FontUnderline Then
                 Wstr = Wstr & "underline+"
             End If
-            If HTPCode.HPTForm.BoxSection(BoxIndex).FontSuperbold Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).FontSuperbold Then
                 Wstr = Wstr & "superbold+"
             End If
-            If HTPCode.HPTForm.BoxSection(BoxIndex).FontWhiteout Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).FontWhiteout Then
                 Wstr = Wstr & "whiteout+"
             End If
             If Right(Wstr, 1) = "+" Then
@@ -764,16 +764,16 @@ ErrorExit:
             End If
             SetValue(Section, "fontstyle", Wstr, Buffer, True)
             ' BGMode True means transparent. On load, "opaque" and any unknown word read as False.
-            If HTPCode.HPTForm.BoxSection(BoxIndex).BGMode = True Then
+            If HPTCode.HPTForm.BoxSection(BoxIndex).BGMode = True Then
                 Wstr = "transparent"
             Else
                 Wstr = "opaque"
             End If
             SetValue(Section, "bgmode", Wstr, Buffer, False)
-            SetValue(Section, "bgcolor", HTPCode.HPTForm.BoxSection(BoxIndex).BGColor, Buffer, False)
-            SetValue(Section, "frameline", HTPCode.HPTForm.BoxSection(BoxIndex).FrameLine, Buffer, False)
-            SetValue(Section, "framecolor", HTPCode.HPTForm.BoxSection(BoxIndex).FrameColor, Buffer, False)
-            SetValue(Section, "textcolor", HTPCode.HPTForm.BoxSection(BoxIndex).TextColor, Buffer, False)
+            SetValue(Section, "bgcolor", HPTCode.HPTForm.BoxSection(BoxIndex).BGColor, Buffer, False)
+            SetValue(Section, "frameline", HPTCode.HPTForm.BoxSection(BoxIndex).FrameLine, Buffer, False)
+            SetValue(Section, "framecolor", HPTCode.HPTForm.BoxSection(BoxIndex).FrameColor, Buffer, False)
+            SetValue(Section, "textcolor", HPTCode.HPTForm.BoxSection(BoxIndex).TextColor, Buffer, False)
         Next
         '我に返る
         System.Windows.Forms.Application.DoEvents()
@@ -828,7 +828,7 @@ ErrorExit:
         PageCount = pobjHM.GetPageCount
         ' With PrintPage 0, pintMaxPage follows the total page count; for other PrintPage values
         ' it is left alone here.
-        If HTPCode.HPTForm.DeviceSection.PrintPage = 0 Then
+        If HPTCode.HPTForm.DeviceSection.PrintPage = 0 Then
             pintMaxPage = PageCount
         End If
         '２自治体のチェック
@@ -844,7 +844,7 @@ ErrorExit:
         '   patpageとかページの総数を更新
         ChangeStatusPagePanel()
         '　規定のデバイスにセット
-        Call pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, wintValue)
+        Call pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, wintValue)
         'ページが変わったのでボディラインを消す
         'ラインの再描画
         If pfrmPrevWin.VBarTop.Visible = True Then
@@ -898,13 +898,13 @@ ErrorExit:
             '何箇所ボディがあるか確認
             BoxCnt = 1
             Do
-                If HTPCode.HPTForm.BodySection(BoxCnt).AttachFlg = False Then Exit Do
+                If HPTCode.HPTForm.BodySection(BoxCnt).AttachFlg = False Then Exit Do
                 BoxCnt += 1
             Loop
             TotalCnt = BoxCnt - 1
-            pobjMF.InfoErrorLog("HC:DBS(MI=" & TotalCnt & ":" & HTPCode.HPTForm.BodySection.Length & ")")
+            pobjMF.InfoErrorLog("HC:DBS(MI=" & TotalCnt & ":" & HPTCode.HPTForm.BodySection.Length & ")")
             '   先にクリア
-            With HTPCode.HPTForm.BodySection(BoxIndex)
+            With HPTCode.HPTForm.BodySection(BoxIndex)
                 .X = 0
                 .Y = 0
                 .AttachFlg = False
@@ -919,21 +919,21 @@ ErrorExit:
             For I = 1 To TotalCnt
                 '消すべき箇所はない
                 If BoxIndex <> I Then
-                    HTPCode.HPTForm.BodySection(BoxCnt) = HTPCode.HPTForm.BodySection(I)
+                    HPTCode.HPTForm.BodySection(BoxCnt) = HPTCode.HPTForm.BodySection(I)
                     BoxCnt += 1
                 End If
             Next
             pobjMF.InfoErrorLog("HC:DBS(I=" & TotalCnt & ")")
             '最後のを空欄に 
-            With HTPCode.HPTForm.BodySection(TotalCnt)
+            With HPTCode.HPTForm.BodySection(TotalCnt)
                 .X = 0
                 .Y = 0
                 .AttachFlg = False
             End With
 
-            pobjMF.InfoErrorLog("HC:DBS(BS1=" & HTPCode.HPTForm.BodySection(1).AttachFlg & ")")
-            pobjMF.InfoErrorLog("HC:DBS(BS2=" & HTPCode.HPTForm.BodySection(2).AttachFlg & ")")
-            pobjMF.InfoErrorLog("HC:DBS(BS3=" & HTPCode.HPTForm.BodySection(3).AttachFlg & ")")
+            pobjMF.InfoErrorLog("HC:DBS(BS1=" & HPTCode.HPTForm.BodySection(1).AttachFlg & ")")
+            pobjMF.InfoErrorLog("HC:DBS(BS2=" & HPTCode.HPTForm.BodySection(2).AttachFlg & ")")
+            pobjMF.InfoErrorLog("HC:DBS(BS3=" & HPTCode.HPTForm.BodySection(3).AttachFlg & ")")
             '---------------------------------------------------ボディここまで
         Else
             'パラメーター更新
@@ -953,7 +953,7 @@ ErrorExit:
             TotalCnt = BoxCnt - 1
             TotalCnt = BoxCnt - 1
             '   先にクリア
-            With HTPCode.HPTForm.BoxSection(BoxIndex)
+            With HPTCode.HPTForm.BoxSection(BoxIndex)
                 .Align = 0
                 .BGColor = ""
                 .BGMode = Nothing
@@ -962,7 +962,7 @@ ErrorExit:
                 .FontBold = False
                 .FontCharSet = 128
                 .FontItalic = False
-                .FontName = HTPCode.HPTForm.BodySection(1).FontName
+                .FontName = HPTCode.HPTForm.BodySection(1).FontName
                 .FontSize = 0
                 .FontSuperbold = False
                 .FontUnderline = False
@@ -984,12 +984,12 @@ ErrorExit:
             For I = 1 To TotalCnt
                 '消すべき箇所はない
                 If BoxIndex <> I Then
-                    HTPCode.HPTForm.BoxSection(BoxCnt) = HTPCode.HPTForm.BoxSection(I)
+                    HPTCode.HPTForm.BoxSection(BoxCnt) = HPTCode.HPTForm.BoxSection(I)
                     BoxCnt += 1
                 End If
             Next
             '最後のを空欄に
-            With HTPCode.HPTForm.BoxSection(TotalCnt)
+            With HPTCode.HPTForm.BoxSection(TotalCnt)
                 .Align = 0
                 .BGColor = ""
                 .BGMode = Nothing
@@ -998,7 +998,7 @@ ErrorExit:
                 .FontBold = False
                 .FontCharSet = 128
                 .FontItalic = False
-                .FontName = HTPCode.HPTForm.BodySection(1).FontName
+                .FontName = HPTCode.HPTForm.BodySection(1).FontName
                 .FontSize = 0
                 .FontSuperbold = False
                 .FontUnderline = False
@@ -1067,15 +1067,15 @@ ErrorExit:
                     .VBarBottom.Visible = False
                 End If
                 '    Top
-                .VBarTop.Left = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BodySection(BoxIndex).X - 1), pintPaperDPI) * ViewPar
-                .VBarTop.Top = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BodySection(BoxIndex).Y - 1), pintPaperDPI) * ViewPar
-                .VBarTop.Width = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BodySection(1).Cx + 2), pintPaperDPI) * ViewPar
+                .VBarTop.Left = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BodySection(BoxIndex).X - 1), pintPaperDPI) * ViewPar
+                .VBarTop.Top = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BodySection(BoxIndex).Y - 1), pintPaperDPI) * ViewPar
+                .VBarTop.Width = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BodySection(1).Cx + 2), pintPaperDPI) * ViewPar
                 .VBarTop.Height = 1
 
                 '    Left
                 .VBarLeft.Left = .VBarTop.Left
                 .VBarLeft.Top = .VBarTop.Top
-                .VBarLeft.Height = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BodySection(1).Cy + 2), pintPaperDPI) * ViewPar
+                .VBarLeft.Height = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BodySection(1).Cy + 2), pintPaperDPI) * ViewPar
                 .VBarLeft.Width = 1
 
                 '   Right
@@ -1097,7 +1097,7 @@ ErrorExit:
             End With
         Else
             '    選択がされていない時は退場
-            If HTPCode.HPTForm.BoxSection(BoxIndex).Cx = 0 And HTPCode.HPTForm.BoxSection(BoxIndex).Cy = 0 Then Exit Sub
+            If HPTCode.HPTForm.BoxSection(BoxIndex).Cx = 0 And HPTCode.HPTForm.BoxSection(BoxIndex).Cy = 0 Then Exit Sub
 
             With pfrmPrevWin
                 BackupV = .VBarTop.Visible
@@ -1108,15 +1108,15 @@ ErrorExit:
                     .VBarBottom.Visible = False
                 End If
                 '    Top
-                .VBarTop.Left = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BoxSection(BoxIndex).X - HTPCode.HPTForm.BoxSection(BoxIndex).FrameLine - 1), pintPaperDPI) * ViewPar
-                .VBarTop.Top = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BoxSection(BoxIndex).Y - HTPCode.HPTForm.BoxSection(BoxIndex).FrameLine - 1), pintPaperDPI) * ViewPar
-                .VBarTop.Width = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BoxSection(BoxIndex).Cx + HTPCode.HPTForm.BoxSection(BoxIndex).FrameLine * 2 + 2), pintPaperDPI) * ViewPar
+                .VBarTop.Left = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BoxSection(BoxIndex).X - HPTCode.HPTForm.BoxSection(BoxIndex).FrameLine - 1), pintPaperDPI) * ViewPar
+                .VBarTop.Top = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BoxSection(BoxIndex).Y - HPTCode.HPTForm.BoxSection(BoxIndex).FrameLine - 1), pintPaperDPI) * ViewPar
+                .VBarTop.Width = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BoxSection(BoxIndex).Cx + HPTCode.HPTForm.BoxSection(BoxIndex).FrameLine * 2 + 2), pintPaperDPI) * ViewPar
                 .VBarTop.Height = 1
 
                 '    Left
                 .VBarLeft.Left = .VBarTop.Left
                 .VBarLeft.Top = .VBarTop.Top
-                .VBarLeft.Height = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.BoxSection(BoxIndex).Cy + HTPCode.HPTForm.BoxSection(BoxIndex).FrameLine * 2 + 2), pintPaperDPI) * ViewPar
+                .VBarLeft.Height = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.BoxSection(BoxIndex).Cy + HPTCode.HPTForm.BoxSection(BoxIndex).FrameLine * 2 + 2), pintPaperDPI) * ViewPar
                 .VBarLeft.Width = 1
 
                 '   Right
@@ -1149,14 +1149,14 @@ ErrorExit:
                     Wstr = " Body" & BoxIndex & " "
                 End If
                 '通常
-                With HTPCode.HPTForm.BodySection(BoxIndex)
+                With HPTCode.HPTForm.BodySection(BoxIndex)
                     pfrmPrevWin.StatusBar.Items("SelIndex").Text = Wstr
-                    pfrmPrevWin.StatusBar.Items("MovePoint").Text = "x:" & .X & "mm " & "y:" & .Y & "mm " & "cx:" & HTPCode.HPTForm.BodySection(1).Cx & "mm " & "cy:" & HTPCode.HPTForm.BodySection(1).Cy & "mm "
+                    pfrmPrevWin.StatusBar.Items("MovePoint").Text = "x:" & .X & "mm " & "y:" & .Y & "mm " & "cx:" & HPTCode.HPTForm.BodySection(1).Cx & "mm " & "cy:" & HPTCode.HPTForm.BodySection(1).Cy & "mm "
                 End With
             Else
                 Wstr = " Box" & BoxIndex & " "
                 '通常
-                With HTPCode.HPTForm.BoxSection(BoxIndex)
+                With HPTCode.HPTForm.BoxSection(BoxIndex)
                     pfrmPrevWin.StatusBar.Items("SelIndex").Text = Wstr
                     pfrmPrevWin.StatusBar.Items("MovePoint").Text = "x:" & .X & "mm " & "y:" & .Y & "mm " & "cx:" & .Cx & "mm " & "cy:" & .Cy & "mm "
                 End With
@@ -1300,44 +1300,44 @@ ErrorExit:
         '**** CODE ****
         '   アプリケーション
         'デバイス
-        GetValue("Device", "Printer", "", HTPCode.HPTForm.DeviceSection.Printer, Buffer)
-        GetValue("Device", "PaperSize", "", HTPCode.HPTForm.DeviceSection.PaperSize, Buffer)
-        GetValue("Device", "PaperBin", "", HTPCode.HPTForm.DeviceSection.PaperBin, Buffer)
-        GetValue("Device", "Orientation", 0, HTPCode.HPTForm.DeviceSection.Orientation, Buffer)
-        GetValue("Device", "PrintQuality", 0, HTPCode.HPTForm.DeviceSection.PrintQuality, Buffer)
-        GetValue("Device", "PrintQualityY", 0, HTPCode.HPTForm.DeviceSection.PrintQualityY, Buffer)
-        GetValue("Device", "ColorMode", 0, HTPCode.HPTForm.DeviceSection.ColorMode, Buffer)
+        GetValue("Device", "Printer", "", HPTCode.HPTForm.DeviceSection.Printer, Buffer)
+        GetValue("Device", "PaperSize", "", HPTCode.HPTForm.DeviceSection.PaperSize, Buffer)
+        GetValue("Device", "PaperBin", "", HPTCode.HPTForm.DeviceSection.PaperBin, Buffer)
+        GetValue("Device", "Orientation", 0, HPTCode.HPTForm.DeviceSection.Orientation, Buffer)
+        GetValue("Device", "PrintQuality", 0, HPTCode.HPTForm.DeviceSection.PrintQuality, Buffer)
+        GetValue("Device", "PrintQualityY", 0, HPTCode.HPTForm.DeviceSection.PrintQualityY, Buffer)
+        GetValue("Device", "ColorMode", 0, HPTCode.HPTForm.DeviceSection.ColorMode, Buffer)
         GetValue("Device", "Comment", "", Wstr, Buffer)
         ' Literal "\n" sequences in the stored comment become CRLF again; SaveHPT2 wrote them with
         ' ChangeCrLf2.
-        HTPCode.HPTForm.DeviceSection.Comment = ChangeCrLf(Wstr)
+        HPTCode.HPTForm.DeviceSection.Comment = ChangeCrLf(Wstr)
         GetValue("Device", "PageNoRelative", 0, OPointA, Buffer)
 
         '印刷用ユーザーの特典で変更できる項目
         If OPointA = 1 Then
-            HTPCode.HPTForm.DeviceSection.RealPageFlg = True
+            HPTCode.HPTForm.DeviceSection.RealPageFlg = True
         Else
-            HTPCode.HPTForm.DeviceSection.RealPageFlg = False
+            HPTCode.HPTForm.DeviceSection.RealPageFlg = False
         End If
         ' When pintOwnerApp is 2, relative page numbering is always off, whatever the file holds.
         If pintOwnerApp = 2 Then
-            HTPCode.HPTForm.DeviceSection.RealPageFlg = False
+            HPTCode.HPTForm.DeviceSection.RealPageFlg = False
         End If
 
-        GetValue("Device", "PageOrder", 0, HTPCode.HPTForm.DeviceSection.PageOrder, Buffer)
+        GetValue("Device", "PageOrder", 0, HPTCode.HPTForm.DeviceSection.PageOrder, Buffer)
         GetValue("Device", "ReversePageOrder", 0, OPointA, Buffer)
         If OPointA = 1 Then
-            HTPCode.HPTForm.DeviceSection.ReversePageOrder = True
+            HPTCode.HPTForm.DeviceSection.ReversePageOrder = True
         Else
-            HTPCode.HPTForm.DeviceSection.ReversePageOrder = False
+            HPTCode.HPTForm.DeviceSection.ReversePageOrder = False
         End If
         ' ReverseMarginEvenPage is read, but SaveHPT2 does not write it, so the value is gone from
         ' the file after the next save.
         GetValue("Device", "ReverseMarginEvenPage", 0, OPointA, Buffer)
         If OPointA = 1 Then
-            HTPCode.HPTForm.DeviceSection.ReverseMarginEvenPage = True
+            HPTCode.HPTForm.DeviceSection.ReverseMarginEvenPage = True
         Else
-            HTPCode.HPTForm.DeviceSection.ReverseMarginEvenPage = False
+            HPTCode.HPTForm.DeviceSection.ReverseMarginEvenPage = False
         End If
         '↑不要
 
@@ -1346,32 +1346,32 @@ ErrorExit:
         ' DevMode entries are read only when DevMode0 exists, then in order until the first empty
         ' one.
         If Wstr <> "" Then
-            For PageSP = 0 To UBound(HTPCode.HPTForm.DeviceSection.DevMode) - 1
+            For PageSP = 0 To UBound(HPTCode.HPTForm.DeviceSection.DevMode) - 1
                 GetValue("Device", "DevMode" & PageSP, "", Wstr, Buffer)
                 If Wstr = "" Then
                     Exit For
                 End If
-                HTPCode.HPTForm.DeviceSection.DevMode(PageSP) = Wstr
+                HPTCode.HPTForm.DeviceSection.DevMode(PageSP) = Wstr
             Next
 
 
         End If
-        GetValue("Device", "PrintMode", 0, HTPCode.HPTForm.DeviceSection.PrintMode, Buffer)
-        GetValue("Device", "OpenMode", 0, HTPCode.HPTForm.DeviceSection.OpenMode, Buffer)
+        GetValue("Device", "PrintMode", 0, HPTCode.HPTForm.DeviceSection.PrintMode, Buffer)
+        GetValue("Device", "OpenMode", 0, HPTCode.HPTForm.DeviceSection.OpenMode, Buffer)
         GetValue("Device", "Cover", 0, OPointA, Buffer)
         If OPointA = 1 Then
-            HTPCode.HPTForm.DeviceSection.Cover = True
+            HPTCode.HPTForm.DeviceSection.Cover = True
         Else
-            HTPCode.HPTForm.DeviceSection.Cover = False
+            HPTCode.HPTForm.DeviceSection.Cover = False
         End If
         ' The page range to print comes from the per-user registry, not from the template. A
         ' StartPage of 0 becomes 1, and an EndPage of 0 is widened to the last page further down.
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
         pobjMF.RegSeciton = "Software\Evdeza\Valtebex\Conf"
-        HTPCode.HPTForm.DeviceSection.PrintPage = pobjMF.RegistoryGet("PrintPage", 0)
-        HTPCode.HPTForm.DeviceSection.StartPage = pobjMF.RegistoryGet("StartPage", 0)
-        If HTPCode.HPTForm.DeviceSection.StartPage = 0 Then HTPCode.HPTForm.DeviceSection.StartPage = 1
-        HTPCode.HPTForm.DeviceSection.EndPage = pobjMF.RegistoryGet("EndPage", 0)
+        HPTCode.HPTForm.DeviceSection.PrintPage = pobjMF.RegistoryGet("PrintPage", 0)
+        HPTCode.HPTForm.DeviceSection.StartPage = pobjMF.RegistoryGet("StartPage", 0)
+        If HPTCode.HPTForm.DeviceSection.StartPage = 0 Then HPTCode.HPTForm.DeviceSection.StartPage = 1
+        HPTCode.HPTForm.DeviceSection.EndPage = pobjMF.RegistoryGet("EndPage", 0)
         '   デバイスコンテキストの作成
         If pbolDebugFlg = True Then
             ' In debug mode the printer handle comes from GetPrinterHDC(""); otherwise it comes
@@ -1386,46 +1386,46 @@ ErrorExit:
         ' device pixels. MM values are millimetres from PixelToMill with the device's LPX or LPY.
         ' T values are the same millimetres converted back to pixels at pintPaperDPI for the
         ' preview.
-        If OPointA <> HTPCode.HPTForm.DeviceSection.PrinterDC Then
+        If OPointA <> HPTCode.HPTForm.DeviceSection.PrinterDC Then
             '使用プリンターが違ったら初期化
-            HTPCode.HPTForm.DeviceSection.PrinterDC = OPointA
+            HPTCode.HPTForm.DeviceSection.PrinterDC = OPointA
             '   LPキャパの取得
-            HTPCode.HPTForm.DeviceSection.LPX = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, LOGPIXELSX)
-            HTPCode.HPTForm.DeviceSection.LPY = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, LOGPIXELSY)
+            HPTCode.HPTForm.DeviceSection.LPX = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, LOGPIXELSX)
+            HPTCode.HPTForm.DeviceSection.LPY = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, LOGPIXELSY)
             '   デバイスコンテキストの用紙のサイズの計算（ミリ間隔）
-            HTPCode.HPTForm.DeviceSection.PaperHeightP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALHEIGHT)
-            HTPCode.HPTForm.DeviceSection.PaperWidthP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALWIDTH)
-            HTPCode.HPTForm.DeviceSection.PaperHeightMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.PaperHeightP, HTPCode.HPTForm.DeviceSection.LPY)
-            HTPCode.HPTForm.DeviceSection.PaperWidthMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.PaperWidthP, HTPCode.HPTForm.DeviceSection.LPX)
-            HTPCode.HPTForm.DeviceSection.PaperHeightT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.PaperHeightMM), pintPaperDPI)
-            HTPCode.HPTForm.DeviceSection.PaperWidthT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.PaperWidthMM), pintPaperDPI)
+            HPTCode.HPTForm.DeviceSection.PaperHeightP = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, PHYSICALHEIGHT)
+            HPTCode.HPTForm.DeviceSection.PaperWidthP = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, PHYSICALWIDTH)
+            HPTCode.HPTForm.DeviceSection.PaperHeightMM = pobjMF.PixelToMill(HPTCode.HPTForm.DeviceSection.PaperHeightP, HPTCode.HPTForm.DeviceSection.LPY)
+            HPTCode.HPTForm.DeviceSection.PaperWidthMM = pobjMF.PixelToMill(HPTCode.HPTForm.DeviceSection.PaperWidthP, HPTCode.HPTForm.DeviceSection.LPX)
+            HPTCode.HPTForm.DeviceSection.PaperHeightT = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.DeviceSection.PaperHeightMM), pintPaperDPI)
+            HPTCode.HPTForm.DeviceSection.PaperWidthT = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.DeviceSection.PaperWidthMM), pintPaperDPI)
 
             '   デバイスコンテキストの最小マージンを設定
             ' Pixel座標
-            HTPCode.HPTForm.DeviceSection.MinMarginLeftP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALOFFSETX)
-            HTPCode.HPTForm.DeviceSection.MinMarginTopP = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, PHYSICALOFFSETY)
+            HPTCode.HPTForm.DeviceSection.MinMarginLeftP = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, PHYSICALOFFSETX)
+            HPTCode.HPTForm.DeviceSection.MinMarginTopP = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, PHYSICALOFFSETY)
             ' The right and bottom margins are what is left of the paper after the left or top
             ' offset and the extent from HORZRES and VERTRES. A width of 4960 px with an offset of 100
             ' and an extent of 4760 leaves 100 px on the right.
-            HTPCode.HPTForm.DeviceSection.MinMarginRightP = HTPCode.HPTForm.DeviceSection.PaperWidthP - (HTPCode.HPTForm.DeviceSection.MinMarginLeftP + GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, HORZRES))
-            HTPCode.HPTForm.DeviceSection.MinMarginBottomP = HTPCode.HPTForm.DeviceSection.PaperHeightP - (HTPCode.HPTForm.DeviceSection.MinMarginTopP + GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, VERTRES))
+            HPTCode.HPTForm.DeviceSection.MinMarginRightP = HPTCode.HPTForm.DeviceSection.PaperWidthP - (HPTCode.HPTForm.DeviceSection.MinMarginLeftP + GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, HORZRES))
+            HPTCode.HPTForm.DeviceSection.MinMarginBottomP = HPTCode.HPTForm.DeviceSection.PaperHeightP - (HPTCode.HPTForm.DeviceSection.MinMarginTopP + GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, VERTRES))
             '　　　ミリ座標
-            HTPCode.HPTForm.DeviceSection.MinMarginLeftMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.MinMarginLeftP, HTPCode.HPTForm.DeviceSection.LPX)
-            HTPCode.HPTForm.DeviceSection.MinMarginRightMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.MinMarginRightP, HTPCode.HPTForm.DeviceSection.LPX)
-            HTPCode.HPTForm.DeviceSection.MinMarginTopMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.MinMarginTopP, HTPCode.HPTForm.DeviceSection.LPY)
-            HTPCode.HPTForm.DeviceSection.MinMarginBottomMM = pobjMF.PixelToMill(HTPCode.HPTForm.DeviceSection.MinMarginBottomP, HTPCode.HPTForm.DeviceSection.LPY)
-            HTPCode.HPTForm.DeviceSection.MinMarginLeftT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.MinMarginLeftMM), pintPaperDPI)
-            HTPCode.HPTForm.DeviceSection.MinMarginRightT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.MinMarginRightMM), pintPaperDPI)
-            HTPCode.HPTForm.DeviceSection.MinMarginTopT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.MinMarginTopMM), pintPaperDPI)
-            HTPCode.HPTForm.DeviceSection.MinMarginBottomT = pobjMF.MillToPixel(CSng(HTPCode.HPTForm.DeviceSection.MinMarginBottomMM), pintPaperDPI)
+            HPTCode.HPTForm.DeviceSection.MinMarginLeftMM = pobjMF.PixelToMill(HPTCode.HPTForm.DeviceSection.MinMarginLeftP, HPTCode.HPTForm.DeviceSection.LPX)
+            HPTCode.HPTForm.DeviceSection.MinMarginRightMM = pobjMF.PixelToMill(HPTCode.HPTForm.DeviceSection.MinMarginRightP, HPTCode.HPTForm.DeviceSection.LPX)
+            HPTCode.HPTForm.DeviceSection.MinMarginTopMM = pobjMF.PixelToMill(HPTCode.HPTForm.DeviceSection.MinMarginTopP, HPTCode.HPTForm.DeviceSection.LPY)
+            HPTCode.HPTForm.DeviceSection.MinMarginBottomMM = pobjMF.PixelToMill(HPTCode.HPTForm.DeviceSection.MinMarginBottomP, HPTCode.HPTForm.DeviceSection.LPY)
+            HPTCode.HPTForm.DeviceSection.MinMarginLeftT = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.DeviceSection.MinMarginLeftMM), pintPaperDPI)
+            HPTCode.HPTForm.DeviceSection.MinMarginRightT = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.DeviceSection.MinMarginRightMM), pintPaperDPI)
+            HPTCode.HPTForm.DeviceSection.MinMarginTopT = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.DeviceSection.MinMarginTopMM), pintPaperDPI)
+            HPTCode.HPTForm.DeviceSection.MinMarginBottomT = pobjMF.MillToPixel(CSng(HPTCode.HPTForm.DeviceSection.MinMarginBottomMM), pintPaperDPI)
             '   デバイスコンテキストより、現在のプリンター情報を取得する
-            OPointA = GetDeviceCaps(HTPCode.HPTForm.DeviceSection.PrinterDC, BITSPIXEL)
+            OPointA = GetDeviceCaps(HPTCode.HPTForm.DeviceSection.PrinterDC, BITSPIXEL)
             If OPointA = 1 Then
                 '白黒
-                HTPCode.HPTForm.DeviceSection.IsColorPrint = False
+                HPTCode.HPTForm.DeviceSection.IsColorPrint = False
             Else
                 'カラー
-                HTPCode.HPTForm.DeviceSection.IsColorPrint = True
+                HPTCode.HPTForm.DeviceSection.IsColorPrint = True
             End If
         End If
 
@@ -1438,56 +1438,56 @@ ErrorExit:
             If Boxindex = 1 Then
                 Section = "Body"
                 '[Body]  セクションは存在するから存在する
-                GetValue(Section, "x", 0, HTPCode.HPTForm.BodySection(Boxindex).X, Buffer)
-                GetValue(Section, "y", 0, HTPCode.HPTForm.BodySection(Boxindex).Y, Buffer)
-                GetValue(Section, "cx", 0, HTPCode.HPTForm.BodySection(Boxindex).Cx, Buffer)
-                GetValue(Section, "cy", 0, HTPCode.HPTForm.BodySection(Boxindex).Cy, Buffer)
-                GetValue(Section, "fontname", "", HTPCode.HPTForm.BodySection(Boxindex).FontName, Buffer)
-                GetValue(Section, "fontsize", 0, HTPCode.HPTForm.BodySection(Boxindex).FontSize, Buffer)
+                GetValue(Section, "x", 0, HPTCode.HPTForm.BodySection(Boxindex).X, Buffer)
+                GetValue(Section, "y", 0, HPTCode.HPTForm.BodySection(Boxindex).Y, Buffer)
+                GetValue(Section, "cx", 0, HPTCode.HPTForm.BodySection(Boxindex).Cx, Buffer)
+                GetValue(Section, "cy", 0, HPTCode.HPTForm.BodySection(Boxindex).Cy, Buffer)
+                GetValue(Section, "fontname", "", HPTCode.HPTForm.BodySection(Boxindex).FontName, Buffer)
+                GetValue(Section, "fontsize", 0, HPTCode.HPTForm.BodySection(Boxindex).FontSize, Buffer)
                 GetValue(Section, "printstyle", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintStyle = False
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintStyle = False
                 Else
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintStyle = True
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintStyle = True
                 End If
                 ' These two are read straight into their Boolean fields, so "1" and "True" both
                 ' read as True and "0" as False.
-                GetValue(Section, "printsymbol", False, HTPCode.HPTForm.BodySection(Boxindex).PrintSymbol, Buffer)
-                GetValue(Section, "printlineno", False, HTPCode.HPTForm.BodySection(Boxindex).PrintLineno, Buffer)
+                GetValue(Section, "printsymbol", False, HPTCode.HPTForm.BodySection(Boxindex).PrintSymbol, Buffer)
+                GetValue(Section, "printlineno", False, HPTCode.HPTForm.BodySection(Boxindex).PrintLineno, Buffer)
                 GetValue(Section, "printbackcolor", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintBackColor = False
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintBackColor = False
                 Else
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintBackColor = True
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintBackColor = True
                 End If
                 GetValue(Section, "printfilename", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintFileName = False
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintFileName = False
                 Else
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintFileName = True
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintFileName = True
                 End If
                 GetValue(Section, "printpageno", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintPageNo = False
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintPageNo = False
                 Else
-                    HTPCode.HPTForm.BodySection(Boxindex).PrintPageNo = True
+                    HPTCode.HPTForm.BodySection(Boxindex).PrintPageNo = True
                 End If
                 '従みのがない場合ないけど
-                GetValue(Section, "LineFeed", 0, HTPCode.HPTForm.BodySection(Boxindex).LineFeed, Buffer)
-                GetValue(Section, "Column", 1, HTPCode.HPTForm.BodySection(Boxindex).Column, Buffer)
+                GetValue(Section, "LineFeed", 0, HPTCode.HPTForm.BodySection(Boxindex).LineFeed, Buffer)
+                GetValue(Section, "Column", 1, HPTCode.HPTForm.BodySection(Boxindex).Column, Buffer)
                 ' A Column outside 1..4 falls back to 1.
-                If HTPCode.HPTForm.BodySection(Boxindex).Column < 1 Then HTPCode.HPTForm.BodySection(Boxindex).Column = 1
-                If HTPCode.HPTForm.BodySection(Boxindex).Column > COLS_MAXCOLS Then HTPCode.HPTForm.BodySection(Boxindex).Column = 1
-                GetValue(Section, "ColumnInterval", 10, HTPCode.HPTForm.BodySection(Boxindex).ColumnSpan, Buffer)
-                GetValue(Section, "Orikaeshi", 0, HTPCode.HPTForm.BodySection(Boxindex).OrikaesiMode, Buffer)
-                GetValue(Section, "OrikaeshiSpec", 20, HTPCode.HPTForm.BodySection(Boxindex).OrikaesiSpan, Buffer)
+                If HPTCode.HPTForm.BodySection(Boxindex).Column < 1 Then HPTCode.HPTForm.BodySection(Boxindex).Column = 1
+                If HPTCode.HPTForm.BodySection(Boxindex).Column > COLS_MAXCOLS Then HPTCode.HPTForm.BodySection(Boxindex).Column = 1
+                GetValue(Section, "ColumnInterval", 10, HPTCode.HPTForm.BodySection(Boxindex).ColumnSpan, Buffer)
+                GetValue(Section, "Orikaeshi", 0, HPTCode.HPTForm.BodySection(Boxindex).OrikaesiMode, Buffer)
+                GetValue(Section, "OrikaeshiSpec", 20, HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan, Buffer)
                 ' An OrikaesiSpan below 20 becomes 20, and one above 1000 becomes 80.
-                If HTPCode.HPTForm.BodySection(Boxindex).OrikaesiSpan < 20 Then HTPCode.HPTForm.BodySection(Boxindex).OrikaesiSpan = 20
-                If HTPCode.HPTForm.BodySection(Boxindex).OrikaesiSpan > 1000 Then HTPCode.HPTForm.BodySection(Boxindex).OrikaesiSpan = 80
-                GetValue(Section, "Tategaki", 0, HTPCode.HPTForm.BodySection(Boxindex).Tategaki, Buffer)
+                If HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan < 20 Then HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan = 20
+                If HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan > 1000 Then HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan = 80
+                GetValue(Section, "Tategaki", 0, HPTCode.HPTForm.BodySection(Boxindex).Tategaki, Buffer)
 
                 '存在するフラグ
-                HTPCode.HPTForm.BodySection(Boxindex).AttachFlg = True
+                HPTCode.HPTForm.BodySection(Boxindex).AttachFlg = True
             Else
                 Section = "Body" & Boxindex
                 ' Body2 to Body40 are found by searching the text held in the current undo slot
@@ -1496,11 +1496,11 @@ ErrorExit:
                 ' slot is left as it was. Detection stops at the first missing number, so with a
                 ' gap (Body2 missing, Body3 present) all later bodies stay detached.
                 If InStr(1, parrHPTBuffer(ActiveBufferIndex), Section, CompareMethod.Text) Then
-                    GetValue(Section, "x", 0, HTPCode.HPTForm.BodySection(Boxindex).X, Buffer)
-                    GetValue(Section, "y", 0, HTPCode.HPTForm.BodySection(Boxindex).Y, Buffer)
-                    HTPCode.HPTForm.BodySection(Boxindex).AttachFlg = True
+                    GetValue(Section, "x", 0, HPTCode.HPTForm.BodySection(Boxindex).X, Buffer)
+                    GetValue(Section, "y", 0, HPTCode.HPTForm.BodySection(Boxindex).Y, Buffer)
+                    HPTCode.HPTForm.BodySection(Boxindex).AttachFlg = True
                 Else
-                    HTPCode.HPTForm.BodySection(Boxindex).AttachFlg = False
+                    HPTCode.HPTForm.BodySection(Boxindex).AttachFlg = False
                     Exit For
 
                 End If
@@ -1537,63 +1537,63 @@ ErrorExit:
                     ' Keys match case-insensitively; unknown keys are ignored.
                     Select Case LCase(LArray(0))
                         Case "x"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).X = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).X = CutQuote(LArray(1))
                             ' Positions are pushed inside the printer's minimum margins at load.
                             ' With MinMarginLeftMM = 4.2, a box saved at x=3 loads at x=4.2, and
                             ' the next save writes 4.2. The margins come from the device block
                             ' above, so that block must run before the boxes are parsed.
-                            If HTPCode.HPTForm.BoxSection(FONTIndex).X < HTPCode.HPTForm.DeviceSection.MinMarginLeftMM Then HTPCode.HPTForm.BoxSection(FONTIndex).X = HTPCode.HPTForm.DeviceSection.MinMarginLeftMM
+                            If HPTCode.HPTForm.BoxSection(FONTIndex).X < HPTCode.HPTForm.DeviceSection.MinMarginLeftMM Then HPTCode.HPTForm.BoxSection(FONTIndex).X = HPTCode.HPTForm.DeviceSection.MinMarginLeftMM
                         Case "y"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Y = CutQuote(LArray(1))
-                            If HTPCode.HPTForm.BoxSection(FONTIndex).Y < HTPCode.HPTForm.DeviceSection.MinMarginTopMM Then HTPCode.HPTForm.BoxSection(FONTIndex).Y = HTPCode.HPTForm.DeviceSection.MinMarginTopMM
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Y = CutQuote(LArray(1))
+                            If HPTCode.HPTForm.BoxSection(FONTIndex).Y < HPTCode.HPTForm.DeviceSection.MinMarginTopMM Then HPTCode.HPTForm.BoxSection(FONTIndex).Y = HPTCode.HPTForm.DeviceSection.MinMarginTopMM
                         Case "cx"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Cx = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Cx = CutQuote(LArray(1))
                         Case "cy"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Cy = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Cy = CutQuote(LArray(1))
                         Case "align"
                             Select Case LCase(CutQuote(LArray(1)))
                                 Case "left"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Align = 0
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 0
                                 Case "center"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Align = 1
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 1
                                 Case "right"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Align = 2
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 2
                                 Case Else
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Align = 0
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 0
                             End Select
                         Case "valign"
                             Select Case LCase(CutQuote(LArray(1)))
                                 Case "top"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Valign = 0
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 0
                                 Case "center"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Valign = 1
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 1
                                 Case "bottom"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Valign = 2
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 2
                                 Case Else
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).Valign = 0
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 0
                             End Select
                         Case "multiline"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Multiline = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Multiline = CutQuote(LArray(1))
                         Case "wordbreak"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Wordbreak = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Wordbreak = CutQuote(LArray(1))
                         Case "text"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Text = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Text = CutQuote(LArray(1))
                         Case "format"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).Format = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).Format = CutQuote(LArray(1))
                         Case "fontname"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontName = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontName = CutQuote(LArray(1))
                         Case "fontsize"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontSize = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontSize = CutQuote(LArray(1))
                         Case "fontcharset"
                             ' A blank charset becomes 128. Any other value goes through Val, so
                             ' non-numeric text gives 0.
                             If Trim(LArray(1)) = "" Then
-                                HTPCode.HPTForm.BoxSection(FONTIndex).FontCharSet = 128
+                                HPTCode.HPTForm.BoxSection(FONTIndex).FontCharSet = 128
                             Else
-                                HTPCode.HPTForm.BoxSection(FONTIndex).FontCharSet = Val(CutQuote(LArray(1)))
+                                HPTCode.HPTForm.BoxSection(FONTIndex).FontCharSet = Val(CutQuote(LArray(1)))
                             End If
                         Case "fontex"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontEx = Val(CutQuote(LArray(1))) <> 0
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontEx = Val(CutQuote(LArray(1))) <> 0
                         Case "fontstyle"
                             ' The raw value is split before quotes are removed, so quote
                             ' characters stay on the outer pieces; each piece goes through Trim
@@ -1602,24 +1602,24 @@ ErrorExit:
                             ' to it.
                             FontArray = Split(LArray(1), "+")
                             QuoteSP = UBound(FontArray)
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontBold = False
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontItalic = False
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontUnderline = False
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontSuperbold = False
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FontWhiteout = False
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontBold = False
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontItalic = False
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontUnderline = False
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontSuperbold = False
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FontWhiteout = False
                             If QuoteSP <> -1 Then
                                 For k = 0 To UBound(FontArray)
                                     Select Case LCase(Trim(CutQuote(FontArray(k))))
                                         Case "bold"
-                                            HTPCode.HPTForm.BoxSection(FONTIndex).FontBold = True
+                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontBold = True
                                         Case "italic"
-                                            HTPCode.HPTForm.BoxSection(FONTIndex).FontItalic = True
+                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontItalic = True
                                         Case "underline"
-                                            HTPCode.HPTForm.BoxSection(FONTIndex).FontUnderline = True
+                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontUnderline = True
                                         Case "superbold"
-                                            HTPCode.HPTForm.BoxSection(FONTIndex).FontSuperbold = True
+                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontSuperbold = True
                                         Case "whiteout"
-                                            HTPCode.HPTForm.BoxSection(FONTIndex).FontWhiteout = True
+                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontWhiteout = True
                                     End Select
                                 Next
                             End If
@@ -1627,21 +1627,21 @@ ErrorExit:
                         Case "bgmode"
                             Select Case LCase(CutQuote(LArray(1)))
                                 Case "opaque"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).BGMode = False
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).BGMode = False
                                 Case "transparent"
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).BGMode = True
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).BGMode = True
                                 Case Else
-                                    HTPCode.HPTForm.BoxSection(FONTIndex).BGMode = False
+                                    HPTCode.HPTForm.BoxSection(FONTIndex).BGMode = False
                             End Select
                         Case "bgcolor"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).BGColor = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).BGColor = CutQuote(LArray(1))
                         Case "frameline"
                             'ミリ指定１＝ミリ指定であり、小数点２位の単位をもつ
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FrameLine = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FrameLine = CutQuote(LArray(1))
                         Case "framecolor"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).FrameColor = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).FrameColor = CutQuote(LArray(1))
                         Case "textcolor"
-                            HTPCode.HPTForm.BoxSection(FONTIndex).TextColor = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(FONTIndex).TextColor = CutQuote(LArray(1))
 
                     End Select
                     Erase LArray
@@ -1653,38 +1653,38 @@ ErrorExit:
         ' device block above, so this must run after it.
         pobjMF.InfoErrorLog("HPTCLS:LHPT(CHECK1)")
         '   滅密関数にHPT形式かテキスト形式化をセット SimpleModeのフラグをセット   
-        pobjHMAPI.IniformDPIX = HTPCode.HPTForm.DeviceSection.LPX
-        pobjHMAPI.IniformDPIY = HTPCode.HPTForm.DeviceSection.LPY
-        pobjHMAPI.PrintWidth = HTPCode.HPTForm.DeviceSection.PaperWidthP
-        pobjHMAPI.PrintHeight = HTPCode.HPTForm.DeviceSection.PaperHeightP
+        pobjHMAPI.IniformDPIX = HPTCode.HPTForm.DeviceSection.LPX
+        pobjHMAPI.IniformDPIY = HPTCode.HPTForm.DeviceSection.LPY
+        pobjHMAPI.PrintWidth = HPTCode.HPTForm.DeviceSection.PaperWidthP
+        pobjHMAPI.PrintHeight = HPTCode.HPTForm.DeviceSection.PaperHeightP
         pobjMF.InfoErrorLog("HPTCLS:LHPT(CHECK2)")
 
         '   開始ページが総数よりおおきかったらスタートページに
         PageCount = pobjHM.GetPageCount
         ' With 10 pages, StartPage 12 and EndPage 0 become 1 and 10. StartPage 3 with EndPage 2
         ' becomes 3 to 10.
-        If HTPCode.HPTForm.DeviceSection.StartPage > PageCount Then
-            HTPCode.HPTForm.DeviceSection.StartPage = 1
+        If HPTCode.HPTForm.DeviceSection.StartPage > PageCount Then
+            HPTCode.HPTForm.DeviceSection.StartPage = 1
         End If
         '   最終ページが総数よりおおきかったら総数に合わせる
-        If HTPCode.HPTForm.DeviceSection.EndPage = 0 Or HTPCode.HPTForm.DeviceSection.EndPage > PageCount Or HTPCode.HPTForm.DeviceSection.StartPage > HTPCode.HPTForm.DeviceSection.EndPage Then
-            HTPCode.HPTForm.DeviceSection.EndPage = PageCount
+        If HPTCode.HPTForm.DeviceSection.EndPage = 0 Or HPTCode.HPTForm.DeviceSection.EndPage > PageCount Or HPTCode.HPTForm.DeviceSection.StartPage > HPTCode.HPTForm.DeviceSection.EndPage Then
+            HPTCode.HPTForm.DeviceSection.EndPage = PageCount
         End If
-        HTPCode.HPTForm.DeviceSection.OffsetPageIndex = 0
-        HTPCode.HPTForm.DeviceSection.RealTotalPage = 0
+        HPTCode.HPTForm.DeviceSection.OffsetPageIndex = 0
+        HPTCode.HPTForm.DeviceSection.RealTotalPage = 0
         ' Relative numbering applies only with RealPageFlg set and PrintPage 2. StartPage 3 and
         ' EndPage 7 give OffsetPageIndex 2 and RealTotalPage 5. Otherwise both stay 0.
-        If HTPCode.HPTForm.DeviceSection.RealPageFlg = True And HTPCode.HPTForm.DeviceSection.PrintPage = 2 Then
+        If HPTCode.HPTForm.DeviceSection.RealPageFlg = True And HPTCode.HPTForm.DeviceSection.PrintPage = 2 Then
             '印字ページ数の補正を行う
 
             '   計測ページをずらすためのオフセット
-            HTPCode.HPTForm.DeviceSection.OffsetPageIndex = HTPCode.HPTForm.DeviceSection.StartPage - 1
+            HPTCode.HPTForm.DeviceSection.OffsetPageIndex = HPTCode.HPTForm.DeviceSection.StartPage - 1
             '   全体のページ数を減らすための項
-            HTPCode.HPTForm.DeviceSection.RealTotalPage = HTPCode.HPTForm.DeviceSection.EndPage - HTPCode.HPTForm.DeviceSection.StartPage + 1
+            HPTCode.HPTForm.DeviceSection.RealTotalPage = HPTCode.HPTForm.DeviceSection.EndPage - HPTCode.HPTForm.DeviceSection.StartPage + 1
         End If
         '　規定のデバイス名
 
-        pobjPRINTER.SetPrinterObject(HTPCode.HPTForm.DeviceSection.Printer)   '印刷デバイスセット
+        pobjPRINTER.SetPrinterObject(HPTCode.HPTForm.DeviceSection.Printer)   '印刷デバイスセット
         '    OK
         Exit Sub
 ErrorExit:
@@ -1936,43 +1936,43 @@ ErrorExit:
         ' arrays must have at least those bounds.
         Dim I As Integer
 
-        HTPCode.HPTForm.DeviceSection.Initialize()
-        HTPCode.HPTForm.Initialize()
+        HPTCode.HPTForm.DeviceSection.Initialize()
+        HPTCode.HPTForm.Initialize()
         '   デバイス
-        HTPCode.HPTForm.DeviceSection.Printer = ""
-        HTPCode.HPTForm.DeviceSection.PaperSize = ""                   'プリンターの用紙タイプ
-        HTPCode.HPTForm.DeviceSection.PaperBin = "" 'プリンターのひっぱりだし位置
-        HTPCode.HPTForm.DeviceSection.Orientation = 0                  '用紙の向き
-        HTPCode.HPTForm.DeviceSection.PrintQuality = 0                     'ブリンター解像度X
-        HTPCode.HPTForm.DeviceSection.PrintQualityY = 0  'ブリンター解像度Y
-        HTPCode.HPTForm.DeviceSection.ColorMode = 0                             'プリンタールカラーか白黒か
-        HTPCode.HPTForm.DeviceSection.LineFeed = 0
-        HTPCode.HPTForm.DeviceSection.Comment = ""
+        HPTCode.HPTForm.DeviceSection.Printer = ""
+        HPTCode.HPTForm.DeviceSection.PaperSize = ""                   'プリンターの用紙タイプ
+        HPTCode.HPTForm.DeviceSection.PaperBin = "" 'プリンターのひっぱりだし位置
+        HPTCode.HPTForm.DeviceSection.Orientation = 0                  '用紙の向き
+        HPTCode.HPTForm.DeviceSection.PrintQuality = 0                     'ブリンター解像度X
+        HPTCode.HPTForm.DeviceSection.PrintQualityY = 0  'ブリンター解像度Y
+        HPTCode.HPTForm.DeviceSection.ColorMode = 0                             'プリンタールカラーか白黒か
+        HPTCode.HPTForm.DeviceSection.LineFeed = 0
+        HPTCode.HPTForm.DeviceSection.Comment = ""
         '印刷制御
-        HTPCode.HPTForm.DeviceSection.PrintPage = 0
-        HTPCode.HPTForm.DeviceSection.StartPage = 0
-        HTPCode.HPTForm.DeviceSection.EndPage = 0
-        HTPCode.HPTForm.DeviceSection.RealPageFlg = False
-        HTPCode.HPTForm.DeviceSection.RealTotalPage = 0
-        HTPCode.HPTForm.DeviceSection.OffsetPageIndex = 0
-        HTPCode.HPTForm.DeviceSection.PageOrder = 0
-        HTPCode.HPTForm.DeviceSection.ReversePageOrder = False
-        For I = 0 To UBound(HTPCode.HPTForm.DeviceSection.DevMode) - 1
-            HTPCode.HPTForm.DeviceSection.DevMode(I) = ""
+        HPTCode.HPTForm.DeviceSection.PrintPage = 0
+        HPTCode.HPTForm.DeviceSection.StartPage = 0
+        HPTCode.HPTForm.DeviceSection.EndPage = 0
+        HPTCode.HPTForm.DeviceSection.RealPageFlg = False
+        HPTCode.HPTForm.DeviceSection.RealTotalPage = 0
+        HPTCode.HPTForm.DeviceSection.OffsetPageIndex = 0
+        HPTCode.HPTForm.DeviceSection.PageOrder = 0
+        HPTCode.HPTForm.DeviceSection.ReversePageOrder = False
+        For I = 0 To UBound(HPTCode.HPTForm.DeviceSection.DevMode) - 1
+            HPTCode.HPTForm.DeviceSection.DevMode(I) = ""
         Next
 
-        HTPCode.HPTForm.DeviceSection.PrintMode = 0
-        HTPCode.HPTForm.DeviceSection.OpenMode = 0
-        HTPCode.HPTForm.DeviceSection.Cover = False
+        HPTCode.HPTForm.DeviceSection.PrintMode = 0
+        HPTCode.HPTForm.DeviceSection.OpenMode = 0
+        HPTCode.HPTForm.DeviceSection.Cover = False
 
         '   ボディ
         For I = 0 To MAX_BODYCOUNT
-            With HTPCode.HPTForm.BodySection(I)
+            With HPTCode.HPTForm.BodySection(I)
                 .X = 0 : .Y = 0 : .Cx = Nothing : .Cy = Nothing
                 ' Every body takes FontName and FontSize from BodySection(1) as it stands after
                 ' Initialize. Body 1 assigns its own values back to itself, so its font carries
                 ' over into the cleared model and into every box below.
-                .FontName = HTPCode.HPTForm.BodySection(1).FontName : .FontSize = HTPCode.HPTForm.BodySection(1).FontSize
+                .FontName = HPTCode.HPTForm.BodySection(1).FontName : .FontSize = HPTCode.HPTForm.BodySection(1).FontSize
                 .PrintStyle = False : .PrintBackColor = False : .PrintSymbol = False : .PrintLineno = False : .PrintFileName = False : .PrintPageNo = False
                 .LineFeed = 0 : .Column = 1 : .ColumnSpan = 0 : .OrikaesiMode = 0 : .OrikaesiSpan = 20
                 .AttachFlg = False
@@ -1982,10 +1982,10 @@ ErrorExit:
 
         '   ボックス
         For I = 0 To MAX_BOXCOUNT
-            With HTPCode.HPTForm.BoxSection(I)
+            With HPTCode.HPTForm.BoxSection(I)
                 .Align = Nothing : .BGColor = "" : .BGMode = Nothing
                 .Cx = Nothing : .Cy = Nothing : .FontBold = Nothing : .FontCharSet = 128 : .FontItalic = Nothing
-                .FontName = HTPCode.HPTForm.BodySection(1).FontName : .FontSize = 0 : .FontSuperbold = Nothing
+                .FontName = HPTCode.HPTForm.BodySection(1).FontName : .FontSize = 0 : .FontSuperbold = Nothing
                 .FontUnderline = Nothing : .FontWhiteout = Nothing : .Format = "" : .FrameColor = ""
                 .FrameLine = 0 : .Multiline = Nothing : .Text = "" : .Valign = Nothing
                 .Wordbreak = Nothing : .X = Nothing : .Y = Nothing

@@ -73,7 +73,7 @@ Partial Public Class PrevWin
                 MainCode.pobjHPT.LoadHPT(MainCode.pobjHM.PrintTemplate, HPTCls.HPTREADMODE.UNDO)
                 ' The page comes from the TB_PAGENO text, so that text must hold a number CInt can
                 ' convert.
-                MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, CInt(ToolBar.Items("TB_PAGENO").Text))         '用紙の再設定を行う
+                MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, CInt(ToolBar.Items("TB_PAGENO").Text))         '用紙の再設定を行う
 
                 'Monodialogの表示上の問題
                 If (Me.VBarTop.Visible = True) Then
@@ -118,7 +118,7 @@ Partial Public Class PrevWin
             Case "TB_REDO"       'やり直し…一回の元に戻す操作を再実行( Y キー)
                 'Monodialogの現状をやり直し
                 MainCode.pobjHPT.LoadHPT(MainCode.pobjHM.PrintTemplate, HPTCls.HPTREADMODE.REDO)
-                MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, CInt(ToolBar.Items("TB_PAGENO").Text))         '用紙の再設定を行う
+                MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, CInt(ToolBar.Items("TB_PAGENO").Text))         '用紙の再設定を行う
 
                 'Monodialogの表示上の問題
                 If (Me.VBarTop.Visible = True) Then
@@ -166,7 +166,7 @@ Partial Public Class PrevWin
                 If MainCode.pintAPage > MainCode.pintMinPage Then
                     MainCode.pintAPage = MainCode.pintAPage - 1
                     ToolBar.Items("TB_PAGENO").Text = CStr(MainCode.pintAPage)
-                    MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
+                    MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
                     Me.Paper.Refresh()
                 End If
                 ' At the first page, previous and first-page are disabled. Next and last stay on
@@ -187,7 +187,7 @@ Partial Public Class PrevWin
                 If MainCode.pintAPage < MainCode.pintMaxPage Then
                     MainCode.pintAPage = MainCode.pintAPage + 1
                     ToolBar.Items("TB_PAGENO").Text = CStr(MainCode.pintAPage)
-                    MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
+                    MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
                     Me.Paper.Refresh()
                 End If
                 ' Mirror of the first-page rule: at the last page, next and last-page are
@@ -208,7 +208,7 @@ Partial Public Class PrevWin
                 If MainCode.pintAPage > MainCode.pintMinPage Then
                     MainCode.pintAPage = MainCode.pintMinPage
                     ToolBar.Items("TB_PAGENO").Text = CStr(MainCode.pintAPage)
-                    MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
+                    MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
                     Me.Paper.Refresh()
                 End If
                 If MainCode.pintAPage <= MainCode.pintMinPage Then
@@ -227,7 +227,7 @@ Partial Public Class PrevWin
                 If MainCode.pintAPage < MainCode.pintMaxPage Then
                     MainCode.pintAPage = MainCode.pintMaxPage
                     ToolBar.Items("TB_PAGENO").Text = CStr(MainCode.pintAPage)
-                    MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
+                    MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, MainCode.pintAPage)
                     Me.Paper.Refresh()
                 End If
                 If MainCode.pintAPage >= MainCode.pintMaxPage Then
@@ -279,7 +279,7 @@ Partial Public Class PrevWin
                 ' Box slots 1 to 100 are scanned, and a zero width marks a free slot. The new box
                 ' gets Cx = 30 below, so its slot no longer counts as free.
                 Do
-                    If (HTPCode.HPTForm.BoxSection(mint_InsertPos).Cx = 0) Then                         '一番最初に見つかったデータの部分に追加する
+                    If (HPTCode.HPTForm.BoxSection(mint_InsertPos).Cx = 0) Then                         '一番最初に見つかったデータの部分に追加する
                         Exit Do
                     End If
                     mint_InsertPos = mint_InsertPos + 1
@@ -290,7 +290,7 @@ Partial Public Class PrevWin
                 ' Body slots 1 to 40 are scanned, and AttachFlg = False marks a free slot. It is
                 ' set to True below.
                 Do
-                    If (HTPCode.HPTForm.BodySection(mint_InsertPos).AttachFlg = False) Then             '一番最初に見つかったデータの部分に追加する
+                    If (HPTCode.HPTForm.BodySection(mint_InsertPos).AttachFlg = False) Then             '一番最初に見つかったデータの部分に追加する
                         Exit Do
                     End If
                     mint_InsertPos = mint_InsertPos + 1
@@ -310,15 +310,15 @@ Partial Public Class PrevWin
             ' converted to mm and added to the minimum margin, so the new box lands at the visible
             ' left edge.
             If Me.Paper.Left < 0 Then
-                msng_GotoX = HTPCode.HPTForm.DeviceSection.MinMarginLeftMM + MainCode.pobjMF.PixelToMill(0 - Me.Paper.Left, MainCode.pintPaperDPI) '移動する距離x
+                msng_GotoX = HPTCode.HPTForm.DeviceSection.MinMarginLeftMM + MainCode.pobjMF.PixelToMill(0 - Me.Paper.Left, MainCode.pintPaperDPI) '移動する距離x
             Else
-                msng_GotoX = HTPCode.HPTForm.DeviceSection.MinMarginLeftMM
+                msng_GotoX = HPTCode.HPTForm.DeviceSection.MinMarginLeftMM
             End If
 
             If Me.Paper.Top < 0 Then
-                msng_GotoY = HTPCode.HPTForm.DeviceSection.MinMarginTopMM + MainCode.pobjMF.PixelToMill(0 - Me.Paper.Top, MainCode.pintPaperDPI) '移動する距離y
+                msng_GotoY = HPTCode.HPTForm.DeviceSection.MinMarginTopMM + MainCode.pobjMF.PixelToMill(0 - Me.Paper.Top, MainCode.pintPaperDPI) '移動する距離y
             Else
-                msng_GotoY = HTPCode.HPTForm.DeviceSection.MinMarginTopMM
+                msng_GotoY = HPTCode.HPTForm.DeviceSection.MinMarginTopMM
             End If
         Else
             ' CPointX and CPointY are zoomed screen pixels, and dividing by ViewPar gives unzoomed
@@ -326,16 +326,16 @@ Partial Public Class PrevWin
             ' result is then clamped to the minimum margins.
             msng_GotoX = MainCode.pobjMF.PixelToMill(CInt(CPointX * (1 / MainCode.ViewPar)), MainCode.pintPaperDPI) '移動する距離x
             msng_GotoY = MainCode.pobjMF.PixelToMill(CInt(CPointY * (1 / MainCode.ViewPar)), MainCode.pintPaperDPI) '移動する距離y
-            If msng_GotoX < HTPCode.HPTForm.DeviceSection.MinMarginLeftMM Then
-                msng_GotoX = HTPCode.HPTForm.DeviceSection.MinMarginLeftMM
+            If msng_GotoX < HPTCode.HPTForm.DeviceSection.MinMarginLeftMM Then
+                msng_GotoX = HPTCode.HPTForm.DeviceSection.MinMarginLeftMM
             End If
-            If msng_GotoY < HTPCode.HPTForm.DeviceSection.MinMarginTopMM Then
-                msng_GotoY = HTPCode.HPTForm.DeviceSection.MinMarginTopMM
+            If msng_GotoY < HPTCode.HPTForm.DeviceSection.MinMarginTopMM Then
+                msng_GotoY = HPTCode.HPTForm.DeviceSection.MinMarginTopMM
             End If
         End If
 
         If (FindFlg = True) Then '本文枠なら
-            With HTPCode.HPTForm.BodySection(mint_InsertPos)
+            With HPTCode.HPTForm.BodySection(mint_InsertPos)
                 .X = msng_GotoX
                 .Y = msng_GotoY
                 .AttachFlg = True
@@ -343,7 +343,7 @@ Partial Public Class PrevWin
             MainCode.pobjHPT.ActiveBodyIndex = mint_InsertPos
             MainCode.pobjHPT.ActiveBoxIndex = -1
         Else    '本文枠でなければ
-            With HTPCode.HPTForm.BoxSection(mint_InsertPos)
+            With HPTCode.HPTForm.BoxSection(mint_InsertPos)
                 .X = msng_GotoX
                 .Y = msng_GotoY
                 ' A nonzero Cx is what marks this slot as used for the next search.
@@ -497,7 +497,7 @@ Err_mBoxAdd_Click:
                     .SelectionStart = 0
                     .SelectionLength = Len(.Text)
                     ' Reads the already clamped text, so the page drawn matches pintAPage.
-                    MainCode.pobjPRINTER.CreatePaper(HTPCode.HPTForm.DeviceSection.PaperWidthMM, HTPCode.HPTForm.DeviceSection.PaperHeightMM, CInt(.Text))         '用紙の再設定を行う
+                    MainCode.pobjPRINTER.CreatePaper(HPTCode.HPTForm.DeviceSection.PaperWidthMM, HPTCode.HPTForm.DeviceSection.PaperHeightMM, CInt(.Text))         '用紙の再設定を行う
                     Paper.Refresh()
                 End With
             Case Else

@@ -101,7 +101,7 @@ Public Class JobTests
                               body.ColSpan.Value = 40
                               HostRun.Raise(body.ColSpan, "OnValidating", New ComponentModel.CancelEventArgs)
                           End Sub)
-        Assert.InRange(mobjRun.Read(body, Function() (HTPCode.HPTForm.DeviceSection.PaperWidthMM - body.SizeOpt2.Value - body.SizeOpt3.Value - 3 * body.ColSpan.Value) / 4), 20, 21)
+        Assert.InRange(mobjRun.Read(body, Function() (HPTCode.HPTForm.DeviceSection.PaperWidthMM - body.SizeOpt2.Value - body.SizeOpt3.Value - 3 * body.ColSpan.Value) / 4), 20, 21)
         mobjRun.Click(body, "CancelKey")
         mobjRun.Idle()
         mobjRun.Tool(f, "TB_PROP")

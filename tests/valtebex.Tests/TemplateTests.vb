@@ -12,7 +12,7 @@ Public Class TemplateTests
     Private Declare Function DestroyWindow Lib "user32" (ByVal hwnd As Integer) As Integer
 
     Private Shared Function Snapshot() As String
-        Dim form As valtebex.HTPCode.HIDEMARU_PRINT_TAMPLATE = valtebex.HTPCode.HPTForm
+        Dim form As valtebex.HPTCode.HIDEMARU_PRINT_TAMPLATE = valtebex.HPTCode.HPTForm
         Dim items As New List(Of Object) From {form.DeviceSection}
         items.AddRange(form.BodySection.Cast(Of Object))
         items.AddRange(form.BoxSection.Cast(Of Object))
@@ -28,7 +28,7 @@ Public Class TemplateTests
         Dim hpt As New valtebex.HPTCls
         hpt.MakeSampleHPT400()
         hpt.LoadHPT(dir & "\サンプル（袋綴じ印刷縦書き用）.hpt")
-        valtebex.HTPCode.HPTForm.BoxSection(1).Text = "a=b"   ' a value holding "="
+        valtebex.HPTCode.HPTForm.BoxSection(1).Text = "a=b"   ' a value holding "="
         Dim loaded As String = Snapshot()
         Assert.Contains("FontName=ＭＳ Ｐゴシック", loaded)
         hpt.SaveHPT2("写し")

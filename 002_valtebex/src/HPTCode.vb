@@ -9,7 +9,7 @@ Imports VBRUN = Microsoft.VisualBasic.Compatibility.VB6
 ''' copies its scalar fields but shares its arrays. Scalar changes made on a copy never reach
 ''' HPTForm. Its arrays stay Nothing until Initialize runs on the field itself.
 ''' </summary>
-Module HTPCode
+Module HPTCode
     '************************************************************************************
     '* PROJECT         : Candy
     '* MODULE NAME     : MainModule
