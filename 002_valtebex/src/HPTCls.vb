@@ -1223,7 +1223,7 @@ ErrorExit:
         Dim PageCount As Short
 
         Dim Section As String   'セクション
-        Dim Boxindex As Integer
+        Dim BodyIndex As Integer
         Dim Buffer As String
 
         '  **** CODE ****
@@ -1434,73 +1434,73 @@ ErrorExit:
         Section = ""
         ' Body 1 is always marked attached, even when the file has no [Body] section; its keys
         ' then take the defaults below.
-        For Boxindex = 1 To MAX_BODYCOUNT
-            If Boxindex = 1 Then
+        For BodyIndex = 1 To MAX_BODYCOUNT
+            If BodyIndex = 1 Then
                 Section = "Body"
                 '[Body]  セクションは存在するから存在する
-                GetValue(Section, "x", 0, HPTCode.HPTForm.BodySection(Boxindex).X, Buffer)
-                GetValue(Section, "y", 0, HPTCode.HPTForm.BodySection(Boxindex).Y, Buffer)
-                GetValue(Section, "cx", 0, HPTCode.HPTForm.BodySection(Boxindex).Cx, Buffer)
-                GetValue(Section, "cy", 0, HPTCode.HPTForm.BodySection(Boxindex).Cy, Buffer)
-                GetValue(Section, "fontname", "", HPTCode.HPTForm.BodySection(Boxindex).FontName, Buffer)
-                GetValue(Section, "fontsize", 0, HPTCode.HPTForm.BodySection(Boxindex).FontSize, Buffer)
+                GetValue(Section, "x", 0, HPTCode.HPTForm.BodySection(BodyIndex).X, Buffer)
+                GetValue(Section, "y", 0, HPTCode.HPTForm.BodySection(BodyIndex).Y, Buffer)
+                GetValue(Section, "cx", 0, HPTCode.HPTForm.BodySection(BodyIndex).Cx, Buffer)
+                GetValue(Section, "cy", 0, HPTCode.HPTForm.BodySection(BodyIndex).Cy, Buffer)
+                GetValue(Section, "fontname", "", HPTCode.HPTForm.BodySection(BodyIndex).FontName, Buffer)
+                GetValue(Section, "fontsize", 0, HPTCode.HPTForm.BodySection(BodyIndex).FontSize, Buffer)
                 GetValue(Section, "printstyle", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintStyle = False
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintStyle = False
                 Else
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintStyle = True
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintStyle = True
                 End If
                 ' These two are read straight into their Boolean fields, so "1" and "True" both
                 ' read as True and "0" as False.
-                GetValue(Section, "printsymbol", False, HPTCode.HPTForm.BodySection(Boxindex).PrintSymbol, Buffer)
-                GetValue(Section, "printlineno", False, HPTCode.HPTForm.BodySection(Boxindex).PrintLineno, Buffer)
+                GetValue(Section, "printsymbol", False, HPTCode.HPTForm.BodySection(BodyIndex).PrintSymbol, Buffer)
+                GetValue(Section, "printlineno", False, HPTCode.HPTForm.BodySection(BodyIndex).PrintLineno, Buffer)
                 GetValue(Section, "printbackcolor", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintBackColor = False
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintBackColor = False
                 Else
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintBackColor = True
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintBackColor = True
                 End If
                 GetValue(Section, "printfilename", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintFileName = False
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintFileName = False
                 Else
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintFileName = True
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintFileName = True
                 End If
                 GetValue(Section, "printpageno", 0, OPointA, Buffer)
                 If OPointA = 0 Then
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintPageNo = False
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintPageNo = False
                 Else
-                    HPTCode.HPTForm.BodySection(Boxindex).PrintPageNo = True
+                    HPTCode.HPTForm.BodySection(BodyIndex).PrintPageNo = True
                 End If
                 '従みのがない場合ないけど
-                GetValue(Section, "LineFeed", 0, HPTCode.HPTForm.BodySection(Boxindex).LineFeed, Buffer)
-                GetValue(Section, "Column", 1, HPTCode.HPTForm.BodySection(Boxindex).Column, Buffer)
+                GetValue(Section, "LineFeed", 0, HPTCode.HPTForm.BodySection(BodyIndex).LineFeed, Buffer)
+                GetValue(Section, "Column", 1, HPTCode.HPTForm.BodySection(BodyIndex).Column, Buffer)
                 ' A Column outside 1..4 falls back to 1.
-                If HPTCode.HPTForm.BodySection(Boxindex).Column < 1 Then HPTCode.HPTForm.BodySection(Boxindex).Column = 1
-                If HPTCode.HPTForm.BodySection(Boxindex).Column > COLS_MAXCOLS Then HPTCode.HPTForm.BodySection(Boxindex).Column = 1
-                GetValue(Section, "ColumnInterval", 10, HPTCode.HPTForm.BodySection(Boxindex).ColumnSpan, Buffer)
-                GetValue(Section, "Orikaeshi", 0, HPTCode.HPTForm.BodySection(Boxindex).OrikaesiMode, Buffer)
-                GetValue(Section, "OrikaeshiSpec", 20, HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan, Buffer)
+                If HPTCode.HPTForm.BodySection(BodyIndex).Column < 1 Then HPTCode.HPTForm.BodySection(BodyIndex).Column = 1
+                If HPTCode.HPTForm.BodySection(BodyIndex).Column > COLS_MAXCOLS Then HPTCode.HPTForm.BodySection(BodyIndex).Column = 1
+                GetValue(Section, "ColumnInterval", 10, HPTCode.HPTForm.BodySection(BodyIndex).ColumnSpan, Buffer)
+                GetValue(Section, "Orikaeshi", 0, HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiMode, Buffer)
+                GetValue(Section, "OrikaeshiSpec", 20, HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan, Buffer)
                 ' An OrikaesiSpan below 20 becomes 20, and one above 1000 becomes 80.
-                If HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan < 20 Then HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan = 20
-                If HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan > 1000 Then HPTCode.HPTForm.BodySection(Boxindex).OrikaesiSpan = 80
-                GetValue(Section, "Tategaki", 0, HPTCode.HPTForm.BodySection(Boxindex).Tategaki, Buffer)
+                If HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan < 20 Then HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan = 20
+                If HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan > 1000 Then HPTCode.HPTForm.BodySection(BodyIndex).OrikaesiSpan = 80
+                GetValue(Section, "Tategaki", 0, HPTCode.HPTForm.BodySection(BodyIndex).Tategaki, Buffer)
 
                 '存在するフラグ
-                HPTCode.HPTForm.BodySection(Boxindex).AttachFlg = True
+                HPTCode.HPTForm.BodySection(BodyIndex).AttachFlg = True
             Else
-                Section = "Body" & Boxindex
+                Section = "Body" & BodyIndex
                 ' Body2 to Body40 are found by searching the text held in the current undo slot
                 ' for the section name, case-insensitively, not the file passed in. For ORIGINAL,
                 ' UNDO, REDO and NEWREAD that slot holds the same text as the file. With NONE the
                 ' slot is left as it was. Detection stops at the first missing number, so with a
                 ' gap (Body2 missing, Body3 present) all later bodies stay detached.
                 If InStr(1, parrHPTBuffer(ActiveBufferIndex), Section, CompareMethod.Text) Then
-                    GetValue(Section, "x", 0, HPTCode.HPTForm.BodySection(Boxindex).X, Buffer)
-                    GetValue(Section, "y", 0, HPTCode.HPTForm.BodySection(Boxindex).Y, Buffer)
-                    HPTCode.HPTForm.BodySection(Boxindex).AttachFlg = True
+                    GetValue(Section, "x", 0, HPTCode.HPTForm.BodySection(BodyIndex).X, Buffer)
+                    GetValue(Section, "y", 0, HPTCode.HPTForm.BodySection(BodyIndex).Y, Buffer)
+                    HPTCode.HPTForm.BodySection(BodyIndex).AttachFlg = True
                 Else
-                    HPTCode.HPTForm.BodySection(Boxindex).AttachFlg = False
+                    HPTCode.HPTForm.BodySection(BodyIndex).AttachFlg = False
                     Exit For
 
                 End If
