@@ -1217,7 +1217,7 @@ ErrorExit:
         Dim Flg As Boolean
         Dim OPointA As Integer
         Dim SP As Short
-        Dim FONTIndex As Short
+        Dim BoxIndex As Short
         Dim k As Integer
         Dim PageSP As Short
         Dim PageCount As Short
@@ -1526,9 +1526,9 @@ ErrorExit:
                     ' The index comes from the header text: "[Box12]" gives "12]" after Mid(…, 5),
                     ' and 12 once the last character is dropped. It must lie in 0..100 to fit
                     ' BoxSection. If CShort fails, the error handler resumes on the next line and
-                    ' FONTIndex keeps the previous number, so that section's keys overwrite the
+                    ' BoxIndex keeps the previous number, so that section's keys overwrite the
                     ' previous box.
-                    FONTIndex = CShort(Left(Wstr, Len(Wstr) - 1))
+                    BoxIndex = CShort(Left(Wstr, Len(Wstr) - 1))
                 ElseIf Flg = True Then
                     ' The line is split at its first "=" only, so a value may itself contain "=". A
                     ' non-blank line with no "=" has no LArray(1); the error handler skips that
@@ -1537,63 +1537,63 @@ ErrorExit:
                     ' Keys match case-insensitively; unknown keys are ignored.
                     Select Case LCase(LArray(0))
                         Case "x"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).X = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).X = CutQuote(LArray(1))
                             ' Positions are pushed inside the printer's minimum margins at load.
                             ' With MinMarginLeftMM = 4.2, a box saved at x=3 loads at x=4.2, and
                             ' the next save writes 4.2. The margins come from the device block
                             ' above, so that block must run before the boxes are parsed.
-                            If HPTCode.HPTForm.BoxSection(FONTIndex).X < HPTCode.HPTForm.DeviceSection.MinMarginLeftMM Then HPTCode.HPTForm.BoxSection(FONTIndex).X = HPTCode.HPTForm.DeviceSection.MinMarginLeftMM
+                            If HPTCode.HPTForm.BoxSection(BoxIndex).X < HPTCode.HPTForm.DeviceSection.MinMarginLeftMM Then HPTCode.HPTForm.BoxSection(BoxIndex).X = HPTCode.HPTForm.DeviceSection.MinMarginLeftMM
                         Case "y"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Y = CutQuote(LArray(1))
-                            If HPTCode.HPTForm.BoxSection(FONTIndex).Y < HPTCode.HPTForm.DeviceSection.MinMarginTopMM Then HPTCode.HPTForm.BoxSection(FONTIndex).Y = HPTCode.HPTForm.DeviceSection.MinMarginTopMM
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Y = CutQuote(LArray(1))
+                            If HPTCode.HPTForm.BoxSection(BoxIndex).Y < HPTCode.HPTForm.DeviceSection.MinMarginTopMM Then HPTCode.HPTForm.BoxSection(BoxIndex).Y = HPTCode.HPTForm.DeviceSection.MinMarginTopMM
                         Case "cx"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Cx = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Cx = CutQuote(LArray(1))
                         Case "cy"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Cy = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Cy = CutQuote(LArray(1))
                         Case "align"
                             Select Case LCase(CutQuote(LArray(1)))
                                 Case "left"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 0
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Align = 0
                                 Case "center"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 1
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Align = 1
                                 Case "right"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 2
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Align = 2
                                 Case Else
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Align = 0
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Align = 0
                             End Select
                         Case "valign"
                             Select Case LCase(CutQuote(LArray(1)))
                                 Case "top"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 0
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Valign = 0
                                 Case "center"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 1
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Valign = 1
                                 Case "bottom"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 2
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Valign = 2
                                 Case Else
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).Valign = 0
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).Valign = 0
                             End Select
                         Case "multiline"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Multiline = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Multiline = CutQuote(LArray(1))
                         Case "wordbreak"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Wordbreak = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Wordbreak = CutQuote(LArray(1))
                         Case "text"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Text = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Text = CutQuote(LArray(1))
                         Case "format"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).Format = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).Format = CutQuote(LArray(1))
                         Case "fontname"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontName = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontName = CutQuote(LArray(1))
                         Case "fontsize"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontSize = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontSize = CutQuote(LArray(1))
                         Case "fontcharset"
                             ' A blank charset becomes 128. Any other value goes through Val, so
                             ' non-numeric text gives 0.
                             If Trim(LArray(1)) = "" Then
-                                HPTCode.HPTForm.BoxSection(FONTIndex).FontCharSet = 128
+                                HPTCode.HPTForm.BoxSection(BoxIndex).FontCharSet = 128
                             Else
-                                HPTCode.HPTForm.BoxSection(FONTIndex).FontCharSet = Val(CutQuote(LArray(1)))
+                                HPTCode.HPTForm.BoxSection(BoxIndex).FontCharSet = Val(CutQuote(LArray(1)))
                             End If
                         Case "fontex"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontEx = Val(CutQuote(LArray(1))) <> 0
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontEx = Val(CutQuote(LArray(1))) <> 0
                         Case "fontstyle"
                             ' The raw value is split before quotes are removed, so quote
                             ' characters stay on the outer pieces; each piece goes through Trim
@@ -1602,24 +1602,24 @@ ErrorExit:
                             ' to it.
                             FontArray = Split(LArray(1), "+")
                             QuoteSP = UBound(FontArray)
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontBold = False
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontItalic = False
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontUnderline = False
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontSuperbold = False
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FontWhiteout = False
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontBold = False
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontItalic = False
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontUnderline = False
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontSuperbold = False
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FontWhiteout = False
                             If QuoteSP <> -1 Then
                                 For k = 0 To UBound(FontArray)
                                     Select Case LCase(Trim(CutQuote(FontArray(k))))
                                         Case "bold"
-                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontBold = True
+                                            HPTCode.HPTForm.BoxSection(BoxIndex).FontBold = True
                                         Case "italic"
-                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontItalic = True
+                                            HPTCode.HPTForm.BoxSection(BoxIndex).FontItalic = True
                                         Case "underline"
-                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontUnderline = True
+                                            HPTCode.HPTForm.BoxSection(BoxIndex).FontUnderline = True
                                         Case "superbold"
-                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontSuperbold = True
+                                            HPTCode.HPTForm.BoxSection(BoxIndex).FontSuperbold = True
                                         Case "whiteout"
-                                            HPTCode.HPTForm.BoxSection(FONTIndex).FontWhiteout = True
+                                            HPTCode.HPTForm.BoxSection(BoxIndex).FontWhiteout = True
                                     End Select
                                 Next
                             End If
@@ -1627,21 +1627,21 @@ ErrorExit:
                         Case "bgmode"
                             Select Case LCase(CutQuote(LArray(1)))
                                 Case "opaque"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).BGMode = False
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).BGMode = False
                                 Case "transparent"
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).BGMode = True
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).BGMode = True
                                 Case Else
-                                    HPTCode.HPTForm.BoxSection(FONTIndex).BGMode = False
+                                    HPTCode.HPTForm.BoxSection(BoxIndex).BGMode = False
                             End Select
                         Case "bgcolor"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).BGColor = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).BGColor = CutQuote(LArray(1))
                         Case "frameline"
                             'ミリ指定１＝ミリ指定であり、小数点２位の単位をもつ
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FrameLine = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FrameLine = CutQuote(LArray(1))
                         Case "framecolor"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).FrameColor = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).FrameColor = CutQuote(LArray(1))
                         Case "textcolor"
-                            HPTCode.HPTForm.BoxSection(FONTIndex).TextColor = CutQuote(LArray(1))
+                            HPTCode.HPTForm.BoxSection(BoxIndex).TextColor = CutQuote(LArray(1))
 
                     End Select
                     Erase LArray
