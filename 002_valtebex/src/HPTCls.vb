@@ -1219,7 +1219,7 @@ ErrorExit:
         Dim SP As Short
         Dim BoxIndex As Short
         Dim k As Integer
-        Dim PageSP As Short
+        Dim DevModeIndex As Short
         Dim PageCount As Short
 
         Dim Section As String   'セクション
@@ -1346,12 +1346,12 @@ ErrorExit:
         ' DevMode entries are read only when DevMode0 exists, then in order until the first empty
         ' one.
         If Wstr <> "" Then
-            For PageSP = 0 To UBound(HPTCode.HPTForm.DeviceSection.DevMode) - 1
-                GetValue("Device", "DevMode" & PageSP, "", Wstr, Buffer)
+            For DevModeIndex = 0 To UBound(HPTCode.HPTForm.DeviceSection.DevMode) - 1
+                GetValue("Device", "DevMode" & DevModeIndex, "", Wstr, Buffer)
                 If Wstr = "" Then
                     Exit For
                 End If
-                HPTCode.HPTForm.DeviceSection.DevMode(PageSP) = Wstr
+                HPTCode.HPTForm.DeviceSection.DevMode(DevModeIndex) = Wstr
             Next
 
 
