@@ -372,18 +372,18 @@ ErrorExit:
         Dim intBoxCnt As Integer '整数カウンタ
         Dim intBoxLast As Short '整数カウンタ
         Dim Y As Integer '整数カウンタ
-        Dim clsTempBody(MAX_BOXCOUNT) As HPTCode.HPT_BOX
+        Dim clsTempBox(MAX_BOXCOUNT) As HPTCode.HPT_BOX
         intBoxLast = 0
 
         '  **** CODE ****
         intBoxCnt = 1
-        ' The list is copied first, and every slot below is filled from clsTempBody, never from
+        ' The list is copied first, and every slot below is filled from clsTempBox, never from
         ' BoxSection. Each slot then gets its entry from the original order even after earlier
-        ' slots have been reassigned. clsTempBody covers indices 0..100, the same range ClearHPT
+        ' slots have been reassigned. clsTempBox covers indices 0..100, the same range ClearHPT
         ' clears.
         Do
             If HPTCode.HPTForm.BoxSection(intBoxCnt).Cx = 0 Then Exit Do
-            clsTempBody(intBoxCnt) = HPTCode.HPTForm.BoxSection(intBoxCnt)
+            clsTempBox(intBoxCnt) = HPTCode.HPTForm.BoxSection(intBoxCnt)
             intBoxCnt += 1
         Loop
         intBoxLast = intBoxCnt - 1
@@ -391,22 +391,22 @@ ErrorExit:
             Case MBMP.Top
                 For intBoxCnt = 1 To intBoxLast
                     If intBoxCnt = 1 Then
-                        HPTCode.HPTForm.BoxSection(1) = clsTempBody(BoxIndex)
+                        HPTCode.HPTForm.BoxSection(1) = clsTempBox(BoxIndex)
                     ElseIf intBoxCnt <= BoxIndex Then
-                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt - 1)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(intBoxCnt - 1)
                     Else
-                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(intBoxCnt)
                     End If
                 Next
                 Y = 1
             Case MBMP.Bottom
                 For intBoxCnt = 1 To intBoxLast
                     If intBoxCnt < BoxIndex Then
-                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(intBoxCnt)
                     ElseIf intBoxCnt = intBoxLast Then
-                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(BoxIndex)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(BoxIndex)
                     Else
-                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBody(intBoxCnt + 1)
+                        HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(intBoxCnt + 1)
                     End If
                 Next
                 Y = intBoxLast
