@@ -371,7 +371,7 @@ ErrorExit:
         ' list ends at the first Cx = 0, and BoxIndex must lie within it.
         Dim intBoxCnt As Integer '整数カウンタ
         Dim intBoxLast As Short '整数カウンタ
-        Dim Y As Integer '整数カウンタ
+        Dim intNewIndex As Integer '整数カウンタ
         Dim clsTempBox(MAX_BOXCOUNT) As HPTCode.HPT_BOX
         intBoxLast = 0
 
@@ -398,7 +398,7 @@ ErrorExit:
                         HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(intBoxCnt)
                     End If
                 Next
-                Y = 1
+                intNewIndex = 1
             Case MBMP.Bottom
                 For intBoxCnt = 1 To intBoxLast
                     If intBoxCnt < BoxIndex Then
@@ -409,10 +409,10 @@ ErrorExit:
                         HPTCode.HPTForm.BoxSection(intBoxCnt) = clsTempBox(intBoxCnt + 1)
                     End If
                 Next
-                Y = intBoxLast
+                intNewIndex = intBoxLast
         End Select
         '  **** CODE ****
-        MoveBox = Y
+        MoveBox = intNewIndex
 
     End Function
 
