@@ -180,20 +180,15 @@ ErrorHandle1:
         Dim hDC As Double
         Dim Counter As Integer
         Dim CancelReturn As Integer
-        Dim D1 As Integer
-        Dim D2 As Integer
         Dim D3 As Integer
         Dim D4 As Integer
         Dim D5 As Integer
         Dim D6 As Integer
-        Dim D7 As Integer
         Dim D8 As Integer
-        Dim D9 As Integer
         Dim redr As RECT
         Dim ProcName As String
 
         Dim mode As Integer
-        Dim redd As Boolean
 
         Dim rptno As Integer
         Dim HPTSpecial As Boolean
@@ -208,16 +203,11 @@ ErrorHandle1:
         pstrErrorMessage = ""
 
         mode = HPTForm.DeviceSection.PrinterDC
-        D1 = HPTForm.DeviceSection.LPX
-        D2 = HPTForm.DeviceSection.LPY
 
         D3 = HPTForm.DeviceSection.PaperHeightP
         D4 = HPTForm.DeviceSection.PaperWidthP
         D5 = Height
         D6 = Width
-        D7 = HPTForm.DeviceSection.OffsetPageIndex
-        redd = HPTForm.DeviceSection.RealPageFlg
-        D9 = HPTForm.DeviceSection.RealTotalPage
         With redr
             .Left = 0
             .Top = 0
