@@ -182,8 +182,6 @@ ErrorHandle1:
         Dim CancelReturn As Integer
         Dim D3 As Integer
         Dim D4 As Integer
-        Dim D5 As Integer
-        Dim D6 As Integer
         Dim D8 As Integer
         Dim redr As RECT
         Dim ProcName As String
@@ -206,14 +204,12 @@ ErrorHandle1:
 
         D3 = HPTForm.DeviceSection.PaperHeightP
         D4 = HPTForm.DeviceSection.PaperWidthP
-        D5 = Height
-        D6 = Width
         With redr
             .Left = 0
             .Top = 0
             ' CreateEnhMetaFile takes its frame in 0.01 mm units, so a 210 mm width becomes 21000.
-            .Right = D6 * 100
-            .Bottom = D5 * 100
+            .Right = Width * 100
+            .Bottom = Height * 100
         End With
 
         ' The old file is removed first, so the metafile is written to an empty path.
