@@ -180,8 +180,8 @@ ErrorHandle1:
         Dim hDC As Double
         Dim Counter As Integer
         Dim CancelReturn As Integer
-        Dim D3 As Integer
-        Dim D4 As Integer
+        Dim PaperHeightP As Integer
+        Dim PaperWidthP As Integer
         Dim D8 As Integer
         Dim redr As RECT
         Dim ProcName As String
@@ -202,8 +202,8 @@ ErrorHandle1:
 
         mode = HPTForm.DeviceSection.PrinterDC
 
-        D3 = HPTForm.DeviceSection.PaperHeightP
-        D4 = HPTForm.DeviceSection.PaperWidthP
+        PaperHeightP = HPTForm.DeviceSection.PaperHeightP
+        PaperWidthP = HPTForm.DeviceSection.PaperWidthP
         With redr
             .Left = 0
             .Top = 0
@@ -218,9 +218,9 @@ ErrorHandle1:
         '=============================
         SetMapMode(hDC, MM_ANISOTROPIC)
         SetViewportOrgEx(hDC, 0, 0, 0)
-        SetViewportExtEx(hDC, D4 - 0, D3 - 0, Nothing)
+        SetViewportExtEx(hDC, PaperWidthP - 0, PaperHeightP - 0, Nothing)
         SetWindowOrgEx(hDC, 0, 0, 0)
-        SetWindowExtEx(hDC, D4 - 0, D3 - 0, Nothing)
+        SetWindowExtEx(hDC, PaperWidthP - 0, PaperHeightP - 0, Nothing)
         '=============================
 
         rptno = 0
@@ -314,10 +314,10 @@ ErrorHandle1:
         If HPTForm.DeviceSection.ReverseMarginEvenPage = True And _
                 0 = (PageNo Mod 2) And _
                 pintPrevShowMode = PSM.SHOWMODE_PREV Then
-            ' Only the viewport origin moves right by pintMargin, and the extent stays D4 wide;
-            ' for example, margin 100 and D4 4960 give origin 100 and extent 4960. The shift comes
+            ' Only the viewport origin moves right by pintMargin, and the extent stays PaperWidthP wide;
+            ' for example, margin 100 and PaperWidthP 4960 give origin 100 and extent 4960. The shift comes
             ' after every PrintDraw call, so only IniformDraw output is offset.
-            Call SetViewPortScale(hDC, pintMargin, 0, D4 + pintMargin, D3)
+            Call SetViewPortScale(hDC, pintMargin, 0, PaperWidthP + pintMargin, PaperHeightP)
         End If
         '=============================
 
@@ -390,7 +390,7 @@ DrawPNo:
                     If HPTForm.DeviceSection.ReverseMarginEvenPage = True And _
                         0 = (PageNo Mod 2) And _
                         pintPrevShowMode = PSM.SHOWMODE_PREV Then
-                        Call SetViewPortScale(hDC, pintMargin, 0, D4 + pintMargin, D3)
+                        Call SetViewPortScale(hDC, pintMargin, 0, PaperWidthP + pintMargin, PaperHeightP)
                     End If
 
                     If Not 1 = pobjHMAPI.IniformDraw(hDC) Then
