@@ -182,7 +182,7 @@ ErrorHandle1:
         Dim CancelReturn As Integer
         Dim PaperHeightP As Integer
         Dim PaperWidthP As Integer
-        Dim D8 As Integer
+        Dim BodyIndex As Integer
         Dim redr As RECT
         Dim ProcName As String
 
@@ -224,7 +224,7 @@ ErrorHandle1:
         '=============================
 
         rptno = 0
-        D8 = 0
+        BodyIndex = 0
         Counter = 0
         HPTSpecial = False
 
@@ -240,11 +240,11 @@ ErrorHandle1:
             GoTo DrawPNo
         End If
 
-        For D8 = 1 To rptno
+        For BodyIndex = 1 To rptno
             ' Sheet PageNo with rptno pages per sheet covers pages (PageNo - 1 + OffsetPageIndex)
             ' * rptno + 1 to + rptno; for example, PageNo 2, rptno 2 and offset 0 give pages 3 and
             ' 4.
-            Counter = PageNo * rptno + D8 - rptno + HPTForm.DeviceSection.OffsetPageIndex * rptno
+            Counter = PageNo * rptno + BodyIndex - rptno + HPTForm.DeviceSection.OffsetPageIndex * rptno
             pobjHMAPI.PrintPage = Counter
 
             ' Margins are mirrored only on even sheets and only in preview show mode.
@@ -260,12 +260,12 @@ ErrorHandle1:
                 pobjHMAPI.PrintTategaki = HPTForm.BodySection(1).Tategaki
             End If
 
-            Call pobjHM.SetProperties(D8, HPTSpecial)
+            Call pobjHM.SetProperties(BodyIndex, HPTSpecial)
             If rptno > 1 Then
                 pobjHMAPI.PrintRealPage = 0
                 pobjHMAPI.PrintRealTotalPage = 0
                 If HPTForm.DeviceSection.RealPageFlg = True Then
-                    ' This removes the offset from Counter, leaving (PageNo - 1) * rptno + D8.
+                    ' This removes the offset from Counter, leaving (PageNo - 1) * rptno + BodyIndex.
                     pobjHMAPI.PrintRealPage = Counter - HPTForm.DeviceSection.OffsetPageIndex * rptno
                     pobjHMAPI.PrintRealTotalPage = HPTForm.DeviceSection.RealTotalPage * rptno
                 End If
