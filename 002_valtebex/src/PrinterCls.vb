@@ -186,7 +186,7 @@ ErrorHandle1:
         Dim redr As RECT
         Dim ProcName As String
 
-        Dim mode As Integer
+        Dim hDCRef As Integer
 
         Dim rptno As Integer
         Dim HPTSpecial As Boolean
@@ -200,7 +200,7 @@ ErrorHandle1:
 
         pstrErrorMessage = ""
 
-        mode = HPTForm.DeviceSection.PrinterDC
+        hDCRef = HPTForm.DeviceSection.PrinterDC
 
         PaperHeightP = HPTForm.DeviceSection.PaperHeightP
         PaperWidthP = HPTForm.DeviceSection.PaperWidthP
@@ -214,7 +214,7 @@ ErrorHandle1:
 
         ' The old file is removed first, so the metafile is written to an empty path.
         pobjMF.FileDelete(TempFileName, MyFunction.FILEDELETEMODE.NoMessage)
-        hDC = CreateEnhMetaFile(mode, TempFileName, redr, "")
+        hDC = CreateEnhMetaFile(hDCRef, TempFileName, redr, "")
         '=============================
         SetMapMode(hDC, MM_ANISOTROPIC)
         SetViewportOrgEx(hDC, 0, 0, 0)
