@@ -32,7 +32,6 @@ Public Class clsBook
         Dim nCntPage2 As Integer = 0
         Dim nCntPage3 As Integer
         Dim i As Integer = 0
-        Dim strCalc As String
         Dim strKekka1 As String = ""
         Dim strKekka2 As String = ""
         Dim intSheet As Integer = 0
@@ -131,9 +130,8 @@ Public Class clsBook
 
         Next
         strKekka1 = Left(strKekka1, Len(strKekka1) - 1)
-        strCalc = strKekka1
 
-        Return (strCalc)
+        Return (strKekka1)
 
     End Function
 
@@ -143,7 +141,6 @@ Public Class clsBook
     ''' </summary>
     Private Function HiratoziFunction() As String
 
-        Dim strCalc As String
         Dim mArrSplit() As String
         Dim nCntPageMax As Integer
         Dim nCntPage3 As Integer = 0
@@ -227,9 +224,8 @@ Public Class clsBook
         Next
 
         strKekka = Left(strKekka, Len(strKekka) - 1)
-        strCalc = strKekka
 
-        Return (strCalc)
+        Return (strKekka)
     End Function
 
     ''' <summary>
