@@ -32,7 +32,7 @@ Public Class clsControl
         Dim objNode As System.Windows.Forms.TreeNode
         mintNodeIndex = 0
         For Each objNode In ATreeView.Nodes
-            PrintRecursive(objNode, NodeNames)
+            AddNodeRecursive(objNode, NodeNames)
         Next
         If NodeNames Is Nothing Then
             Return 0
@@ -42,7 +42,7 @@ Public Class clsControl
         End If
     End Function
 
-    Private Sub PrintRecursive(ByVal n As TreeNode, ByRef NodeNames() As TreeNode)
+    Private Sub AddNodeRecursive(ByVal n As TreeNode, ByRef NodeNames() As TreeNode)
         Dim objNode As System.Windows.Forms.TreeNode
         If NodeNames Is Nothing Then
             ' Grows the array by one slot per node so its upper bound equals the current index,
@@ -54,7 +54,7 @@ Public Class clsControl
         NodeNames(mintNodeIndex) = n
         mintNodeIndex = mintNodeIndex + 1
         For Each objNode In n.Nodes
-            PrintRecursive(objNode, NodeNames)
+            AddNodeRecursive(objNode, NodeNames)
         Next
     End Sub
 
