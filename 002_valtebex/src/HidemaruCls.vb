@@ -324,7 +324,7 @@ hikazu:
 		Amari = MPCount Mod PCount
 
 		If Amari = 0 Then
-			TotalPageCount = CDbl(MPCount) / CDbl(PCount)
+			TotalPageCount = MPCount / PCount
 		Else
 			TotalPageCount = MPCount \ PCount + 1
 		End If
