@@ -155,7 +155,7 @@ hikazu:
 		Dim Amari As Integer
 		Dim s As String = ""
 		Dim Mojicnt, Pts, FontOT As Integer
-		Dim PX, PY, PCX, PCY, BodyX, BodyY As Integer 'マージン関連
+		Dim LeftMargin, RightMargin, PCX, PCY, BodyX, BodyY As Integer 'マージン関連
 
 		On Error GoTo ErrForm
 
@@ -194,8 +194,8 @@ hikazu:
 			BodyY = 0
 			PCX = 0
 			PCY = 0
-			PX = 0
-			PY = 0
+			LeftMargin = 0
+			RightMargin = 0
 			BodyX = CInt(HPTForm.BodySection(BodyIndex).X)
 			BodyY = CInt(HPTForm.BodySection(BodyIndex).Y)
 
@@ -209,20 +209,20 @@ hikazu:
 
 			' Converts millimetres to device units, rounding half up: 20 mm at 600 dpi gives
 			' (200*600+127)\254 = 472.
-			PX = Int(((BodyX * 10) * .IniformDPIX + 127) \ 254) 'ＯＫ
+			LeftMargin = Int(((BodyX * 10) * .IniformDPIX + 127) \ 254) 'ＯＫ
 			' The right margin is whatever paper width remains after the left offset plus the body
 			' width.
-			PY = Int(((HPTForm.DeviceSection.PaperWidthMM - (BodyX + PCX)) * 10 * .IniformDPIX + 127) \ 254)
+			RightMargin = Int(((HPTForm.DeviceSection.PaperWidthMM - (BodyX + PCX)) * 10 * .IniformDPIX + 127) \ 254)
 
-			pintMargin = PY - PX '左マージン幅 '印刷開始位置。
+			pintMargin = RightMargin - LeftMargin '左マージン幅 '印刷開始位置。
 
 			' When set, left and right margins are swapped.
 			If ChangeMarginFlg Then
-				.PrintMarginLeft = PY '左マージン幅（回転したため逆転) 'PY-PX:無し
-				.PrintMarginRight = PX '右マージン幅（回転したため逆転)
+				.PrintMarginLeft = RightMargin '左マージン幅（回転したため逆転) 'RightMargin-LeftMargin:無し
+				.PrintMarginRight = LeftMargin '右マージン幅（回転したため逆転)
 			Else
-				.PrintMarginLeft = PX '左マージン幅（回転したため逆転) 'PY-PX:無し
-				.PrintMarginRight = PY '右マージン幅（回転したため逆転)
+				.PrintMarginLeft = LeftMargin '左マージン幅（回転したため逆転) 'RightMargin-LeftMargin:無し
+				.PrintMarginRight = RightMargin '右マージン幅（回転したため逆転)
 			End If
 			.PrintMarginTop = Int((BodyY * 10 * .IniformDPIY + 127) / 254) 'ＯＫ
 			.PrintMarginBottom = Int(((HPTForm.DeviceSection.PaperHeightMM - (BodyY + PCY)) * 10 * .IniformDPIY + 127) / 254)
