@@ -1210,7 +1210,7 @@ ErrorExit:
         ' through the profile API. Boxes are parsed from the raw text. The printed page range
         ' comes from the registry.
         Dim Wstr As String
-        Dim QuoteSP As Short
+        Dim FontStyleLast As Short
         Dim DArray() As String
         Dim LArray() As String
         Dim FontArray() As String
@@ -1601,13 +1601,13 @@ ErrorExit:
                             ' repeated fontstyle line replaces the earlier one rather than adding
                             ' to it.
                             FontArray = Split(LArray(1), "+")
-                            QuoteSP = UBound(FontArray)
+                            FontStyleLast = UBound(FontArray)
                             HPTCode.HPTForm.BoxSection(BoxIndex).FontBold = False
                             HPTCode.HPTForm.BoxSection(BoxIndex).FontItalic = False
                             HPTCode.HPTForm.BoxSection(BoxIndex).FontUnderline = False
                             HPTCode.HPTForm.BoxSection(BoxIndex).FontSuperbold = False
                             HPTCode.HPTForm.BoxSection(BoxIndex).FontWhiteout = False
-                            If QuoteSP <> -1 Then
+                            If FontStyleLast <> -1 Then
                                 For k = 0 To UBound(FontArray)
                                     Select Case LCase(Trim(CutQuote(FontArray(k))))
                                         Case "bold"
