@@ -134,9 +134,7 @@ Partial Module MainCode
         Dim lngRet As Integer
         Dim strArySubKey() As String
         Dim strArySubKeysCU() As String
-        Dim strArySubKeys() As String
         Dim lngSkyDrives As Integer
-        Dim strArrySubKey() As String
         Dim bolFound As Boolean
         Dim intcnt As Integer
         Dim intServerType As Integer
