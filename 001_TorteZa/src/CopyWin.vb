@@ -100,7 +100,7 @@ Public Class CopyWin
         ' Counts the program's own exe copied just above.
         intCopyFileCount = 1
         ' ファイル分回す
-        For intFile = 1 To 1000
+        For intFile = 1 To MAXSETUPFILES
             ' Reset for each file so the previous file's choice does not carry over.
             pintOverWriteResult = 0
             ' ファイル情報からパス情報設定
@@ -317,7 +317,7 @@ Public Class CopyWin
         ' This second pass walks the same file list as the copy loop. The cancel flag is only
         ' checked here, so a cancel pressed during copying takes effect at the first registration
         ' step.
-        For intFile = 1 To 1000
+        For intFile = 1 To MAXSETUPFILES
             If mbolCancelFlg = True Then
                 strErrMsg = ""
                 strErrMsg = strErrMsg & "　インストール処理が完了していません。" & vbCrLf & vbCrLf

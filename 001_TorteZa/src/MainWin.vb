@@ -165,10 +165,10 @@ Public Class MainWin
 
                 ' Index 0 of these tables is never used. Lists run from 1 and end at the first
                 ' entry whose key field is empty, so at most 1000 entries are read.
-                ReDim psttSetup.Files(1000)
-                ReDim psttSetup.Regs(1000)
-                ReDim psttSetup.RemoveRegs(1000)
-                ReDim psttSetup.MenuItem(1000)
+                ReDim psttSetup.Files(MAXSETUPFILES)
+                ReDim psttSetup.Regs(MAXSETUPFILES)
+                ReDim psttSetup.RemoveRegs(MAXSETUPFILES)
+                ReDim psttSetup.MenuItem(MAXSETUPFILES)
 
                 pstrSetupIniFilename = strCL(1)
 
@@ -579,9 +579,9 @@ MainWin_Load_0:
                                               CInt((InfoPanel.ClientRectangle.Height - InfoLabel.Height) / 2), _
                                               InfoPanel.ClientRectangle.Width - pclsCTL.FORMMARGIN, -1)
 
-                ReDim psttSetup.Files(1000)
-                ReDim psttSetup.Regs(1000)
-                ReDim psttSetup.RemoveRegs(1000)
+                ReDim psttSetup.Files(MAXSETUPFILES)
+                ReDim psttSetup.Regs(MAXSETUPFILES)
+                ReDim psttSetup.RemoveRegs(MAXSETUPFILES)
 
                 pstrRunPath = My.Application.Info.DirectoryPath
                 '最後に\が有れば除く
@@ -1037,7 +1037,7 @@ MainWin_Load_Error:
         strIN = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiPath)
 
         'ファイル情報
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             If ("" = psttSetup.Files(intI).Filename) Then
                 Exit For
             End If
@@ -1533,7 +1533,7 @@ EndHidemaruMail_RETRY:
 
         ' Every listed file must exist beside this exe before copying starts. The first missing
         ' one stops the install.
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             If ("" = psttSetup.Files(intI).Filename) Then
                 Exit For
             End If
@@ -1613,7 +1613,7 @@ EndHidemaruMail_RETRY:
         strObj1 = ""
         ' An entry is written only when the current value differs. The log keeps the previous
         ' value as "REG,<hive>,<section>,<key>,<old value>".
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             If ("" = psttSetup.Regs(intI).RegHKey) Then
                 Exit For
             End If
@@ -1749,7 +1749,7 @@ EndHidemaruMail_RETRY:
         Next intI
 
         'removereg情報をログへ書き込む
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             ' REMOVEREG lines only record keys for the uninstaller to delete; nothing is removed
             ' during install.
             If ("" = psttSetup.RemoveRegs(intI).RegHKey) Then
@@ -1855,7 +1855,7 @@ EndHidemaruMail_RETRY:
                 End If
 
                 strMenuName = ""
-                For intI = 1 To 1000
+                For intI = 1 To MAXSETUPFILES
                     If ("" = psttSetup.MenuItem(intI).Title) Then
                         Exit For
                     End If
