@@ -978,7 +978,7 @@ MainWin_Load_0:
         End With
 
         '64bitOSの場合は32bit版の登録ツールを用意する
-        pstrAsmReg32Path = pstrTempFolder & "\TorteZa2.exe"
+        pstrAsmReg32Path = pstrTempFolder & "\" & ASMREG32NAME
         ' On 64-bit Windows a separate 32-bit registration tool is written to the temp folder.
         ' REGASM undo runs it after the normal one, and FormClosed deletes it.
         If (True = pbolX64Flg) Then
@@ -1292,7 +1292,7 @@ MainWin_Load_Error:
                 Else
                     ' Message 16 is WM_CLOSE. The loop repeats FindWindow, so each editor window
                     ' is closed in turn until none is found.
-                    SendMessageTimeout(HidemaruHandle, 16, 0, 0, 3, 500, intI)
+                    SendMessageTimeout(HidemaruHandle, WM_CLOSE, 0, 0, 3, 500, intI)
                 End If
             Loop
         End If
@@ -1343,11 +1343,11 @@ EndHidemaruMail_RETRY:
                 ' Message 273 is WM_COMMAND. Both commands are posted rather than sent, so this
                 ' thread does not wait for them. The 100 ms sleeps give the window time to act.
                 ' IsWindow guards each post because the window may already be gone.
-                PostMessage(TurukameHandle, 273, 40157, 0)
+                PostMessage(TurukameHandle, WM_COMMAND, 40157, 0)
             End If
             Sleep(100)
             If (0 <> IsWindow(TurukameHandle)) Then
-                PostMessage(TurukameHandle, 273, 40085, 0)
+                PostMessage(TurukameHandle, WM_COMMAND, 40085, 0)
             End If
             Sleep(100)
             ' GetTickCount counts milliseconds, so the wait below gives up after 15000 ms, 15
