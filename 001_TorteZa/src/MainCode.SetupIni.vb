@@ -10,7 +10,7 @@ Partial Module MainCode
     'マクロ変換関数
     Public Function ConvMacro(ByVal BaseString As String) As String
         ' Replaces every $(NAME) with a folder taken from the setup state, the registry or the
-        ' system folders. pobjMF's RegTopKey and RegSeciton are left at whatever was read last, so
+        ' system folders. pobjMF's RegTopKey and RegSection are left at whatever was read last, so
         ' callers using pobjMF afterwards must set them again.
         Dim ret As String = ""
         Dim sp As Integer = 0
@@ -59,13 +59,13 @@ Partial Module MainCode
                 Case INIMACRO_HIDEMARUPATH
                     '秀丸DIR取得
                     pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_LOCAL_MACHINE
-                    pobjMF.RegSeciton = TorteZa.MainCode.REGSECTION_HIDEMARUPATH
+                    pobjMF.RegSection = TorteZa.MainCode.REGSECTION_HIDEMARUPATH
                     ' The editor folder comes from its uninstall command, not from a folder value.
                     wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_UNINSTALLSTRING, "")
                     ' On 64-bit Windows, entries of 32-bit programs sit under WOW6432Node, so that
                     ' copy is tried when the native one is empty.
                     If wk2 = "" Then
-                        pobjMF.RegSeciton = "SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Uninstall\Hidemaru"
+                        pobjMF.RegSection = "SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Uninstall\Hidemaru"
                         wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_UNINSTALLSTRING, "")
                     End If
                     retWk = ""
@@ -85,7 +85,7 @@ Partial Module MainCode
                         '秀丸メールをインストールしている場合の対応
                         '秀丸メールのインストール先を取得
                         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-                        pobjMF.RegSeciton = TorteZa.MainCode.REGSECTION_HIDEMARUMAILCONFIG
+                        pobjMF.RegSection = TorteZa.MainCode.REGSECTION_HIDEMARUMAILCONFIG
                         wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_TURUKAMEDIR, "")
                         retWk = ""
                         If wk2 <> "" Then
@@ -108,7 +108,7 @@ Partial Module MainCode
                 Case INIMACRO_HIDEMARUMAILPATH
                     '秀丸メールのインストール先を取得
                     pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-                    pobjMF.RegSeciton = TorteZa.MainCode.REGSECTION_HIDEMARUMAILCONFIG
+                    pobjMF.RegSection = TorteZa.MainCode.REGSECTION_HIDEMARUMAILCONFIG
                     wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_TURUKAMEDIR, "")
                     retWk = ""
                     If wk2 <> "" Then
@@ -120,7 +120,7 @@ Partial Module MainCode
                     Else
                         '秀丸発見
                         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_LOCAL_MACHINE
-                        pobjMF.RegSeciton = TorteZa.MainCode.REGSECTION_HIDEMARUPATH
+                        pobjMF.RegSection = TorteZa.MainCode.REGSECTION_HIDEMARUPATH
                         wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_UNINSTALLSTRING, "")
                         retWk = ""
                         If wk2 <> "" Then
@@ -140,7 +140,7 @@ Partial Module MainCode
                     '秀丸マクロパス取得
                     retWk = ""
                     pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-                    pobjMF.RegSeciton = TorteZa.MainCode.REGSECTION_HIDEMARU_ENV
+                    pobjMF.RegSection = TorteZa.MainCode.REGSECTION_HIDEMARU_ENV
                     ' Used as stored. Unlike the folder cases above, a trailing backslash is not
                     ' removed.
                     wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_MACROPATH, "")
@@ -149,7 +149,7 @@ Partial Module MainCode
                     Else
                         '秀丸DIR取得
                         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_LOCAL_MACHINE
-                        pobjMF.RegSeciton = TorteZa.MainCode.REGSECTION_HIDEMARUPATH
+                        pobjMF.RegSection = TorteZa.MainCode.REGSECTION_HIDEMARUPATH
                         wk2 = pobjMF.RegistoryGet(TorteZa.MainCode.REGKEY_UNINSTALLSTRING, "")
                         retWk = ""
                         If wk2 <> "" Then

@@ -1652,7 +1652,7 @@ EndHidemaruMail_RETRY:
                 If ("\" = Microsoft.VisualBasic.Left(psttSetup.Regs(intI).RegSection, 1)) Then
                     psttSetup.Regs(intI).RegSection = Mid(psttSetup.Regs(intI).RegSection, 2)
                 End If
-                pobjMF.RegSeciton = psttSetup.Regs(intI).RegSection
+                pobjMF.RegSection = psttSetup.Regs(intI).RegSection
 
                 '値の型に応じて現在の値と比較する
                 Select Case psttSetup.Regs(intI).RegType
@@ -1918,7 +1918,7 @@ EndHidemaruMail_RETRY:
             strAppID = Microsoft.VisualBasic.Left(strAppID, intI - 1)
         End If
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_LOCAL_MACHINE
-        pobjMF.RegSeciton = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strAppID
+        pobjMF.RegSection = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strAppID
 
         'バージョン情報を取得
         strData = ""

@@ -1,7 +1,7 @@
 Imports System.IO
 ''' <summary>
 ''' General helpers shared by the setup program and the add-in: layout, registry (RegTopKey and
-''' RegSeciton pick the key that RegistoryGet and RegistorySave use), files, units and colours.
+''' RegSection pick the key that RegistoryGet and RegistorySave use), files, units and colours.
 ''' </summary>
 Public Class MyFunction
     Inherits FSCls
@@ -27,7 +27,7 @@ Public Class MyFunction
     End Enum
 
     Public RegTopKey As REGHKEY = REGHKEY.HKEY_CURRENT_USER
-    Public RegSeciton As String = ""
+    Public RegSection As String = ""
     Public ErrorFileName As String = ""
 
     Private mobjToolTip As ToolTip
@@ -71,7 +71,7 @@ Public Class MyFunction
     End Sub
 
     Private Function RegKeyPath() As String
-        Return [Enum].GetName(GetType(REGHKEY), RegTopKey) & "\" & RegSeciton
+        Return [Enum].GetName(GetType(REGHKEY), RegTopKey) & "\" & RegSection
     End Function
 
     Public Function RegistoryGet(ByVal KeyName As String, ByVal DefValue As Object) As Object
@@ -166,7 +166,7 @@ Public Class MyFunction
     ''' </summary>
     Public Sub SetFormStyle(ByVal AForm As Form, ByVal KeyPath As String, ByVal SetType As SFSSETTYPE, ByVal DefPoint As Point, ByVal DefSize As Size)
         RegTopKey = REGHKEY.HKEY_CURRENT_USER
-        RegSeciton = KeyPath
+        RegSection = KeyPath
         AForm.Location = New Point(RegistoryGet(AForm.Name & "Left", DefPoint.X), RegistoryGet(AForm.Name & "Top", DefPoint.Y))
         AForm.Size = New Size(RegistoryGet(AForm.Name & "Width", DefSize.Width), RegistoryGet(AForm.Name & "Height", DefSize.Height))
     End Sub
@@ -175,7 +175,7 @@ Public Class MyFunction
         Dim Bounds As Rectangle = AForm.Bounds
         If AForm.WindowState <> FormWindowState.Normal Then Bounds = AForm.RestoreBounds
         RegTopKey = REGHKEY.HKEY_CURRENT_USER
-        RegSeciton = KeyPath
+        RegSection = KeyPath
         RegistorySave(AForm.Name & "Left", Bounds.Left)
         RegistorySave(AForm.Name & "Top", Bounds.Top)
         RegistorySave(AForm.Name & "Width", Bounds.Width)

@@ -1367,7 +1367,7 @@ ErrorExit:
         ' The page range to print comes from the per-user registry, not from the template. A
         ' StartPage of 0 becomes 1, and an EndPage of 0 is widened to the last page further down.
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = "Software\Evdeza\Valtebex\Conf"
+        pobjMF.RegSection = "Software\Evdeza\Valtebex\Conf"
         HTPCode.HPTForm.DeviceSection.PrintPage = pobjMF.RegistoryGet("PrintPage", 0)
         HTPCode.HPTForm.DeviceSection.StartPage = pobjMF.RegistoryGet("StartPage", 0)
         If HTPCode.HPTForm.DeviceSection.StartPage = 0 Then HTPCode.HPTForm.DeviceSection.StartPage = 1

@@ -262,7 +262,7 @@ Err_Box_KeyDown:
 		With objMF
 			
 			.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-			.RegSeciton = "Software\Evdeza\Valtebex\Conf"
+			.RegSection = "Software\Evdeza\Valtebex\Conf"
 			'キーコンフィグデータ
 			.RegistorySave("PrintKey", mconfKey.Print)
 			.RegistorySave("PrintMaskKey", mconfKey.PrintMask)

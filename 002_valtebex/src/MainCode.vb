@@ -836,7 +836,7 @@ L0:
 
                 '最後の倍率設定
                 pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-                pobjMF.RegSeciton = REG_CONF
+                pobjMF.RegSection = REG_CONF
                 strCbv = pobjMF.RegistoryGet("ParList", "")
                 ' Val reads only the leading number, so "150%" gives 150. An empty, non-numeric or
                 ' zero value falls back to "100%".
@@ -1220,7 +1220,7 @@ L0:
 
         With pobjMF
             .RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-            .RegSeciton = REG_CONF
+            .RegSection = REG_CONF
 
             'キー設定デフォルト用
             'P+CTRL
@@ -1403,20 +1403,20 @@ L0:
         strCodeVersion = ""
 
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = REG_CONF
+        pobjMF.RegSection = REG_CONF
         ' The application path and help file path are saved on every start.
         pobjMF.RegistorySave("AppPath", pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiPath))
 
         Call pobjMF.InfoErrorLog("MC:Main(CHECK3)")
         'helpfile
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = REG_CONF
+        pobjMF.RegSection = REG_CONF
         pobjMF.RegistorySave("HelpFilePath", pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiPath) & "\valtebex.chm")
         Call pobjMF.InfoErrorLog("MC:Main(CHECK4)")
         '初回起動チェック
         strVersion = ""
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = REG_CONF
+        pobjMF.RegSection = REG_CONF
         ' The previous version is read before it is overwritten below. An empty value marks the
         ' first start.
         strVersion = pobjMF.RegistoryGet("Version", "")
@@ -1428,7 +1428,7 @@ L0:
         strCodeVersion = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFullVersion2)
         'ver上書き
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = REG_CONF
+        pobjMF.RegSection = REG_CONF
         pobjMF.RegistorySave("Version", strCodeVersion)
         '▲▲▲▲▲ここまでバージョン自動取り込み
         Call pobjMF.InfoErrorLog("MC:Main(CHECK6)")
@@ -1552,7 +1552,7 @@ L0:
 
         '最上位パス
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = REG_CONF
+        pobjMF.RegSection = REG_CONF
         pstrMyPath = pobjMF.RegistoryGet("MyPath", "")
         If "" = pstrMyPath Then
             pstrMyPath = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiPath)
@@ -1642,7 +1642,7 @@ L0:
         End If
         ' Both paths are written back on every call, including calls with RunFlg False.
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = REG_CONF
+        pobjMF.RegSection = REG_CONF
         pobjMF.RegistorySave("MyPath", pstrMyPath)
         pobjMF.RegistorySave("TemplatePath", pstrTemplatePath)
 

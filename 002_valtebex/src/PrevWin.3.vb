@@ -27,7 +27,7 @@ Partial Public Class PrevWin
 
         ' レジストリに保存先を設定
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = "Software\Evdeza\Valtebex\Conf"
+        pobjMF.RegSection = "Software\Evdeza\Valtebex\Conf"
 
         ' Val reads only the leading number, so "125%" gives 125 and non-numeric text gives 0,
         ' which is saved as "50%".

@@ -495,7 +495,7 @@ ErrorHandle:
 
     Public Function GetStartHPT() As String
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-        pobjMF.RegSeciton = "Software\Hidemaruo\Valtebex\Conf"
+        pobjMF.RegSection = "Software\Hidemaruo\Valtebex\Conf"
         GetStartHPT = pobjMF.RegistoryGet("StartHPT", "")
     End Function
 

@@ -457,7 +457,7 @@ Public Class frmMoveWin
         ' setting is per user.
         With pobjMF
             .RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
-            .RegSeciton = "Software\Evdeza\Valtebex\Conf"
+            .RegSection = "Software\Evdeza\Valtebex\Conf"
             .RegistorySave( _
                 "TemplatePath" _
               , Me.NewDirText.Text _
