@@ -191,7 +191,7 @@ Partial Module MainCode
         Dim WK As String
         Dim wkoneline As String
         Dim INIPath As String
-        Dim I4 As String = ""
+        Dim strRegValue As String = ""
 
         INIPath = pstrRunPath & "\" & pstrSetupIniFilename
 
@@ -235,44 +235,44 @@ Partial Module MainCode
                 pclsREG.HKey = REGCls.REGTOPKEY.HKEY_LOCAL_MACHINE
                 pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & psttSetup.AppKey
                 ' A recorded InstallLocation wins outright and the old-version search is skipped.
-                If pclsREG.GetValue("InstallLocation", "", I4) = False Then
+                If pclsREG.GetValue("InstallLocation", "", strRegValue) = False Then
 
                     Select Case psttSetup.AppTitle
                         Case TorteZa.MainCode.APPTITLE_FOR_VALTEBEX
                             
-                            Dim I11 As String()
-                            Dim Ic1 As Integer
-                            Dim Ic2 As Integer
-                            Dim Ic3 As Integer
-                            Dim Is1 As String
-                            Dim Is2 As String
+                            Dim strSubKeys As String()
+                            Dim intSubKeyCount As Integer
+                            Dim intI As Integer
+                            Dim intFoundIndex As Integer
+                            Dim strUninstallString As String
+                            Dim strUninstallCmd As String
                             
-                            ReDim I11(-1)
-                            Ic2 = 0
-                            ' Ic3 stays -1 when no matching uninstall entry is found.
-                            Ic3 = -1
+                            ReDim strSubKeys(-1)
+                            intI = 0
+                            ' intFoundIndex stays -1 when no matching uninstall entry is found.
+                            intFoundIndex = -1
                             
-                            Is1 = ""
-                            Is2 = ""
+                            strUninstallString = ""
+                            strUninstallCmd = ""
                             
                             pclsREG.HKey = REGCls.REGTOPKEY.HKEY_LOCAL_MACHINE
                             pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
-                            Ic1 = pclsREG.GetSubkeys(I11)
+                            intSubKeyCount = pclsREG.GetSubkeys(strSubKeys)
                             
-                            If Ic1 Then
-                                For Ic2 = 0 To Ic1 - 1
+                            If intSubKeyCount Then
+                                For intI = 0 To intSubKeyCount - 1
                                     ' Only subkeys starting with "ST6UNST " (with the space) are
                                     ' examined. The loop does not stop on a match, so the last
                                     ' matching subkey in enumeration order wins.
-                                    If (I11(Ic2) Like "ST6UNST *") Then
+                                    If (strSubKeys(intI) Like "ST6UNST *") Then
                                         
-                                        I4 = ""
-                                        pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & I11(Ic2)
-                                        If (pclsREG.GetValue("DisplayName", "", I4)) Then
-                                            If (I4 = psttSetup.AppTitle) Then
-                                                Ic3 = Ic2
-                                                psttSetup.VB6UninstallKey = I11(Ic2)
-                                                pclsREG.GetValue(REGKEY_UNINSTALLSTRING, "", Is1)
+                                        strRegValue = ""
+                                        pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strSubKeys(intI)
+                                        If (pclsREG.GetValue("DisplayName", "", strRegValue)) Then
+                                            If (strRegValue = psttSetup.AppTitle) Then
+                                                intFoundIndex = intI
+                                                psttSetup.VB6UninstallKey = strSubKeys(intI)
+                                                pclsREG.GetValue(REGKEY_UNINSTALLSTRING, "", strUninstallString)
                                             End If
                                         End If
                                     End If
@@ -286,32 +286,32 @@ Partial Module MainCode
                             ' even when the dll check below fails.
                             psttSetup.VB6InstallFlg = False
                             psttSetup.VB6InstallPath = ""
-                            If Ic3 <> -1 Then
-                                If ("" <> Is1) Then
-                                    Is2 = Is1
+                            If intFoundIndex <> -1 Then
+                                If ("" <> strUninstallString) Then
+                                    strUninstallCmd = strUninstallString
                                     ' The path is the text inside the first pair of quotes, then
                                     ' its folder: X -n "C:\App\ST6UNST.LOG" gives C:\App.
-                                    Ic2 = InStr(1, Is1, Chr(34), CompareMethod.Binary)
+                                    intI = InStr(1, strUninstallString, Chr(34), CompareMethod.Binary)
                                     
-                                    If (Ic2 > 0) Then
-                                        Is1 = Mid(Is1, Ic2 + 1)
+                                    If (intI > 0) Then
+                                        strUninstallString = Mid(strUninstallString, intI + 1)
                                         
-                                        Ic2 = InStr(1, Is1, Chr(34), CompareMethod.Binary)
-                                        If (Ic2 > 0) Then Is1 = Mid(Is1, 1, Ic2 - 1)
+                                        intI = InStr(1, strUninstallString, Chr(34), CompareMethod.Binary)
+                                        If (intI > 0) Then strUninstallString = Mid(strUninstallString, 1, intI - 1)
                                         
                                     End If
-                                    ' With no backslash, Ic2 is 0 and Mid gets length -1, which
+                                    ' With no backslash, intI is 0 and Mid gets length -1, which
                                     ' raises an error, so the function returns False.
-                                    Ic2 = InStrRev(Is1, "\", , CompareMethod.Binary)
+                                    intI = InStrRev(strUninstallString, "\", , CompareMethod.Binary)
                                     
-                                    psttSetup.VB6InstallPath = Mid(Is1, 1, Ic2 - 1)
+                                    psttSetup.VB6InstallPath = Mid(strUninstallString, 1, intI - 1)
                                     
                                     ' An old folder counts only if valtebex.dll is there. The full
                                     ' unparsed uninstall string, quotes included, goes to
                                     ' VB6UninstallCmd.
                                     If (pclsFS.CheckFile(psttSetup.VB6InstallPath & "\valtebex.dll")) Then
                                         psttSetup.VB6InstallFlg = True
-                                        psttSetup.VB6UninstallCmd = Is2
+                                        psttSetup.VB6UninstallCmd = strUninstallCmd
                                         psttSetup.InstallPath = psttSetup.VB6InstallPath
                                     Else
                                         psttSetup.InstallPath = psttSetup.DefaultPath
@@ -325,37 +325,37 @@ Partial Module MainCode
                             End If
                         Case TorteZa.MainCode.APPTITLE_FOR_HMNETEX
                             
-                            Dim I11 As String()
-                            Dim Ic1 As Integer
-                            Dim Ic2 As Integer
-                            Dim Ic3 As Integer
-                            Dim Is1 As String
-                            Dim Is2 As String
+                            Dim strSubKeys As String()
+                            Dim intSubKeyCount As Integer
+                            Dim intI As Integer
+                            Dim intFoundIndex As Integer
+                            Dim strUninstallString As String
+                            Dim strUninstallCmd As String
                             
-                            ReDim I11(-1)
-                            Ic2 = 0
-                            Ic3 = -1
+                            ReDim strSubKeys(-1)
+                            intI = 0
+                            intFoundIndex = -1
                             
-                            Is1 = ""
-                            Is2 = ""
+                            strUninstallString = ""
+                            strUninstallCmd = ""
                             
                             pclsREG.HKey = REGCls.REGTOPKEY.HKEY_LOCAL_MACHINE
                             pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall"
-                            Ic1 = pclsREG.GetSubkeys(I11)
+                            intSubKeyCount = pclsREG.GetSubkeys(strSubKeys)
                             
-                            If Ic1 Then
-                                For Ic2 = 0 To Ic1 - 1
-                                    If (I11(Ic2) Like "ST6UNST *") Then
+                            If intSubKeyCount Then
+                                For intI = 0 To intSubKeyCount - 1
+                                    If (strSubKeys(intI) Like "ST6UNST *") Then
                                         
-                                        I4 = ""
-                                        pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & I11(Ic2)
-                                        If (pclsREG.GetValue("DisplayName", "", I4)) Then
+                                        strRegValue = ""
+                                        pclsREG.SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strSubKeys(intI)
+                                        If (pclsREG.GetValue("DisplayName", "", strRegValue)) Then
                                             ' The old entry is matched by "Hidemarnet Explorer",
                                             ' not by the current title, which adds " with FTPS".
-                                            If (I4 = "Hidemarnet Explorer") Then
-                                                Ic3 = Ic2
-                                                psttSetup.VB6UninstallKey = I11(Ic2)
-                                                pclsREG.GetValue(REGKEY_UNINSTALLSTRING, "", Is1)
+                                            If (strRegValue = "Hidemarnet Explorer") Then
+                                                intFoundIndex = intI
+                                                psttSetup.VB6UninstallKey = strSubKeys(intI)
+                                                pclsREG.GetValue(REGKEY_UNINSTALLSTRING, "", strUninstallString)
                                             End If
                                         End If
                                     End If
@@ -366,29 +366,29 @@ Partial Module MainCode
                             
                             psttSetup.VB6InstallFlg = False
                             psttSetup.VB6InstallPath = ""
-                            If Ic3 <> -1 Then
-                                If ("" <> Is1) Then
-                                    Is2 = Is1
-                                    Ic2 = InStr(1, Is1, Chr(34), CompareMethod.Binary)
+                            If intFoundIndex <> -1 Then
+                                If ("" <> strUninstallString) Then
+                                    strUninstallCmd = strUninstallString
+                                    intI = InStr(1, strUninstallString, Chr(34), CompareMethod.Binary)
                                     
                                     
                                     ' Unlike the branch above, there is no quote check. With no
-                                    ' quote, Ic2 is 0 and Mid from 1 keeps the whole string.
-                                    Is1 = Mid(Is1, Ic2 + 1)
+                                    ' quote, intI is 0 and Mid from 1 keeps the whole string.
+                                    strUninstallString = Mid(strUninstallString, intI + 1)
                                     
-                                    Ic2 = InStr(1, Is1, Chr(34), CompareMethod.Binary)
-                                    If (Ic2 <> 0) Then
-                                        Is1 = Mid(Is1, 1, Ic2 - 1)
+                                    intI = InStr(1, strUninstallString, Chr(34), CompareMethod.Binary)
+                                    If (intI <> 0) Then
+                                        strUninstallString = Mid(strUninstallString, 1, intI - 1)
                                     End If
                                     
-                                    Ic2 = InStrRev(Is1, "\", , CompareMethod.Binary)
+                                    intI = InStrRev(strUninstallString, "\", , CompareMethod.Binary)
                                     
-                                    psttSetup.VB6InstallPath = Mid(Is1, 1, Ic2 - 1)
+                                    psttSetup.VB6InstallPath = Mid(strUninstallString, 1, intI - 1)
                                     
                                     ' hmnetex.dll must exist in the old folder.
                                     If (pclsFS.CheckFile(psttSetup.VB6InstallPath & "\hmnetex.dll")) Then
                                         psttSetup.VB6InstallFlg = True
-                                        psttSetup.VB6UninstallCmd = Is2
+                                        psttSetup.VB6UninstallCmd = strUninstallCmd
                                         psttSetup.InstallPath = psttSetup.VB6InstallPath
                                     Else
                                         psttSetup.InstallPath = psttSetup.DefaultPath
@@ -405,9 +405,9 @@ Partial Module MainCode
                     End Select
 
                 Else
-                    ' I4 holds InstallLocation as read, with no macro expansion or
+                    ' strRegValue holds InstallLocation as read, with no macro expansion or
                     ' trailing-backslash trimming.
-                    psttSetup.InstallPath = I4
+                    psttSetup.InstallPath = strRegValue
                 End If
 
 
