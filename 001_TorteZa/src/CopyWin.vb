@@ -53,11 +53,11 @@ Public Class CopyWin
         Dim bolFlg As Boolean                ' サブルーチン復帰値
         Dim dblPathSize As Double            ' ディレクトリ空き容量
         Dim intCopyFileCount As Integer      ' コピーファイル数
-        Dim intTmpFileSize As Integer        ' バックアップ番号
+        Dim intBackupNo As Integer           ' バックアップ番号
         Dim intTmpVal As Integer             ' 検索ポジション
         Dim intFile As Integer               ' 【ファイル管理用】ファイルアクセス用
         Dim intFileVer As Integer            ' 【ファイル管理用】ファイルバージョン管理用
-        Dim intAppendFileCount As Integer    ' 【ファイル管理用】コピー済みサイズ
+        Dim intCopiedSize As Integer         ' 【ファイル管理用】コピー済みサイズ
         Dim intDeleteFileCount As Integer    ' 【ファイル管理用】削除ファイル数
         ' 文字
         Dim strInfo As String                ' DeF情報出力
@@ -86,9 +86,9 @@ Public Class CopyWin
         intCopyFileCount = 0
         strErrMsg = ""
         strLogString = ""
-        intTmpFileSize = 0
+        intBackupNo = 0
         intFileVer = 0
-        intAppendFileCount = 0
+        intCopiedSize = 0
         intDeleteFileCount = 0
         'オブジェクト宣言
         strSysFolder = pobjMF.GetSystemFolder
@@ -238,7 +238,7 @@ Public Class CopyWin
                 ' "setup.dll" becomes "setup.org", then "setup.org1", "setup.org2" and so on. A
                 ' name with no dot keeps its whole name before ".org".
                 Case 3
-                    intTmpFileSize = 0
+                    intBackupNo = 0
                     strTmpStr1 = ""
                     ' InStrRev finds the last dot, so "a.b.dll" gives "a.b".
                     intTmpVal = InStrRev(psttSetup.Files(intFile).Filename, ".")
@@ -248,18 +248,18 @@ Public Class CopyWin
                         strTmpStr2 = psttSetup.Files(intFile).Filename
                     End If
                     Do
-                        If intTmpFileSize = 0 Then
+                        If intBackupNo = 0 Then
                             strTmpStr1 = strTmpStr2 & ".org"
                             If pclsFS.CheckFile(strPath1 & "\" & strTmpStr1) = False Then
                                 Exit Do
                             End If
                         Else
-                            strTmpStr1 = strTmpStr2 & ".org" & CStr(intTmpFileSize)
+                            strTmpStr1 = strTmpStr2 & ".org" & CStr(intBackupNo)
                             If pclsFS.CheckFile(strPath1 & "\" & strTmpStr1) = False Then
                                 Exit Do
                             End If
                         End If
-                        intTmpFileSize = intTmpFileSize + 1
+                        intBackupNo = intBackupNo + 1
                     Loop
                     If pclsFS.Rename(strPath1 & "\" & psttSetup.Files(intFile).Filename, strTmpStr1) = False Then
                         strErrMsg = ""
@@ -289,12 +289,12 @@ Public Class CopyWin
                     End If
             End Select
             ' 終盤処理
-            intAppendFileCount = intAppendFileCount + FileLen(strPath1 & "\" & psttSetup.Files(intFile).Filename)
+            intCopiedSize = intCopiedSize + FileLen(strPath1 & "\" & psttSetup.Files(intFile).Filename)
 
             ' Value must stay between 0 and pintAllFileSize. An out-of-range value raises an error
             ' that is passed over, leaving the bar unchanged.
             On Error Resume Next
-            PB.Value = intAppendFileCount
+            PB.Value = intCopiedSize
             On Error GoTo CopyTimer_Tick_Error
             PB.Refresh()
             My.Application.DoEvents()
