@@ -93,7 +93,7 @@ Public Class MainWin
         ' the display scale. Example: a width of 107 gives 107 / 71 ≈ 1.51. Me.Width uses it
         ' directly, and pclsCTL gets it as SIZEPARAM.
         If (Not (ScaleLabel.Width = 71)) Then
-            adblScaleW = CDbl(ScaleLabel.Width / 71)
+            adblScaleW = ScaleLabel.Width / 71
         End If
         pintScaleW = adblScaleW
         pclsCTL.SIZEPARAM = adblScaleW
