@@ -580,8 +580,7 @@ L0:
         ' The Windows folder is the parent of the system folder; for example, C:\Windows\System32
         ' gives C:\Windows.
         Dim SystemDir As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
-        Dim WindowsDir As String = System.IO.Path.GetDirectoryName(SystemDir)
-        Return WindowsDir
+        Return System.IO.Path.GetDirectoryName(SystemDir)
     End Function
 
     'ConvertMaskKey
@@ -682,8 +681,7 @@ L0:
         If Not soRetVal.Equals(IntPtr.Zero) Then
             ' Icon.FromHandle wraps the shell's handle without taking ownership, so disposing the
             ' Icon does not destroy that handle.
-            Dim icn2 As Icon = Icon.FromHandle(udtFileInfo.hIcon)
-            Return icn2
+            Return Icon.FromHandle(udtFileInfo.hIcon)
         End If
         Return Nothing
     End Function
@@ -694,11 +692,7 @@ L0:
     '   @param[in]     BaseByte             エンコードする値
     '   @return        エンコードされた文字列（文字列にする処理は文字コードを指定することを念頭に置き省略）
     Public Function Base64Encode(ByVal BaseByte As Byte()) As String
-        Dim RetString As String = ""
-
-        RetString = System.Convert.ToBase64String(BaseByte)
-
-        Return RetString
+        Return System.Convert.ToBase64String(BaseByte)
     End Function
 
     'Call Lib Base64Decode ver2.0.0
