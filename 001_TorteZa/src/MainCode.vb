@@ -199,7 +199,7 @@ Partial Module MainCode
         Dim lngSub As Integer = 0
         Dim strArySubKeys() As String = Nothing
         Dim intcnt As Integer = 0
-        Dim strFifename As String = ""
+        Dim strFilename As String = ""
         Dim strRegPath As String = ""
         Dim intLenCnt As Integer = 0
         Dim strTargetPath As String
@@ -231,12 +231,12 @@ Partial Module MainCode
                         ' entry that records the same folder keeps the library in place.
                         For intcnt = 0 To lngHM - 1
                             .SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strArySubKeys(intcnt)
-                            .GetValue("sk.lib.dll", "", strFifename)
+                            .GetValue("sk.lib.dll", "", strFilename)
 
                             ' The comparison ignores case but is otherwise exact. The value stored
                             ' by SetSKLIB must be the folder without the file name and without a
                             ' trailing backslash, or it will never match.
-                            If LCase$(strFifename) = LCase$(strTargetPath) Then
+                            If LCase$(strFilename) = LCase$(strTargetPath) Then
                                 Return False
                             End If
                         Next
@@ -278,7 +278,7 @@ Partial Module MainCode
         Dim strArySubKeys() As String = Nothing
         Dim intcnt As Integer = 0
         Dim intLoop As Integer = 0
-        Dim strFifename As String = ""
+        Dim strFilename As String = ""
         Dim strRegPath As String = ""
         Dim strHex As String = ""
         Dim intLenCnt As Integer = 0

@@ -1504,7 +1504,7 @@ EndHidemaruMail_RETRY:
         Dim strObj2 As String
         Dim strObj3 As String
         Dim strObj4 As String
-        Dim bolRegstry1 As Boolean
+        Dim bolRegDiffers As Boolean
 
         Dim strLogName As String
 
@@ -1622,7 +1622,7 @@ EndHidemaruMail_RETRY:
             intCount = 0
             strObj4 = ""
             strObj1 = ""
-            bolRegstry1 = False
+            bolRegDiffers = False
 
             'RegHKey/RegSection/RegTypeが記述されていた場合
             If (Not ("" = psttSetup.Regs(intI).RegHKey) And _
@@ -1662,7 +1662,7 @@ EndHidemaruMail_RETRY:
                         ' reads as 0. Such an entry compares equal and is never written.
                         intK = CInt(Val(psttSetup.Regs(intI).RegValue))
                         If (intK <> intCount) Then
-                            bolRegstry1 = True
+                            bolRegDiffers = True
                         End If
 
                     Case "REG_SZ"
@@ -1671,12 +1671,12 @@ EndHidemaruMail_RETRY:
                         strObj4 = CStr(pobjMF.RegistoryGet(psttSetup.Regs(intI).RegKey, ""))
                         strObj3 = psttSetup.Regs(intI).RegValue
                         If (strObj3 <> strObj4) Then
-                            bolRegstry1 = True
+                            bolRegDiffers = True
                         End If
                 End Select
 
                 'レジストリの値が既存と異なる場合
-                If (True = bolRegstry1) Then
+                If (True = bolRegDiffers) Then
                     'TITLE指定が存在するなら確認メッセージを表示
                     If ("" <> psttSetup.Regs(intI).RegTitle) Then
                         strMsg = ""
