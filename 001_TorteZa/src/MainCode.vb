@@ -314,11 +314,9 @@ Partial Module MainCode
 
         lngSub1 = 0
         lngSub1a = 0
-        Dim obj As REGCls
-        obj = pclsREG
         strArraySubKey = Nothing
         ReDim strArraySubKey(0)
-        With obj
+        With pclsREG
             .HKEY = REGCls.REGTOPKEY.HKEY_CURRENT_USER
             .SubKey = strSkLiveAccountSection
             lngSub = .GetSubkeys(strArySubKeysCU)
@@ -412,11 +410,9 @@ Partial Module MainCode
                 Dim strParam() As String
                 Dim strLogFilename As String
 
-                Dim strOK As String = pobjMF.CutQuote(Param)
-
                 ' The unquoted parameter must hold at least four comma-separated fields. Fewer
                 ' fields make the indexing below throw.
-                strParam = Split(strOK, ",")
+                strParam = Split(pobjMF.CutQuote(Param), ",")
                 Dim strCmdLine As String = ""
                 pclsFS.MakeShortCutMenu(FSCls.MSCMMM.CURRENTUSERS_STARTUP, "", strParam(0), strParam(1), strParam(2), strParam(3), True, strCmdLine)
                 strLogFilename = My.Application.Info.DirectoryPath & "\startup.log"
