@@ -840,14 +840,14 @@ MainWin_Load_0:
             ' temp copy runs.
             Case "/u"
                 '自分自身をテンポラリにコピーしてそこで実行
-                Dim pstrMyPath As String
+                Dim strMyPath As String
                 Dim bolCopyFlg As Boolean
                 Dim strNewCL As String
 
-                pstrMyPath = ""
+                strMyPath = ""
                 intI = 0
                 bolCopyFlg = False
-                pstrMyPath = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFileName)
+                strMyPath = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFileName)
 
                 pstrRunPath = My.Application.Info.DirectoryPath
                 ' The copy is retried up to 100 times. It counts as done only once the file is
@@ -885,7 +885,7 @@ MainWin_Load_0:
                     ' The installed exe path goes last, so /uninstall reads it as
                     ' pstrORGSetupFilePath: the third argument without /h, the fourth with /h.
                     ' Example: /u "C:\X\a.log" becomes /uninstall "C:\X\a.log" "C:\X\setup.exe".
-                    strNewCL = strNewCL & " """ & pstrMyPath & """"
+                    strNewCL = strNewCL & " """ & strMyPath & """"
                 End If
 
                 '自分自身をテンポラリにコピーして実行
@@ -2190,7 +2190,7 @@ OkKey_Click_Error:
         Dim intRead As Integer
         Dim strSearch() As String
         Dim strSearchPath() As String
-        Dim strStringAry2() As String
+        Dim strUserFields() As String
         Dim strOneFile() As String
         Dim strFileInfo() As String
         Dim strObj1 As String
@@ -2533,16 +2533,16 @@ OkKey_Click_Error:
 
                             ' The copy keeps that layout, with the hive replaced by HKEY_USERS and
                             ' the section prefixed by the user's SID.
-                            ReDim strStringAry2(strOneFile.Length)
-                            strStringAry2(1) = "HKEY_USERS"
-                            strStringAry2(2) = strSearchPath(intK) & "\" & strOneFile(2)
+                            ReDim strUserFields(strOneFile.Length)
+                            strUserFields(1) = "HKEY_USERS"
+                            strUserFields(2) = strSearchPath(intK) & "\" & strOneFile(2)
 
-                            If (UBound(strStringAry2) > 2) Then
-                                strStringAry2(3) = strOneFile(3)
+                            If (UBound(strUserFields) > 2) Then
+                                strUserFields(3) = strOneFile(3)
                             End If
 
-                            RemoveReg(strStringAry2)
-                            strStringAry2 = Nothing
+                            RemoveReg(strUserFields)
+                            strUserFields = Nothing
                         Next
 
                         ' RemoveRegSKLIB receives the same matched SIDs.
