@@ -7,7 +7,7 @@ Partial Module MainCode
     Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Integer, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
     Public Declare Function SendMessageTimeout Lib "user32" Alias "SendMessageTimeoutA" (ByVal hwnd As Integer, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer, ByVal fuFlags As Integer, ByVal uTimeout As Integer, ByVal lpdwResult As Integer) As Integer
-    Public Declare Function GetLastActivePopup Lib "user32" (ByVal hwndOwnder As Integer) As Integer
+    Public Declare Function GetLastActivePopup Lib "user32" (ByVal hwndOwner As Integer) As Integer
     Public Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
     Public Declare Function IsWindow Lib "user32" (ByVal hwnd As Integer) As Integer
     Public Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
@@ -105,13 +105,13 @@ Partial Module MainCode
     Public pclsFS As New FSCls
     Public pclsCTL As New clsControl
     Public pstrHidemaruPath As String
-    Public pstrHidemaruMailPAth As String
+    Public pstrHidemaruMailPath As String
     Public pstrSetupIniFilename As String
     Public pstrSetupLogFilename As String
     Public pintAllFileSize As Integer
 
     Public pbolCopyResult As Boolean
-    Public pbolOverWirteFlg As Boolean
+    Public pbolOverWriteFlg As Boolean
     Public pintOverWriteResult As Integer
     Public pbolUninstallFlg As Boolean
     Public psttSetup As SetupIni
