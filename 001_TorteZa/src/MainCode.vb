@@ -7,7 +7,7 @@ Partial Module MainCode
     Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Integer, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
     Public Declare Function SendMessageTimeout Lib "user32" Alias "SendMessageTimeoutA" (ByVal hwnd As Integer, ByVal msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer, ByVal fuFlags As Integer, ByVal uTimeout As Integer, ByVal lpdwResult As Integer) As Integer
-    Public Declare Function GetLastActivePopup Lib "user32" (ByVal hwndOwnder As Integer) As Integer
+    Public Declare Function GetLastActivePopup Lib "user32" (ByVal hwndOwner As Integer) As Integer
     Public Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
     Public Declare Function IsWindow Lib "user32" (ByVal hwnd As Integer) As Integer
     Public Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
@@ -105,13 +105,13 @@ Partial Module MainCode
     Public pclsFS As New FSCls
     Public pclsCTL As New clsControl
     Public pstrHidemaruPath As String
-    Public pstrHidemaruMailPAth As String
+    Public pstrHidemaruMailPath As String
     Public pstrSetupIniFilename As String
     Public pstrSetupLogFilename As String
     Public pintAllFileSize As Integer
 
     Public pbolCopyResult As Boolean
-    Public pbolOverWirteFlg As Boolean
+    Public pbolOverWriteFlg As Boolean
     Public pintOverWriteResult As Integer
     Public pbolUninstallFlg As Boolean
     Public psttSetup As SetupIni
@@ -134,9 +134,7 @@ Partial Module MainCode
         Dim lngRet As Integer
         Dim strArySubKey() As String
         Dim strArySubKeysCU() As String
-        Dim strArySubKeys() As String
         Dim lngSkyDrives As Integer
-        Dim strArrySubKey() As String
         Dim bolFound As Boolean
         Dim intcnt As Integer
         Dim intServerType As Integer
@@ -201,7 +199,7 @@ Partial Module MainCode
         Dim lngSub As Integer = 0
         Dim strArySubKeys() As String = Nothing
         Dim intcnt As Integer = 0
-        Dim strFifename As String = ""
+        Dim strFilename As String = ""
         Dim strRegPath As String = ""
         Dim intLenCnt As Integer = 0
         Dim strTargetPath As String
@@ -233,12 +231,12 @@ Partial Module MainCode
                         ' entry that records the same folder keeps the library in place.
                         For intcnt = 0 To lngHM - 1
                             .SubKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strArySubKeys(intcnt)
-                            .GetValue("sk.lib.dll", "", strFifename)
+                            .GetValue("sk.lib.dll", "", strFilename)
 
                             ' The comparison ignores case but is otherwise exact. The value stored
                             ' by SetSKLIB must be the folder without the file name and without a
                             ' trailing backslash, or it will never match.
-                            If LCase$(strFifename) = LCase$(strTargetPath) Then
+                            If LCase$(strFilename) = LCase$(strTargetPath) Then
                                 Return False
                             End If
                         Next
@@ -280,7 +278,7 @@ Partial Module MainCode
         Dim strArySubKeys() As String = Nothing
         Dim intcnt As Integer = 0
         Dim intLoop As Integer = 0
-        Dim strFifename As String = ""
+        Dim strFilename As String = ""
         Dim strRegPath As String = ""
         Dim strHex As String = ""
         Dim intLenCnt As Integer = 0
@@ -316,11 +314,9 @@ Partial Module MainCode
 
         lngSub1 = 0
         lngSub1a = 0
-        Dim obj As REGCls
-        obj = pclsREG
         strArraySubKey = Nothing
         ReDim strArraySubKey(0)
-        With obj
+        With pclsREG
             .HKEY = REGCls.REGTOPKEY.HKEY_CURRENT_USER
             .SubKey = strSkLiveAccountSection
             lngSub = .GetSubkeys(strArySubKeysCU)
@@ -414,11 +410,9 @@ Partial Module MainCode
                 Dim strParam() As String
                 Dim strLogFilename As String
 
-                Dim strOK As String = pobjMF.CutQuote(Param)
-
                 ' The unquoted parameter must hold at least four comma-separated fields. Fewer
                 ' fields make the indexing below throw.
-                strParam = Split(strOK, ",")
+                strParam = Split(pobjMF.CutQuote(Param), ",")
                 Dim strCmdLine As String = ""
                 pclsFS.MakeShortCutMenu(FSCls.MSCMMM.CURRENTUSERS_STARTUP, "", strParam(0), strParam(1), strParam(2), strParam(3), True, strCmdLine)
                 strLogFilename = My.Application.Info.DirectoryPath & "\startup.log"

@@ -93,7 +93,7 @@ Public Class MainWin
         ' the display scale. Example: a width of 107 gives 107 / 71 ≈ 1.51. Me.Width uses it
         ' directly, and pclsCTL gets it as SIZEPARAM.
         If (Not (ScaleLabel.Width = 71)) Then
-            adblScaleW = CDbl(ScaleLabel.Width / 71)
+            adblScaleW = ScaleLabel.Width / 71
         End If
         pintScaleW = adblScaleW
         pclsCTL.SIZEPARAM = adblScaleW
@@ -165,10 +165,10 @@ Public Class MainWin
 
                 ' Index 0 of these tables is never used. Lists run from 1 and end at the first
                 ' entry whose key field is empty, so at most 1000 entries are read.
-                ReDim psttSetup.Files(1000)
-                ReDim psttSetup.Regs(1000)
-                ReDim psttSetup.RemoveRegs(1000)
-                ReDim psttSetup.MenuItem(1000)
+                ReDim psttSetup.Files(MAXSETUPFILES)
+                ReDim psttSetup.Regs(MAXSETUPFILES)
+                ReDim psttSetup.RemoveRegs(MAXSETUPFILES)
+                ReDim psttSetup.MenuItem(MAXSETUPFILES)
 
                 pstrSetupIniFilename = strCL(1)
 
@@ -579,9 +579,9 @@ MainWin_Load_0:
                                               CInt((InfoPanel.ClientRectangle.Height - InfoLabel.Height) / 2), _
                                               InfoPanel.ClientRectangle.Width - pclsCTL.FORMMARGIN, -1)
 
-                ReDim psttSetup.Files(1000)
-                ReDim psttSetup.Regs(1000)
-                ReDim psttSetup.RemoveRegs(1000)
+                ReDim psttSetup.Files(MAXSETUPFILES)
+                ReDim psttSetup.Regs(MAXSETUPFILES)
+                ReDim psttSetup.RemoveRegs(MAXSETUPFILES)
 
                 pstrRunPath = My.Application.Info.DirectoryPath
                 '最後に\が有れば除く
@@ -840,14 +840,14 @@ MainWin_Load_0:
             ' temp copy runs.
             Case "/u"
                 '自分自身をテンポラリにコピーしてそこで実行
-                Dim pstrMyPath As String
+                Dim strMyPath As String
                 Dim bolCopyFlg As Boolean
                 Dim strNewCL As String
 
-                pstrMyPath = ""
+                strMyPath = ""
                 intI = 0
                 bolCopyFlg = False
-                pstrMyPath = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFileName)
+                strMyPath = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiFileName)
 
                 pstrRunPath = My.Application.Info.DirectoryPath
                 ' The copy is retried up to 100 times. It counts as done only once the file is
@@ -885,7 +885,7 @@ MainWin_Load_0:
                     ' The installed exe path goes last, so /uninstall reads it as
                     ' pstrORGSetupFilePath: the third argument without /h, the fourth with /h.
                     ' Example: /u "C:\X\a.log" becomes /uninstall "C:\X\a.log" "C:\X\setup.exe".
-                    strNewCL = strNewCL & " """ & pstrMyPath & """"
+                    strNewCL = strNewCL & " """ & strMyPath & """"
                 End If
 
                 '自分自身をテンポラリにコピーして実行
@@ -978,7 +978,7 @@ MainWin_Load_0:
         End With
 
         '64bitOSの場合は32bit版の登録ツールを用意する
-        pstrAsmReg32Path = pstrTempFolder & "\TorteZa2.exe"
+        pstrAsmReg32Path = pstrTempFolder & "\" & ASMREG32NAME
         ' On 64-bit Windows a separate 32-bit registration tool is written to the temp folder.
         ' REGASM undo runs it after the normal one, and FormClosed deletes it.
         If (True = pbolX64Flg) Then
@@ -1037,7 +1037,7 @@ MainWin_Load_Error:
         strIN = pobjMF.GetMyFileInfo(MyFunction.GMFI.gmfiPath)
 
         'ファイル情報
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             If ("" = psttSetup.Files(intI).Filename) Then
                 Exit For
             End If
@@ -1292,7 +1292,7 @@ MainWin_Load_Error:
                 Else
                     ' Message 16 is WM_CLOSE. The loop repeats FindWindow, so each editor window
                     ' is closed in turn until none is found.
-                    SendMessageTimeout(HidemaruHandle, 16, 0, 0, 3, 500, intI)
+                    SendMessageTimeout(HidemaruHandle, WM_CLOSE, 0, 0, 3, 500, intI)
                 End If
             Loop
         End If
@@ -1343,11 +1343,11 @@ EndHidemaruMail_RETRY:
                 ' Message 273 is WM_COMMAND. Both commands are posted rather than sent, so this
                 ' thread does not wait for them. The 100 ms sleeps give the window time to act.
                 ' IsWindow guards each post because the window may already be gone.
-                PostMessage(TurukameHandle, 273, 40157, 0)
+                PostMessage(TurukameHandle, WM_COMMAND, 40157, 0)
             End If
             Sleep(100)
             If (0 <> IsWindow(TurukameHandle)) Then
-                PostMessage(TurukameHandle, 273, 40085, 0)
+                PostMessage(TurukameHandle, WM_COMMAND, 40085, 0)
             End If
             Sleep(100)
             ' GetTickCount counts milliseconds, so the wait below gives up after 15000 ms, 15
@@ -1504,7 +1504,7 @@ EndHidemaruMail_RETRY:
         Dim strObj2 As String
         Dim strObj3 As String
         Dim strObj4 As String
-        Dim bolRegstry1 As Boolean
+        Dim bolRegDiffers As Boolean
 
         Dim strLogName As String
 
@@ -1533,7 +1533,7 @@ EndHidemaruMail_RETRY:
 
         ' Every listed file must exist beside this exe before copying starts. The first missing
         ' one stops the install.
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             If ("" = psttSetup.Files(intI).Filename) Then
                 Exit For
             End If
@@ -1613,7 +1613,7 @@ EndHidemaruMail_RETRY:
         strObj1 = ""
         ' An entry is written only when the current value differs. The log keeps the previous
         ' value as "REG,<hive>,<section>,<key>,<old value>".
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             If ("" = psttSetup.Regs(intI).RegHKey) Then
                 Exit For
             End If
@@ -1622,7 +1622,7 @@ EndHidemaruMail_RETRY:
             intCount = 0
             strObj4 = ""
             strObj1 = ""
-            bolRegstry1 = False
+            bolRegDiffers = False
 
             'RegHKey/RegSection/RegTypeが記述されていた場合
             If (Not ("" = psttSetup.Regs(intI).RegHKey) And _
@@ -1652,7 +1652,7 @@ EndHidemaruMail_RETRY:
                 If ("\" = Microsoft.VisualBasic.Left(psttSetup.Regs(intI).RegSection, 1)) Then
                     psttSetup.Regs(intI).RegSection = Mid(psttSetup.Regs(intI).RegSection, 2)
                 End If
-                pobjMF.RegSeciton = psttSetup.Regs(intI).RegSection
+                pobjMF.RegSection = psttSetup.Regs(intI).RegSection
 
                 '値の型に応じて現在の値と比較する
                 Select Case psttSetup.Regs(intI).RegType
@@ -1662,7 +1662,7 @@ EndHidemaruMail_RETRY:
                         ' reads as 0. Such an entry compares equal and is never written.
                         intK = CInt(Val(psttSetup.Regs(intI).RegValue))
                         If (intK <> intCount) Then
-                            bolRegstry1 = True
+                            bolRegDiffers = True
                         End If
 
                     Case "REG_SZ"
@@ -1671,12 +1671,12 @@ EndHidemaruMail_RETRY:
                         strObj4 = CStr(pobjMF.RegistoryGet(psttSetup.Regs(intI).RegKey, ""))
                         strObj3 = psttSetup.Regs(intI).RegValue
                         If (strObj3 <> strObj4) Then
-                            bolRegstry1 = True
+                            bolRegDiffers = True
                         End If
                 End Select
 
                 'レジストリの値が既存と異なる場合
-                If (True = bolRegstry1) Then
+                If (True = bolRegDiffers) Then
                     'TITLE指定が存在するなら確認メッセージを表示
                     If ("" <> psttSetup.Regs(intI).RegTitle) Then
                         strMsg = ""
@@ -1749,7 +1749,7 @@ EndHidemaruMail_RETRY:
         Next intI
 
         'removereg情報をログへ書き込む
-        For intI = 1 To 1000
+        For intI = 1 To MAXSETUPFILES
             ' REMOVEREG lines only record keys for the uninstaller to delete; nothing is removed
             ' during install.
             If ("" = psttSetup.RemoveRegs(intI).RegHKey) Then
@@ -1855,7 +1855,7 @@ EndHidemaruMail_RETRY:
                 End If
 
                 strMenuName = ""
-                For intI = 1 To 1000
+                For intI = 1 To MAXSETUPFILES
                     If ("" = psttSetup.MenuItem(intI).Title) Then
                         Exit For
                     End If
@@ -1918,7 +1918,7 @@ EndHidemaruMail_RETRY:
             strAppID = Microsoft.VisualBasic.Left(strAppID, intI - 1)
         End If
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_LOCAL_MACHINE
-        pobjMF.RegSeciton = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strAppID
+        pobjMF.RegSection = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & strAppID
 
         'バージョン情報を取得
         strData = ""
@@ -2190,7 +2190,7 @@ OkKey_Click_Error:
         Dim intRead As Integer
         Dim strSearch() As String
         Dim strSearchPath() As String
-        Dim strStringAry2() As String
+        Dim strUserFields() As String
         Dim strOneFile() As String
         Dim strFileInfo() As String
         Dim strObj1 As String
@@ -2533,16 +2533,16 @@ OkKey_Click_Error:
 
                             ' The copy keeps that layout, with the hive replaced by HKEY_USERS and
                             ' the section prefixed by the user's SID.
-                            ReDim strStringAry2(strOneFile.Length)
-                            strStringAry2(1) = "HKEY_USERS"
-                            strStringAry2(2) = strSearchPath(intK) & "\" & strOneFile(2)
+                            ReDim strUserFields(strOneFile.Length)
+                            strUserFields(1) = "HKEY_USERS"
+                            strUserFields(2) = strSearchPath(intK) & "\" & strOneFile(2)
 
-                            If (UBound(strStringAry2) > 2) Then
-                                strStringAry2(3) = strOneFile(3)
+                            If (UBound(strUserFields) > 2) Then
+                                strUserFields(3) = strOneFile(3)
                             End If
 
-                            RemoveReg(strStringAry2)
-                            strStringAry2 = Nothing
+                            RemoveReg(strUserFields)
+                            strUserFields = Nothing
                         Next
 
                         ' RemoveRegSKLIB receives the same matched SIDs.
