@@ -12,7 +12,7 @@ Partial Public Class PrevWin
     '--> 2006.03.08② マップから追加のためのフラグ
     '<---
 
-    Private d As Boolean
+    Private mbolWheelAtBottom As Boolean
 
     ''' <summary>
     ''' Every branch that closes the form first sets MainCode.pamActionMode, so the caller reads

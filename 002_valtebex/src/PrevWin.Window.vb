@@ -444,7 +444,7 @@ Partial Public Class PrevWin
                     Else
                         NSScroll.Value = NSScroll.Maximum
                     End If
-                    d = False
+                    mbolWheelAtBottom = False
                 End If
             Else
                 NSScroll.Value = NSScroll.Minimum
@@ -452,15 +452,15 @@ Partial Public Class PrevWin
             Return
         End If
 
-        ' Scrolling past the end takes two steps: the first clamps to the bottom and sets d, and
-        ' the next downward notch with d set opens the next page at its top.
+        ' Scrolling past the end takes two steps: the first clamps to the bottom and sets
+        ' mbolWheelAtBottom, and the next downward notch with it set opens the next page at its top.
         If i > (NSScroll.Maximum - NSScroll.LargeChange) Then
-            If d = True Then
+            If mbolWheelAtBottom = True Then
                 '次のページへ
                 If CInt(ToolBar.Items.Item("TB_PAGENO").Text) < pintMaxPage Then
                     mNextPage_Click(mNextPage, New EventArgs())
                     NSScroll.Value = NSScroll.Minimum
-                    d = False
+                    mbolWheelAtBottom = False
                 End If
             Else
                 If (i + NSScroll.LargeChange) >= NSScroll.Maximum Then
@@ -470,7 +470,7 @@ Partial Public Class PrevWin
                     Else
                         NSScroll.Value = NSScroll.Minimum
                     End If
-                    d = True
+                    mbolWheelAtBottom = True
                 End If
             End If
             Return
@@ -483,7 +483,7 @@ Partial Public Class PrevWin
             NSScroll.Value = NSScroll.Maximum
         End If
 
-        d = False
+        mbolWheelAtBottom = False
     End Sub
 
 
