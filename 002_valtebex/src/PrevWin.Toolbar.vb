@@ -596,7 +596,7 @@ Err_Prev_PL_KeyPress:
     ''' Applies the zoom chosen from the list, then redraws the active frame outline and resets the
     ''' scroll bars and the paper position. Errors are only logged.
     ''' </summary>
-    Private Sub ParList_SeletedIndexChanged()
+    Private Sub ParList_SelectedIndexChanged()
         Try
             MainCode.ViewPar = Val(ToolBar.Items("TB_PARLIST").Text) / 100.0#
             MainCode.ResizePaperSize()    '用紙サイズを設定する

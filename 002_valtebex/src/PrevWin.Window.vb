@@ -340,7 +340,7 @@ Partial Public Class PrevWin
 
             ' The handlers are attached only after the toolbar and page are set up, so the changes
             ' made above do not fire them.
-            AddHandler ParList.SelectedIndexChanged, AddressOf ParList_SeletedIndexChanged
+            AddHandler ParList.SelectedIndexChanged, AddressOf ParList_SelectedIndexChanged
             AddHandler ParList.GotFocus, AddressOf ParList_GotFocus
             AddHandler ParList.KeyDown, AddressOf ParList_KeyDown
             AddHandler ParList.KeyPress, AddressOf ParList_KeyPress
