@@ -1,9 +1,6 @@
 Partial Public Class PrevWin
 	Inherits System.Windows.Forms.Form
 
-#Region "Windows フォーム デザイナで生成されたコード "
-#End Region
-
 	'プリントプレビュー表示ロードされたフラグ
 	'マウス位置、サイズ取得
 

@@ -471,7 +471,5 @@ ErrorHandle:
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         pfrmPrevWin.Left = Screen.PrimaryScreen.Bounds.Width * 2
     End Sub
-#Region "クリックイベントの差し込み"
-#End Region
 
 End Class

@@ -9,10 +9,6 @@ Partial Public Class PrevWin
 
     ' コントロールフォーカス用
 
-#Region "Windows フォーム デザイナで生成されたコード "
-
-#End Region
-
     ''' <summary>
     ''' On close, save the window layout and zoom, then compare the template file with
     ''' pstrOriginalBuffer to decide whether edits must be kept or rolled back.
