@@ -2,7 +2,7 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class PrevWin
     Inherits System.Windows.Forms.Form
 
-#Region " Create MenuItem "
+#Region "選択枠の辺のドラッグ"
     Private Sub VBar_MouseUp _
     (ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim pbolMD As Boolean
