@@ -181,7 +181,7 @@ Partial Public Class PrevWin
 							ElseIf NSScroll.Maximum < wNewValue Then
 								NSScroll.Value = NSScroll.Maximum
 							Else
-								NSScroll.Value = CInt(wNewValue)
+								NSScroll.Value = wNewValue
 							End If
 						Else
 							If VBarTop.Top + Paper.Top < 0 Then
@@ -199,7 +199,7 @@ Partial Public Class PrevWin
 							ElseIf NSScroll.Maximum < wNewValue Then
 								NSScroll.Value = NSScroll.Maximum
 							Else
-								NSScroll.Value = CInt(wNewValue)
+								NSScroll.Value = wNewValue
 							End If
 						End If
 						'横スクロールバーの設定
@@ -215,7 +215,7 @@ Partial Public Class PrevWin
 							ElseIf WEScroll.Maximum < wNewValue Then
 								WEScroll.Value = WEScroll.Maximum
 							Else
-								WEScroll.Value = CInt(wNewValue)
+								WEScroll.Value = wNewValue
 							End If
 						Else
 							If VBarLeft.Left + Paper.Left < 0 Then
@@ -233,7 +233,7 @@ Partial Public Class PrevWin
 							ElseIf WEScroll.Maximum < wNewValue Then
 								WEScroll.Value = WEScroll.Maximum
 							Else
-								WEScroll.Value = CInt(wNewValue)
+								WEScroll.Value = wNewValue
 							End If
 						End If
 
@@ -295,7 +295,7 @@ Partial Public Class PrevWin
 						wNewValue = NSScroll.Minimum
 					End If
 					pobjMF.InfoErrorLog("PW:KD(UP):" & CStr(wNewValue))
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 					pobjMF.InfoErrorLog("PW:KD(UP):" & CStr(NSScroll.Value))
 				End If
 				Exit Sub
@@ -316,7 +316,7 @@ Partial Public Class PrevWin
 						wNewValue = NSScroll.Maximum - NSScroll.LargeChange + 1
 					End If
 					pobjMF.InfoErrorLog("PW:KD(DOWN):" & CStr(wNewValue))
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 					pobjMF.InfoErrorLog("PW:KD(DOWN):" & CStr(NSScroll.Value))
 				End If
 				Exit Sub
@@ -325,7 +325,7 @@ Partial Public Class PrevWin
 				If wNewValue > WEScroll.Maximum - WEScroll.LargeChange + 1 Then
 					wNewValue = WEScroll.Maximum - WEScroll.LargeChange + 1
 				End If
-				WEScroll.Value = CInt(wNewValue)
+				WEScroll.Value = wNewValue
 				Exit Sub
 				'前項移動(左)
 			Case System.Windows.Forms.Keys.Left
@@ -333,7 +333,7 @@ Partial Public Class PrevWin
 				If wNewValue < WEScroll.Minimum Then
 					wNewValue = WEScroll.Minimum
 				End If
-				WEScroll.Value = CInt(wNewValue)
+				WEScroll.Value = wNewValue
 				Exit Sub
 				'上ページ移動(LargeChange分移動する）
 			Case System.Windows.Forms.Keys.PageUp
@@ -350,7 +350,7 @@ Partial Public Class PrevWin
 					If wNewValue < NSScroll.Minimum Then
 						wNewValue = NSScroll.Minimum
 					End If
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 				End If
 				Exit Sub
 				'下ページ移動(LargeChange分移動する）
@@ -365,7 +365,7 @@ Partial Public Class PrevWin
 					If wNewValue > NSScroll.Maximum - NSScroll.LargeChange + 1 Then
 						wNewValue = NSScroll.Maximum - NSScroll.LargeChange + 1
 					End If
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 				End If
 				Exit Sub
 				'先頭へ
