@@ -191,8 +191,8 @@ Public Class MainCls
             ' The two posted messages are a left-button down and up on the found window, so the
             ' editor sees a click that switches it to the other view; 0 is then returned instead
             ' of the action mode.
-            FromHWND = PostMessage(RetValue, &H201, 1, &HA0032)
-            FromHWND = PostMessage(RetValue, &H202, 0, &HA0032)
+            FromHWND = PostMessage(RetValue, WM_LBUTTONDOWN, 1, &HA0032)
+            FromHWND = PostMessage(RetValue, WM_LBUTTONUP, 0, &HA0032)
             Call ReleaseObject(0)
             Return 0
         Else
@@ -303,8 +303,8 @@ B_ERROR1:
             ' In preview mode the change request targets the layout-editing window, the reverse of
             ' ShowEdit.
             RetValue = pobjMF.GetWindowHwnd(FromHWND, "レイアウト編集")
-            FromHWND = PostMessage(RetValue, &H201, 1, &HA0032)
-            FromHWND = PostMessage(RetValue, &H202, 0, &HA0032)
+            FromHWND = PostMessage(RetValue, WM_LBUTTONDOWN, 1, &HA0032)
+            FromHWND = PostMessage(RetValue, WM_LBUTTONUP, 0, &HA0032)
             Call ReleaseObject(0)
             Return 0
         Else
