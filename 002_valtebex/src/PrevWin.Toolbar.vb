@@ -559,7 +559,7 @@ Err_mBoxAdd_Click:
                     ' becomes "400%".
                     If tint < 50 Then
                         .Text = "50%"
-                    ElseIf tint > 400 Then
+                    ElseIf tint > MainCode.MAX_PAR Then
                         .Text = "400%"
                     Else
                         .Text = sstr & "%"

@@ -35,8 +35,8 @@ Partial Public Class PrevWin
         If intTmp < 50 Then
             strActText = "50%"
         End If
-        If intTmp > 400 Then
-            strActText = CStr(400) & "%"
+        If intTmp > MAX_PAR Then
+            strActText = CStr(MAX_PAR) & "%"
         End If
         ' 縮率の保存
         pobjMF.RegistorySave("ParList", strActText)
