@@ -256,10 +256,7 @@ Err_Box_KeyDown:
 		Box_KeyDown(sender, e)
 	End Sub
 	Private Sub OkKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkKey.Click
-		Dim objMF As MyFunction
-		
-		objMF = pobjMF
-		With objMF
+		With pobjMF
 			
 			.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
 			.RegSeciton = "Software\Evdeza\Valtebex\Conf"

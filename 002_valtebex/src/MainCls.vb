@@ -461,9 +461,7 @@ B_ERROR0:
     ''' </summary>
     Public ReadOnly Property ErrorMessage() As String
         Get
-            Dim strMsg As String
-            strMsg = mstrErrorMessage
-            Return strMsg
+            Return mstrErrorMessage
         End Get
     End Property
 #End Region

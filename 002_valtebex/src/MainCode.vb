@@ -281,8 +281,7 @@ Module MainCode
     ''' </summary>
     Public Sub ReleaseObject(Optional ByVal ReleaseMode As Integer = 0)
         pobjMF.InfoErrorLog("Call MainCode:ReleaseObject(" & ReleaseMode & ")")
-        Dim i As Integer = ReleaseMode
-        Select Case i
+        Select Case ReleaseMode
             Case 0
                 pobjHMAPI = Nothing
         End Select
@@ -312,7 +311,6 @@ L0:
         On Error Resume Next
 
         'Select Caseで有効な値は まずどのフォームからかを指定する必要あり
-        Dim aTop As Integer
         ' Only "PrevWin" is handled, and it sizes the global pfrmPrevWin.
         Select Case AForm.Name
 
@@ -325,8 +323,7 @@ L0:
                         .MainPanel.Top = .ToolBar.Height
                         .MainPanel.Left = 0
                         .MainPanel.Width = .ClientRectangle.Width
-                        aTop = .ClientRectangle.Height - (.ToolBar.Height + .StatusBar.Height)
-                        .MainPanel.Height = aTop
+                        .MainPanel.Height = .ClientRectangle.Height - (.ToolBar.Height + .StatusBar.Height)
                     End If
                 End With
 
