@@ -1541,11 +1541,11 @@ L0:
         'テンプレートのフォルダ存在チェック
         On Error Resume Next
 
-        Dim TitleString, DateString As String
+        Dim TitleString, AppDataPath As String
         Dim i As Integer = 0
 
         TitleString = ""
-        DateString = ""
+        AppDataPath = ""
 
         '最上位パス
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
@@ -1560,10 +1560,10 @@ L0:
             If pstrTemplatePath = "" Then
                 ' If the ApplicationData path contains "Roaming", both the template folder and
                 ' MyPath go beneath it. Otherwise the template folder sits under MyPath.
-                DateString = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
-                If InStr(1, DateString, "Roaming") <> 0 Then
-                    pstrTemplatePath = DateString & "\Evdeza\VALTEBEX\Template"
-                    pstrMyPath = DateString & "\Evdeza\VALTEBEX"
+                AppDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+                If InStr(1, AppDataPath, "Roaming") <> 0 Then
+                    pstrTemplatePath = AppDataPath & "\Evdeza\VALTEBEX\Template"
+                    pstrMyPath = AppDataPath & "\Evdeza\VALTEBEX"
                 Else
                     pstrTemplatePath = pstrMyPath & "\Template"
                 End If
