@@ -1541,10 +1541,10 @@ L0:
         'テンプレートのフォルダ存在チェック
         On Error Resume Next
 
-        Dim TitleString, AppDataPath As String
+        Dim ProbeFileName, AppDataPath As String
         Dim i As Integer = 0
 
-        TitleString = ""
+        ProbeFileName = ""
         AppDataPath = ""
 
         '最上位パス
@@ -1578,13 +1578,13 @@ L0:
             'フォルダ存在確認
             If pFileCls.CheckFolder(pstrTemplatePath) Then
                 '確認
-                TitleString = "_____test.hpt"
+                ProbeFileName = "_____test.hpt"
                 ' Writing a probe file and then checking that it exists tests whether the folder
                 ' is writable. On success the probe is deleted. On failure the move dialog asks
                 ' for another folder.
-                pFileCls.TextWriteAll(pstrTemplatePath & "\" & TitleString, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
+                pFileCls.TextWriteAll(pstrTemplatePath & "\" & ProbeFileName, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
                 'そしてテンプファイルあるか？
-                If Not pFileCls.CheckFile(pstrTemplatePath & "\" & TitleString) Then
+                If Not pFileCls.CheckFile(pstrTemplatePath & "\" & ProbeFileName) Then
                     pbolMoveDialogFlg = True
                     pstrMoveResult = ""
                     Dim mfrmMove As New frmMoveWin
@@ -1599,7 +1599,7 @@ L0:
                         pstrMyPath = Mid(pstrTemplatePath, 1, i - 1)
                     End If
                 Else
-                    pFileCls.DeleteFile(pstrTemplatePath & "\" & TitleString, FSCls.FILEDELETEMODE.NoMessage)
+                    pFileCls.DeleteFile(pstrTemplatePath & "\" & ProbeFileName, FSCls.FILEDELETEMODE.NoMessage)
                 End If
             Else
                 'フォルダ作成
@@ -1616,10 +1616,10 @@ L0:
                         pstrMyPath = Mid(pstrTemplatePath, 1, i - 1)
                     End If
                 Else
-                    TitleString = "_____test.hpt"
-                    pFileCls.TextWriteAll(pstrTemplatePath & "\" & TitleString, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
+                    ProbeFileName = "_____test.hpt"
+                    pFileCls.TextWriteAll(pstrTemplatePath & "\" & ProbeFileName, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
                     'そしてテンプファイルあるか？
-                    If Not pFileCls.CheckFile(pstrTemplatePath & "\" & TitleString) Then
+                    If Not pFileCls.CheckFile(pstrTemplatePath & "\" & ProbeFileName) Then
                         pbolMoveDialogFlg = True
                         pstrMoveResult = ""
                         Dim mfrmMove As New frmMoveWin
@@ -1632,7 +1632,7 @@ L0:
                             pstrMyPath = Mid(pstrTemplatePath, 1, i - 1)
                         End If
                     Else
-                        pFileCls.DeleteFile(pstrTemplatePath & "\" & TitleString, FSCls.FILEDELETEMODE.NoMessage)
+                        pFileCls.DeleteFile(pstrTemplatePath & "\" & ProbeFileName, FSCls.FILEDELETEMODE.NoMessage)
                     End If
                 End If
             End If
