@@ -40,7 +40,7 @@ Module MainCode
     ''' <summary>
     ''' This is a factor, not a percentage: 1.5 means 150%.
     ''' </summary>
-    Public pdblViewAccept As Double                 '倍率
+    Public pdblViewRatio As Double                  '倍率
     Public pstrErrorMessage As String               'エラーメッセージ
     Public pintMargin As Integer                    'マージンすとっぷ幅
     ''' <summary>
@@ -502,7 +502,7 @@ L0:
         Dim aLabel As Label
 
         'マージンラインを削除する
-        dblRatio = pdblViewAccept   '倍率
+        dblRatio = pdblViewRatio   '倍率
         ' The eight one-pixel labels make an L at each corner, running from the paper edge to the
         ' corner of the printable area. Painting them in the panel's back colour hides them, while
         ' their positions still follow the zoom. Example: MinMarginLeftT 5 at 1.5 puts the line at
@@ -615,10 +615,10 @@ L0:
         ' This strips exactly one trailing character, so the combo text must end in a single
         ' suffix such as "%". Plain "150" would become "15" and give 0.15.
         strAfterRatio = Left(strRatio, Len(strRatio) - 1)
-        ' The factor is the percentage over 100, so "150%" gives 1.5. It is kept in pdblViewAccept
+        ' The factor is the percentage over 100, so "150%" gives 1.5. It is kept in pdblViewRatio
         ' for RemoveMarginLine and other readers.
         dblRatio = strAfterRatio / 100     '約定
-        pdblViewAccept = dblRatio
+        pdblViewRatio = dblRatio
         '連動
         pfrmPrevWin.Paper.SetBounds(pfrmPrevWin.Paper.Left, pfrmPrevWin.Paper.Top, HPTForm.DeviceSection.PaperWidthT * dblRatio, HPTForm.DeviceSection.PaperHeightT * dblRatio)
         '
