@@ -251,7 +251,7 @@ Err_Box_KeyDown:
 		
 	End Sub
 	
-	Private Sub PrintKeyBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PrintKeyBox.KeyDown, PrePrintKeyBox.KeyDown, UndoKeyBox.KeyDown, RedoKeyBox.KeyDown, ModeKeyBox.KeyDown
+	Private Sub KeyBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PrintKeyBox.KeyDown, PrePrintKeyBox.KeyDown, UndoKeyBox.KeyDown, RedoKeyBox.KeyDown, ModeKeyBox.KeyDown
 		' All five boxes share this handler and are told apart by sender.
 		Box_KeyDown(sender, e)
 	End Sub
