@@ -1377,7 +1377,6 @@ L0:
         Dim strTitle As String = "MCODE:MAIN()"
         Dim strVersion As String
         Dim i As Integer = 0
-        Dim temp As String = ""
 
         ' ErrorFileName is built from the temp folder, so that folder is resolved before the first
         ' log call.

@@ -164,8 +164,6 @@ Partial Public Class PrevWin
 					If VBarTop.Visible = True Then
 						Dim wNewTop As Integer = 0
 						Dim wNewValue As Integer = 0
-						Dim wAmount As Integer = 10
-						Dim wChange As Integer = 0
 						'縦スクロールバーの設定
 						If VBarLeft.Height > MainPanel.ClientRectangle.Height - WEScroll.Height Then
 							If VBarTop.Top + Paper.Top < 0 Then

@@ -6,9 +6,7 @@ Partial Public Class PrevWin
     Private Sub VBar_MouseUp _
     (ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim pbolMD As Boolean
-        Dim pposMP As Point
         Dim pshortAI As Integer
-        pposMP = MousePosition
         Dim ctrlS As Label
         Dim strSBI$
         ' Both drag handlers pick the edge by the label's Name, so senders that are not labels are

@@ -30,7 +30,6 @@ ErrorHandle:
         Dim ValX, ValY As Single
 
         Dim bytStartPageNo As Integer
-        Dim bytEndPageNo As Integer
 
         Dim intBoxIndex As Integer
         Dim intBodyIndex As Integer
@@ -298,14 +297,10 @@ ErrorHandle:
         Dim tmpL As Integer
         Dim Left, Top, Cx, Cy As Integer
         Dim Mx As Integer
-        Dim cnt As Integer
-
-        Dim RightX, RightY As Single
 
         Left = 0
         Top = 0
         Mx = 0
-        cnt = 0
         tmpL = 0
 
         On Error GoTo ErrorHandle
@@ -365,7 +360,6 @@ ErrorHandle:
         ElseIf mbolMDFlg = True Then
             'ワーキングカーソル作成
             Dim x, y As Integer
-            Dim intPageIndex As Integer
             Dim intBoxIndex As Integer
             Dim intBodyIndex As Integer
 
