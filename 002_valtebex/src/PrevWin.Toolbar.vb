@@ -254,7 +254,6 @@ Partial Public Class PrevWin
         Dim msng_GotoX As Double
         Dim msng_GotoY As Double
         Dim mint_InsertPos As Integer
-        Dim mint As Integer = 0
 
         FindFlg = False
         mint_InsertPos = 0
@@ -269,8 +268,7 @@ Partial Public Class PrevWin
         MainCode.pintAddBoxResult = -1
         MainCode.pfrmAddSelectWin.ShowDialog()                          '文書追加…
 
-        mint = MainCode.pintAddBoxResult
-        Select Case mint
+        Select Case MainCode.pintAddBoxResult
             Case -1                                                   'キャンセルされた
                 Exit Sub
             Case 0
