@@ -29,7 +29,7 @@ ErrorHandle:
 
         Dim ValX, ValY As Single
 
-        Dim bytStartPageNo As Integer
+        Dim intShownPage As Integer
 
         Dim intBoxIndex As Integer
         Dim intBodyIndex As Integer
@@ -52,9 +52,9 @@ ErrorHandle:
                         mBoxAdd.Visible = False
 
                         '表示中ページのインデックスを取得
-                        bytStartPageNo = CInt(ToolBar.Items("TB_PAGENO").Text)
+                        intShownPage = CInt(ToolBar.Items("TB_PAGENO").Text)
 
-                        If pintMinPage = bytStartPageNo Then
+                        If pintMinPage = intShownPage Then
                             mPrePage.Enabled = False
                             mGoTopPage.Enabled = False
                         Else
@@ -62,7 +62,7 @@ ErrorHandle:
                             mGoTopPage.Enabled = True
                         End If
 
-                        If pintMaxPage = bytStartPageNo Then
+                        If pintMaxPage = intShownPage Then
                             mNextPage.Enabled = False
                             mGoEndPage.Enabled = False
                         Else
@@ -153,9 +153,9 @@ ErrorHandle:
                             mBoxAdd.Visible = True
 
                             '表示中ページのインデックスを取得
-                            bytStartPageNo = CInt(ToolBar.Items("TB_PAGENO").Text)
+                            intShownPage = CInt(ToolBar.Items("TB_PAGENO").Text)
 
-                            If pintMinPage = bytStartPageNo Then
+                            If pintMinPage = intShownPage Then
                                 mPrePage.Enabled = False
                                 mGoTopPage.Enabled = False
                             Else
@@ -163,7 +163,7 @@ ErrorHandle:
                                 mGoTopPage.Enabled = True
                             End If
 
-                            If pintMaxPage = bytStartPageNo Then
+                            If pintMaxPage = intShownPage Then
                                 mNextPage.Enabled = False
                                 mGoEndPage.Enabled = False
                             Else
