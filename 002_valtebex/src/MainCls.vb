@@ -119,7 +119,7 @@ Public Class MainCls
         Dim FromHWND As Integer
         Dim strWork As String
         Dim strPHT As String
-        Dim RetValue As Integer
+        Dim TargetHwnd As Integer
         Dim bolLocked As Boolean
         On Error GoTo B_ERROR1
         pobjMF.InfoErrorLog("MC:ShowEdit(CHECK1)")
@@ -187,12 +187,12 @@ Public Class MainCls
             Else
                 FromHWND = pintPrintDlgHwnd
             End If
-            RetValue = pobjMF.GetWindowHwnd(FromHWND, "プレビュー")
+            TargetHwnd = pobjMF.GetWindowHwnd(FromHWND, "プレビュー")
             ' The two posted messages are a left-button down and up on the found window, so the
             ' editor sees a click that switches it to the other view; 0 is then returned instead
             ' of the action mode.
-            FromHWND = PostMessage(RetValue, WM_LBUTTONDOWN, 1, &HA0032)
-            FromHWND = PostMessage(RetValue, WM_LBUTTONUP, 0, &HA0032)
+            FromHWND = PostMessage(TargetHwnd, WM_LBUTTONDOWN, 1, &HA0032)
+            FromHWND = PostMessage(TargetHwnd, WM_LBUTTONUP, 0, &HA0032)
             Call ReleaseObject(0)
             Return 0
         Else
@@ -214,7 +214,7 @@ B_ERROR1:
 #Region "ファンクション：印刷プレビュー表示用"
     Public Function ShowPreview(ByVal HM_Hwnd As Integer) As Integer
         Dim FromHWND As Integer
-        Dim RetValue As Integer
+        Dim TargetHwnd As Integer
         Dim strPHT As String
         Dim strWork As String = "MainCls.ShowPreview"
         Dim bolLocked As Boolean
@@ -302,9 +302,9 @@ B_ERROR1:
             End If
             ' In preview mode the change request targets the layout-editing window, the reverse of
             ' ShowEdit.
-            RetValue = pobjMF.GetWindowHwnd(FromHWND, "レイアウト編集")
-            FromHWND = PostMessage(RetValue, WM_LBUTTONDOWN, 1, &HA0032)
-            FromHWND = PostMessage(RetValue, WM_LBUTTONUP, 0, &HA0032)
+            TargetHwnd = pobjMF.GetWindowHwnd(FromHWND, "レイアウト編集")
+            FromHWND = PostMessage(TargetHwnd, WM_LBUTTONDOWN, 1, &HA0032)
+            FromHWND = PostMessage(TargetHwnd, WM_LBUTTONUP, 0, &HA0032)
             Call ReleaseObject(0)
             Return 0
         Else
