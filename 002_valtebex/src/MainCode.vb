@@ -1441,19 +1441,20 @@ L0:
 
         Else
             Call pobjMF.InfoErrorLog("MC:Main(CHECK6D)")
-            ' Beta builds repeat the sample step when the stored number equals MAX_PAR; release
+            ' The stored version joins major, minor and build, so 4.0.0 is "400", the number in
+            ' MakeSampleHPT400's name. Beta builds repeat the sample step when it equals 400; release
             ' builds repeat it only below that. A non-numeric stored version makes CInt raise, and
             ' L0 logs the error and resumes.
             If pbolBetaFlg Then
                 Call pobjMF.InfoErrorLog("MC:Main(CHECK6E)")
-                If CInt(strVersion) <= MAX_PAR Then
+                If CInt(strVersion) <= 400 Then
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6F)")
                     pobjHPT.MakeSampleHPT400()           'サンプルHPTをADDで追加ね
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6G)")
                 End If
             Else
                 Call pobjMF.InfoErrorLog("MC:Main(CHECK6H)")
-                If CInt(strVersion) < MAX_PAR Then
+                If CInt(strVersion) < 400 Then
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6I)")
                     pobjHPT.MakeSampleHPT400()        'サンプルHPTをADDで追加ね
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6J)")
