@@ -11,11 +11,11 @@ Partial Public Class PrevWin
 		' Set on every key press here. KeyUp acts only while it is True and clears it, so a
 		' release with no matching press in this window is ignored. Escape and Tab clear it at
 		' once, so their release does nothing more.
-		PBolPWKeyDownFlg = True
+		pbolPWKeyDownFlg = True
 
 		Select Case e.KeyCode
 			Case System.Windows.Forms.Keys.Escape
-				PBolPWKeyDownFlg = False
+				pbolPWKeyDownFlg = False
 				If VBarTop.Visible = True Then
 					If pobjHPT.ActiveBodyIndex <> -1 Then
 						ShowBoxLine(-1, SBLSM.Hide, True)
@@ -35,7 +35,7 @@ Partial Public Class PrevWin
 				Exit Sub
 
 			Case System.Windows.Forms.Keys.Tab
-				PBolPWKeyDownFlg = False
+				pbolPWKeyDownFlg = False
 				If pintPrevShowMode = PSM.SHOWMODE_EDIT Then
 					' Tab order is body 1, then the following attached bodies, then boxes 1, 2, …
 					' while Cx is nonzero, then back to body 1. Shift+Tab walks the same ring
@@ -388,11 +388,11 @@ ErrorHandle:    '////////////////////////////////////////
 		wStrMsg = "PW:F_KU(" & CStr(e.KeyCode) & ", " & CStr(e.Control) & ":" & CStr(e.Shift) & ":" & CStr(e.Alt) & ")"
 		On Error GoTo ErrorHandle
 
-		If PBolPWKeyDownFlg = False Then
+		If pbolPWKeyDownFlg = False Then
 			e.Handled = True
 			Exit Sub
 		Else
-			PBolPWKeyDownFlg = False
+			pbolPWKeyDownFlg = False
 		End If
 
 		' Configured keys are tested first. If one equals S, F1, Delete or Enter, its case takes
