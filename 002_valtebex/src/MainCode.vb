@@ -40,7 +40,7 @@ Module MainCode
     ''' <summary>
     ''' This is a factor, not a percentage: 1.5 means 150%.
     ''' </summary>
-    Public pdblViewAccept As Double                 '倍率
+    Public pdblViewRatio As Double                  '倍率
     Public pstrErrorMessage As String               'エラーメッセージ
     Public pintMargin As Integer                    'マージンすとっぷ幅
     ''' <summary>
@@ -281,8 +281,7 @@ Module MainCode
     ''' </summary>
     Public Sub ReleaseObject(Optional ByVal ReleaseMode As Integer = 0)
         pobjMF.InfoErrorLog("Call MainCode:ReleaseObject(" & ReleaseMode & ")")
-        Dim i As Integer = ReleaseMode
-        Select Case i
+        Select Case ReleaseMode
             Case 0
                 pobjHMAPI = Nothing
         End Select
@@ -312,7 +311,6 @@ L0:
         On Error Resume Next
 
         'Select Caseで有効な値は まずどのフォームからかを指定する必要あり
-        Dim aTop As Integer
         ' Only "PrevWin" is handled, and it sizes the global pfrmPrevWin.
         Select Case AForm.Name
 
@@ -325,8 +323,7 @@ L0:
                         .MainPanel.Top = .ToolBar.Height
                         .MainPanel.Left = 0
                         .MainPanel.Width = .ClientRectangle.Width
-                        aTop = .ClientRectangle.Height - (.ToolBar.Height + .StatusBar.Height)
-                        .MainPanel.Height = aTop
+                        .MainPanel.Height = .ClientRectangle.Height - (.ToolBar.Height + .StatusBar.Height)
                     End If
                 End With
 
@@ -505,7 +502,7 @@ L0:
         Dim aLabel As Label
 
         'マージンラインを削除する
-        dblRatio = pdblViewAccept   '倍率
+        dblRatio = pdblViewRatio   '倍率
         ' The eight one-pixel labels make an L at each corner, running from the paper edge to the
         ' corner of the printable area. Painting them in the panel's back colour hides them, while
         ' their positions still follow the zoom. Example: MinMarginLeftT 5 at 1.5 puts the line at
@@ -618,10 +615,10 @@ L0:
         ' This strips exactly one trailing character, so the combo text must end in a single
         ' suffix such as "%". Plain "150" would become "15" and give 0.15.
         strAfterRatio = Left(strRatio, Len(strRatio) - 1)
-        ' The factor is the percentage over 100, so "150%" gives 1.5. It is kept in pdblViewAccept
+        ' The factor is the percentage over 100, so "150%" gives 1.5. It is kept in pdblViewRatio
         ' for RemoveMarginLine and other readers.
         dblRatio = strAfterRatio / 100     '約定
-        pdblViewAccept = dblRatio
+        pdblViewRatio = dblRatio
         '連動
         pfrmPrevWin.Paper.SetBounds(pfrmPrevWin.Paper.Left, pfrmPrevWin.Paper.Top, HPTForm.DeviceSection.PaperWidthT * dblRatio, HPTForm.DeviceSection.PaperHeightT * dblRatio)
         '
@@ -1380,7 +1377,6 @@ L0:
         Dim strTitle As String = "MCODE:MAIN()"
         Dim strVersion As String
         Dim i As Integer = 0
-        Dim temp As String = ""
 
         ' ErrorFileName is built from the temp folder, so that folder is resolved before the first
         ' log call.
@@ -1445,19 +1441,20 @@ L0:
 
         Else
             Call pobjMF.InfoErrorLog("MC:Main(CHECK6D)")
-            ' Beta builds repeat the sample step when the stored number equals MAX_PAR; release
+            ' The stored version joins major, minor and build, so 4.0.0 is "400", the number in
+            ' MakeSampleHPT400's name. Beta builds repeat the sample step when it equals 400; release
             ' builds repeat it only below that. A non-numeric stored version makes CInt raise, and
             ' L0 logs the error and resumes.
             If pbolBetaFlg Then
                 Call pobjMF.InfoErrorLog("MC:Main(CHECK6E)")
-                If CInt(strVersion) <= MAX_PAR Then
+                If CInt(strVersion) <= 400 Then
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6F)")
                     pobjHPT.MakeSampleHPT400()           'サンプルHPTをADDで追加ね
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6G)")
                 End If
             Else
                 Call pobjMF.InfoErrorLog("MC:Main(CHECK6H)")
-                If CInt(strVersion) < MAX_PAR Then
+                If CInt(strVersion) < 400 Then
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6I)")
                     pobjHPT.MakeSampleHPT400()        'サンプルHPTをADDで追加ね
                     Call pobjMF.InfoErrorLog("MC:Main(CHECK6J)")
@@ -1544,11 +1541,11 @@ L0:
         'テンプレートのフォルダ存在チェック
         On Error Resume Next
 
-        Dim TitleString, DateString As String
+        Dim ProbeFileName, AppDataPath As String
         Dim i As Integer = 0
 
-        TitleString = ""
-        DateString = ""
+        ProbeFileName = ""
+        AppDataPath = ""
 
         '最上位パス
         pobjMF.RegTopKey = MyFunction.REGHKEY.HKEY_CURRENT_USER
@@ -1563,10 +1560,10 @@ L0:
             If pstrTemplatePath = "" Then
                 ' If the ApplicationData path contains "Roaming", both the template folder and
                 ' MyPath go beneath it. Otherwise the template folder sits under MyPath.
-                DateString = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
-                If InStr(1, DateString, "Roaming") <> 0 Then
-                    pstrTemplatePath = DateString & "\Evdeza\VALTEBEX\Template"
-                    pstrMyPath = DateString & "\Evdeza\VALTEBEX"
+                AppDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
+                If InStr(1, AppDataPath, "Roaming") <> 0 Then
+                    pstrTemplatePath = AppDataPath & "\Evdeza\VALTEBEX\Template"
+                    pstrMyPath = AppDataPath & "\Evdeza\VALTEBEX"
                 Else
                     pstrTemplatePath = pstrMyPath & "\Template"
                 End If
@@ -1581,13 +1578,13 @@ L0:
             'フォルダ存在確認
             If pFileCls.CheckFolder(pstrTemplatePath) Then
                 '確認
-                TitleString = "_____test.hpt"
+                ProbeFileName = "_____test.hpt"
                 ' Writing a probe file and then checking that it exists tests whether the folder
                 ' is writable. On success the probe is deleted. On failure the move dialog asks
                 ' for another folder.
-                pFileCls.TextWriteAll(pstrTemplatePath & "\" & TitleString, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
+                pFileCls.TextWriteAll(pstrTemplatePath & "\" & ProbeFileName, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
                 'そしてテンプファイルあるか？
-                If Not pFileCls.CheckFile(pstrTemplatePath & "\" & TitleString) Then
+                If Not pFileCls.CheckFile(pstrTemplatePath & "\" & ProbeFileName) Then
                     pbolMoveDialogFlg = True
                     pstrMoveResult = ""
                     Dim mfrmMove As New frmMoveWin
@@ -1602,7 +1599,7 @@ L0:
                         pstrMyPath = Mid(pstrTemplatePath, 1, i - 1)
                     End If
                 Else
-                    pFileCls.DeleteFile(pstrTemplatePath & "\" & TitleString, FSCls.FILEDELETEMODE.NoMessage)
+                    pFileCls.DeleteFile(pstrTemplatePath & "\" & ProbeFileName, FSCls.FILEDELETEMODE.NoMessage)
                 End If
             Else
                 'フォルダ作成
@@ -1619,10 +1616,10 @@ L0:
                         pstrMyPath = Mid(pstrTemplatePath, 1, i - 1)
                     End If
                 Else
-                    TitleString = "_____test.hpt"
-                    pFileCls.TextWriteAll(pstrTemplatePath & "\" & TitleString, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
+                    ProbeFileName = "_____test.hpt"
+                    pFileCls.TextWriteAll(pstrTemplatePath & "\" & ProbeFileName, "test", FSCls.FILEENCODETYPE.SHIFTJIS)    'テスト書き込み
                     'そしてテンプファイルあるか？
-                    If Not pFileCls.CheckFile(pstrTemplatePath & "\" & TitleString) Then
+                    If Not pFileCls.CheckFile(pstrTemplatePath & "\" & ProbeFileName) Then
                         pbolMoveDialogFlg = True
                         pstrMoveResult = ""
                         Dim mfrmMove As New frmMoveWin
@@ -1635,7 +1632,7 @@ L0:
                             pstrMyPath = Mid(pstrTemplatePath, 1, i - 1)
                         End If
                     Else
-                        pFileCls.DeleteFile(pstrTemplatePath & "\" & TitleString, FSCls.FILEDELETEMODE.NoMessage)
+                        pFileCls.DeleteFile(pstrTemplatePath & "\" & ProbeFileName, FSCls.FILEDELETEMODE.NoMessage)
                     End If
                 End If
             End If

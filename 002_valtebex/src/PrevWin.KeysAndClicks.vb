@@ -1,9 +1,6 @@
 Partial Public Class PrevWin
 	Inherits System.Windows.Forms.Form
 
-#Region "Windows フォーム デザイナで生成されたコード "
-#End Region
-
 	'プリントプレビュー表示ロードされたフラグ
 	'マウス位置、サイズ取得
 
@@ -14,11 +11,11 @@ Partial Public Class PrevWin
 		' Set on every key press here. KeyUp acts only while it is True and clears it, so a
 		' release with no matching press in this window is ignored. Escape and Tab clear it at
 		' once, so their release does nothing more.
-		PBolPWKeyDownFlg = True
+		pbolPWKeyDownFlg = True
 
 		Select Case e.KeyCode
 			Case System.Windows.Forms.Keys.Escape
-				PBolPWKeyDownFlg = False
+				pbolPWKeyDownFlg = False
 				If VBarTop.Visible = True Then
 					If pobjHPT.ActiveBodyIndex <> -1 Then
 						ShowBoxLine(-1, SBLSM.Hide, True)
@@ -38,7 +35,7 @@ Partial Public Class PrevWin
 				Exit Sub
 
 			Case System.Windows.Forms.Keys.Tab
-				PBolPWKeyDownFlg = False
+				pbolPWKeyDownFlg = False
 				If pintPrevShowMode = PSM.SHOWMODE_EDIT Then
 					' Tab order is body 1, then the following attached bodies, then boxes 1, 2, …
 					' while Cx is nonzero, then back to body 1. Shift+Tab walks the same ring
@@ -167,8 +164,6 @@ Partial Public Class PrevWin
 					If VBarTop.Visible = True Then
 						Dim wNewTop As Integer = 0
 						Dim wNewValue As Integer = 0
-						Dim wAmount As Integer = 10
-						Dim wChange As Integer = 0
 						'縦スクロールバーの設定
 						If VBarLeft.Height > MainPanel.ClientRectangle.Height - WEScroll.Height Then
 							If VBarTop.Top + Paper.Top < 0 Then
@@ -184,7 +179,7 @@ Partial Public Class PrevWin
 							ElseIf NSScroll.Maximum < wNewValue Then
 								NSScroll.Value = NSScroll.Maximum
 							Else
-								NSScroll.Value = CInt(wNewValue)
+								NSScroll.Value = wNewValue
 							End If
 						Else
 							If VBarTop.Top + Paper.Top < 0 Then
@@ -202,7 +197,7 @@ Partial Public Class PrevWin
 							ElseIf NSScroll.Maximum < wNewValue Then
 								NSScroll.Value = NSScroll.Maximum
 							Else
-								NSScroll.Value = CInt(wNewValue)
+								NSScroll.Value = wNewValue
 							End If
 						End If
 						'横スクロールバーの設定
@@ -218,7 +213,7 @@ Partial Public Class PrevWin
 							ElseIf WEScroll.Maximum < wNewValue Then
 								WEScroll.Value = WEScroll.Maximum
 							Else
-								WEScroll.Value = CInt(wNewValue)
+								WEScroll.Value = wNewValue
 							End If
 						Else
 							If VBarLeft.Left + Paper.Left < 0 Then
@@ -236,7 +231,7 @@ Partial Public Class PrevWin
 							ElseIf WEScroll.Maximum < wNewValue Then
 								WEScroll.Value = WEScroll.Maximum
 							Else
-								WEScroll.Value = CInt(wNewValue)
+								WEScroll.Value = wNewValue
 							End If
 						End If
 
@@ -298,7 +293,7 @@ Partial Public Class PrevWin
 						wNewValue = NSScroll.Minimum
 					End If
 					pobjMF.InfoErrorLog("PW:KD(UP):" & CStr(wNewValue))
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 					pobjMF.InfoErrorLog("PW:KD(UP):" & CStr(NSScroll.Value))
 				End If
 				Exit Sub
@@ -319,7 +314,7 @@ Partial Public Class PrevWin
 						wNewValue = NSScroll.Maximum - NSScroll.LargeChange + 1
 					End If
 					pobjMF.InfoErrorLog("PW:KD(DOWN):" & CStr(wNewValue))
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 					pobjMF.InfoErrorLog("PW:KD(DOWN):" & CStr(NSScroll.Value))
 				End If
 				Exit Sub
@@ -328,7 +323,7 @@ Partial Public Class PrevWin
 				If wNewValue > WEScroll.Maximum - WEScroll.LargeChange + 1 Then
 					wNewValue = WEScroll.Maximum - WEScroll.LargeChange + 1
 				End If
-				WEScroll.Value = CInt(wNewValue)
+				WEScroll.Value = wNewValue
 				Exit Sub
 				'前項移動(左)
 			Case System.Windows.Forms.Keys.Left
@@ -336,7 +331,7 @@ Partial Public Class PrevWin
 				If wNewValue < WEScroll.Minimum Then
 					wNewValue = WEScroll.Minimum
 				End If
-				WEScroll.Value = CInt(wNewValue)
+				WEScroll.Value = wNewValue
 				Exit Sub
 				'上ページ移動(LargeChange分移動する）
 			Case System.Windows.Forms.Keys.PageUp
@@ -353,7 +348,7 @@ Partial Public Class PrevWin
 					If wNewValue < NSScroll.Minimum Then
 						wNewValue = NSScroll.Minimum
 					End If
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 				End If
 				Exit Sub
 				'下ページ移動(LargeChange分移動する）
@@ -368,7 +363,7 @@ Partial Public Class PrevWin
 					If wNewValue > NSScroll.Maximum - NSScroll.LargeChange + 1 Then
 						wNewValue = NSScroll.Maximum - NSScroll.LargeChange + 1
 					End If
-					NSScroll.Value = CInt(wNewValue)
+					NSScroll.Value = wNewValue
 				End If
 				Exit Sub
 				'先頭へ
@@ -393,11 +388,11 @@ ErrorHandle:    '////////////////////////////////////////
 		wStrMsg = "PW:F_KU(" & CStr(e.KeyCode) & ", " & CStr(e.Control) & ":" & CStr(e.Shift) & ":" & CStr(e.Alt) & ")"
 		On Error GoTo ErrorHandle
 
-		If PBolPWKeyDownFlg = False Then
+		If pbolPWKeyDownFlg = False Then
 			e.Handled = True
 			Exit Sub
 		Else
-			PBolPWKeyDownFlg = False
+			pbolPWKeyDownFlg = False
 		End If
 
 		' Configured keys are tested first. If one equals S, F1, Delete or Enter, its case takes

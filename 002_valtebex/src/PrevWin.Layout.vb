@@ -2,13 +2,11 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Public Class PrevWin
     Inherits System.Windows.Forms.Form
 
-#Region " Create MenuItem "
+#Region "選択枠の辺のドラッグ"
     Private Sub VBar_MouseUp _
     (ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim pbolMD As Boolean
-        Dim pposMP As Point
         Dim pshortAI As Integer
-        pposMP = MousePosition
         Dim ctrlS As Label
         Dim strSBI$
         ' Both drag handlers pick the edge by the label's Name, so senders that are not labels are

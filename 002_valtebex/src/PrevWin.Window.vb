@@ -9,10 +9,6 @@ Partial Public Class PrevWin
 
     ' コントロールフォーカス用
 
-#Region "Windows フォーム デザイナで生成されたコード "
-
-#End Region
-
     ''' <summary>
     ''' On close, save the window layout and zoom, then compare the template file with
     ''' pstrOriginalBuffer to decide whether edits must be kept or rolled back.
@@ -39,8 +35,8 @@ Partial Public Class PrevWin
         If intTmp < 50 Then
             strActText = "50%"
         End If
-        If intTmp > 400 Then
-            strActText = CStr(400) & "%"
+        If intTmp > MAX_PAR Then
+            strActText = CStr(MAX_PAR) & "%"
         End If
         ' 縮率の保存
         pobjMF.RegistorySave("ParList", strActText)
@@ -340,7 +336,7 @@ Partial Public Class PrevWin
 
             ' The handlers are attached only after the toolbar and page are set up, so the changes
             ' made above do not fire them.
-            AddHandler ParList.SelectedIndexChanged, AddressOf ParList_SeletedIndexChanged
+            AddHandler ParList.SelectedIndexChanged, AddressOf ParList_SelectedIndexChanged
             AddHandler ParList.GotFocus, AddressOf ParList_GotFocus
             AddHandler ParList.KeyDown, AddressOf ParList_KeyDown
             AddHandler ParList.KeyPress, AddressOf ParList_KeyPress
@@ -444,7 +440,7 @@ Partial Public Class PrevWin
                     Else
                         NSScroll.Value = NSScroll.Maximum
                     End If
-                    d = False
+                    mbolWheelAtBottom = False
                 End If
             Else
                 NSScroll.Value = NSScroll.Minimum
@@ -452,15 +448,15 @@ Partial Public Class PrevWin
             Return
         End If
 
-        ' Scrolling past the end takes two steps: the first clamps to the bottom and sets d, and
-        ' the next downward notch with d set opens the next page at its top.
+        ' Scrolling past the end takes two steps: the first clamps to the bottom and sets
+        ' mbolWheelAtBottom, and the next downward notch with it set opens the next page at its top.
         If i > (NSScroll.Maximum - NSScroll.LargeChange) Then
-            If d = True Then
+            If mbolWheelAtBottom = True Then
                 '次のページへ
                 If CInt(ToolBar.Items.Item("TB_PAGENO").Text) < pintMaxPage Then
                     mNextPage_Click(mNextPage, New EventArgs())
                     NSScroll.Value = NSScroll.Minimum
-                    d = False
+                    mbolWheelAtBottom = False
                 End If
             Else
                 If (i + NSScroll.LargeChange) >= NSScroll.Maximum Then
@@ -470,7 +466,7 @@ Partial Public Class PrevWin
                     Else
                         NSScroll.Value = NSScroll.Minimum
                     End If
-                    d = True
+                    mbolWheelAtBottom = True
                 End If
             End If
             Return
@@ -483,7 +479,7 @@ Partial Public Class PrevWin
             NSScroll.Value = NSScroll.Maximum
         End If
 
-        d = False
+        mbolWheelAtBottom = False
     End Sub
 
 

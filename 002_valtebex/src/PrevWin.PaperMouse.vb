@@ -29,8 +29,7 @@ ErrorHandle:
 
         Dim ValX, ValY As Single
 
-        Dim bytStartPageNo As Integer
-        Dim bytEndPageNo As Integer
+        Dim intShownPage As Integer
 
         Dim intBoxIndex As Integer
         Dim intBodyIndex As Integer
@@ -53,9 +52,9 @@ ErrorHandle:
                         mBoxAdd.Visible = False
 
                         '表示中ページのインデックスを取得
-                        bytStartPageNo = CInt(ToolBar.Items("TB_PAGENO").Text)
+                        intShownPage = CInt(ToolBar.Items("TB_PAGENO").Text)
 
-                        If pintMinPage = bytStartPageNo Then
+                        If pintMinPage = intShownPage Then
                             mPrePage.Enabled = False
                             mGoTopPage.Enabled = False
                         Else
@@ -63,7 +62,7 @@ ErrorHandle:
                             mGoTopPage.Enabled = True
                         End If
 
-                        If pintMaxPage = bytStartPageNo Then
+                        If pintMaxPage = intShownPage Then
                             mNextPage.Enabled = False
                             mGoEndPage.Enabled = False
                         Else
@@ -154,9 +153,9 @@ ErrorHandle:
                             mBoxAdd.Visible = True
 
                             '表示中ページのインデックスを取得
-                            bytStartPageNo = CInt(ToolBar.Items("TB_PAGENO").Text)
+                            intShownPage = CInt(ToolBar.Items("TB_PAGENO").Text)
 
-                            If pintMinPage = bytStartPageNo Then
+                            If pintMinPage = intShownPage Then
                                 mPrePage.Enabled = False
                                 mGoTopPage.Enabled = False
                             Else
@@ -164,7 +163,7 @@ ErrorHandle:
                                 mGoTopPage.Enabled = True
                             End If
 
-                            If pintMaxPage = bytStartPageNo Then
+                            If pintMaxPage = intShownPage Then
                                 mNextPage.Enabled = False
                                 mGoEndPage.Enabled = False
                             Else
@@ -298,14 +297,10 @@ ErrorHandle:
         Dim tmpL As Integer
         Dim Left, Top, Cx, Cy As Integer
         Dim Mx As Integer
-        Dim cnt As Integer
-
-        Dim RightX, RightY As Single
 
         Left = 0
         Top = 0
         Mx = 0
-        cnt = 0
         tmpL = 0
 
         On Error GoTo ErrorHandle
@@ -365,7 +360,6 @@ ErrorHandle:
         ElseIf mbolMDFlg = True Then
             'ワーキングカーソル作成
             Dim x, y As Integer
-            Dim intPageIndex As Integer
             Dim intBoxIndex As Integer
             Dim intBodyIndex As Integer
 
@@ -471,7 +465,5 @@ ErrorHandle:
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         pfrmPrevWin.Left = Screen.PrimaryScreen.Bounds.Width * 2
     End Sub
-#Region "クリックイベントの差し込み"
-#End Region
 
 End Class

@@ -12,7 +12,7 @@ Partial Public Class PrevWin
     '--> 2006.03.08② マップから追加のためのフラグ
     '<---
 
-    Private d As Boolean
+    Private mbolWheelAtBottom As Boolean
 
     ''' <summary>
     ''' Every branch that closes the form first sets MainCode.pamActionMode, so the caller reads
@@ -254,7 +254,6 @@ Partial Public Class PrevWin
         Dim msng_GotoX As Double
         Dim msng_GotoY As Double
         Dim mint_InsertPos As Integer
-        Dim mint As Integer = 0
 
         FindFlg = False
         mint_InsertPos = 0
@@ -269,8 +268,7 @@ Partial Public Class PrevWin
         MainCode.pintAddBoxResult = -1
         MainCode.pfrmAddSelectWin.ShowDialog()                          '文書追加…
 
-        mint = MainCode.pintAddBoxResult
-        Select Case mint
+        Select Case MainCode.pintAddBoxResult
             Case -1                                                   'キャンセルされた
                 Exit Sub
             Case 0
@@ -559,7 +557,7 @@ Err_mBoxAdd_Click:
                     ' becomes "400%".
                     If tint < 50 Then
                         .Text = "50%"
-                    ElseIf tint > 400 Then
+                    ElseIf tint > MainCode.MAX_PAR Then
                         .Text = "400%"
                     Else
                         .Text = sstr & "%"
@@ -596,7 +594,7 @@ Err_Prev_PL_KeyPress:
     ''' Applies the zoom chosen from the list, then redraws the active frame outline and resets the
     ''' scroll bars and the paper position. Errors are only logged.
     ''' </summary>
-    Private Sub ParList_SeletedIndexChanged()
+    Private Sub ParList_SelectedIndexChanged()
         Try
             MainCode.ViewPar = Val(ToolBar.Items("TB_PARLIST").Text) / 100.0#
             MainCode.ResizePaperSize()    '用紙サイズを設定する
